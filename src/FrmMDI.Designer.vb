@@ -1,0 +1,65 @@
+Partial Public Class FrmMDI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolBar1 As System.Windows.Forms.ToolBar
+    Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ToolBarButton2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton4 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton5 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton6 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton7 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents ToolBarButton8 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton3 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton9 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton10 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton11 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton12 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton13 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton14 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton15 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ProgressBar As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Descrizione As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem16 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem48 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem33 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem56 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem58 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem14 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem53 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem54 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem59 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem66 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem46 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem74 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem75 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem76 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem70 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem71 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem72 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem73 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportaDatiDaContabilitàToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EliminaUnelaborazioneToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem35 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ArchiviazioneStoricaDeiDatiCASHFLOWECreazioneFileExcelConIDettagliToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class
