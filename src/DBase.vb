@@ -485,8 +485,8 @@ Err_Errore:
         RSElenco.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If Not RSElenco.EOF Then
             VoceElenco(campo) = ""
-            riempio_elenco(Frm_Elenco, "", Frm_Elenco.ListView1, "", 800, 0, False, Nothing, 0, False)
-            Frm_Elenco.ShowDialog()
+            riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "", 800, 0, False, Nothing, 0, False)
+            Frmelenco.ShowDialog()
             ' An empty slot after the dialog leaves the box unchanged.
             If VoceElenco(campo) <> "" Then
                 txt.Text = VoceElenco(campo)
@@ -502,8 +502,8 @@ Err_Errore:
         RSElenco.Open(query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If Not RSElenco.EOF Then
             VoceElenco(0) = ""
-            riempio_elenco(Frm_Elenco, "", Frm_Elenco.ListView1, "", 0, 0, False, Nothing, 0, False)
-            Frm_Elenco.ShowDialog()
+            riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "", 0, 0, False, Nothing, 0, False)
+            Frmelenco.ShowDialog()
             ' txt may be Nothing. The error from setting its text is then ignored.
             On Error Resume Next
             txt.Text = VoceElenco(0)
@@ -524,8 +524,8 @@ Err_Errore:
         strsql = "SELECT * FROM Tab_Descrizioni"
         RSElenco.Open(strsql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         VoceElenco(0) = ""
-        riempio_elenco(Frm_Elenco, "", Frm_Elenco.ListView1, "", 800, 0, False, Nothing, 0, False)
-        Frm_Elenco.ShowDialog()
+        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "", 800, 0, False, Nothing, 0, False)
+        Frmelenco.ShowDialog()
         If VoceElenco(0) <> "" Then
 
             txt1.Text = VoceElenco(1)

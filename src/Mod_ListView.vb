@@ -111,11 +111,11 @@ Module Mod_ListView
                         Select Case tipores(i)
                             Case 131
                                 If Migliaia = False Then
-                                    sValore = Format(RSElenco.Fields(i).Value, "")
+                                    sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
                                     ' Format uses the current culture, so 1234.5 shows as 1,234.50
                                     ' with English separators.
-                                    sValore = Format(RSElenco.Fields(i).Value, "#,##0.00")
+                                    sValore = Strings.Format(RSElenco.Fields(i).Value, "#,##0.00")
                                 End If
                             Case Else
                                 sValore = Trim(RSElenco.Fields(i).Value)
@@ -255,9 +255,9 @@ Module Mod_ListView
                         Select Case tipores(i)
                             Case "Double"
                                 If Migliaia = False Then
-                                    sValore = Format(dt.Rows(cont)(i).ToString, "")
+                                    sValore = Strings.Format(dt.Rows(cont)(i).ToString, "")
                                 Else
-                                    sValore = Format(dt.Rows(cont)(i).ToString, "#,##0.00")
+                                    sValore = Strings.Format(dt.Rows(cont)(i).ToString, "#,##0.00")
                                 End If
                             Case Else
                                 sValore = Trim(dt.Rows(cont)(i).ToString)
@@ -385,9 +385,9 @@ Module Mod_ListView
                         Select Case RSElenco.Fields(i).Type
                             Case 131
                                 If Migliaia = False Then
-                                    sValore = Format(RSElenco.Fields(i).Value, "")
+                                    sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
-                                    sValore = Format(RSElenco.Fields(i).Value, "#,##0.00")
+                                    sValore = Strings.Format(RSElenco.Fields(i).Value, "#,##0.00")
                                 End If
                             Case Else
                                 sValore = Trim(RSElenco.Fields(i).Value)
@@ -503,9 +503,9 @@ Module Mod_ListView
                         Select Case tipores(i)
                             Case 131
                                 If Migliaia = False Then
-                                    sValore = Format(RSElenco.Fields(i).Value, "")
+                                    sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
-                                    sValore = Format(RSElenco.Fields(i).Value, "#,##0.00")
+                                    sValore = Strings.Format(RSElenco.Fields(i).Value, "#,##0.00")
                                 End If
                             Case Else
                                 sValore = Trim(RSElenco.Fields(i).Value)

@@ -38,7 +38,7 @@ Module Mod_Stampa
             Exit Sub
         End If
         Dim misura As XSize
-        Dim PennaCornice As New XPen(Color.Black, SpessorePenna)
+        Dim PennaCornice As New XPen(XColors.Black, SpessorePenna)
         If Tratteggio = True Then
             PennaCornice.DashStyle = XDashStyle.Dot
         End If
@@ -54,10 +54,10 @@ Module Mod_Stampa
                     ' 0 or any unlisted value leaves the frame unfilled.
                     gfx.DrawRectangle(PennaCornice, XBrushes.LightYellow, X - 2, Y1 - misura.Height + 2, L + 2, HH)
                 Case 2
-                    Dim Grigietto As New SolidBrush(Color.FromArgb(240, 240, 245))
+                    Dim Grigietto As New XSolidBrush(XColor.FromArgb(240, 240, 245))
                     gfx.DrawRectangle(PennaCornice, Grigietto, X - 2, Y1 - misura.Height + 2, L + 2, HH)
                 Case 3
-                    Dim Verdolino As New SolidBrush(Color.LightGreen)
+                    Dim Verdolino As New XSolidBrush(XColors.LightGreen)
                     gfx.DrawRectangle(PennaCornice, Verdolino, X - 2, Y1 - misura.Height + 2, L + 2, HH)
             End Select
             gfx.DrawRectangle(PennaCornice, X - 2, Y1 - misura.Height, L + 2, HH)
@@ -87,7 +87,7 @@ Module Mod_Stampa
         Dim Primo_Giro As Boolean = True
         Dim Indice_riga As Integer
         Dim misura As XSize
-        Dim PennaCornice As New XPen(Color.Black)
+        Dim PennaCornice As New XPen(XColors.Black)
         If Testo = "" Then
             ' A blank string still reaches the frame drawing below.
             Testo = " "

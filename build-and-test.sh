@@ -1,0 +1,12 @@
+#!/usr/bin/env bash
+# Builds the program, its stand-ins and the tests, starts the database and the local servers they need,
+# and runs the tests under Mono and Xvfb.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all LANG=it_IT.UTF-8
+stubs/servers/mariadb.sh reload
+for s in stubs/servers/hosts.sh stubs/servers/smtp.sh stubs/servers/ftp.sh stubs/servers/printer.sh; do
+  [ -x "$s" ] && "$s" start
+done
+dotnet build src/WindowsApplication1.vbproj -nologo -v q
+xvfb-run -a dotnet test tests/WindowsApplication1.Tests.vbproj -nologo
