@@ -66,6 +66,14 @@ CREATE TABLE AA_PdC (                  -- only these two columns: it is joined b
   DescrizioneConto VARCHAR(255) NOT NULL DEFAULT ''
 );
 
+-- AssociaConti: the cash-flow group and row of each account, and which accounts are banks (FrmImporta).
+CREATE TABLE AA_AssociaConti (
+  PdC    VARCHAR(20) NOT NULL PRIMARY KEY,
+  Gruppo VARCHAR(10) NOT NULL DEFAULT '',
+  Riga   INT NOT NULL DEFAULT 0,
+  Banca  TINYINT(1) NOT NULL DEFAULT 0
+);
+
 CREATE TABLE AA_Fidi (                 -- ordinals fixed: Gennaio..Dicembre at 2..13, Anno at 14
   Azienda   VARCHAR(2) NOT NULL,
   PdC       VARCHAR(20) NOT NULL,
@@ -99,9 +107,6 @@ CREATE TABLE AA_Acconti (              -- ordinals fixed: 0 Azienda, 1 Gruppo, 2
   IdAcconto     INT NOT NULL AUTO_INCREMENT PRIMARY KEY
 );
 
--- FrmCashFlow builds the name as PFileAA & "Acconti" and PFileAA is never assigned, so the
--- queries read a table literally named Acconti: the same rows as AA_Acconti.
-CREATE VIEW Acconti AS SELECT * FROM AA_Acconti;
 
 CREATE TABLE AA_RegFineMese (          -- ordinals fixed: 0 Azienda, 1 Gruppo, 2 Commessa,
   Azienda       VARCHAR(2) NOT NULL,   -- 4 PrevistoSaldo, 10 Id (FrmRegFineMese); XX_RegFineMese

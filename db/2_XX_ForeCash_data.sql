@@ -313,3 +313,6 @@ INSERT INTO BCo_BudgetRD (Azienda, PdC, Commessa, Anno, ImportoBGTInizio) VALUES
 -- PBM_Net supplier MPnnnn = SupplierId nnnn.
 INSERT INTO SeC_Suppliers (SupplierId, SupplierMail) VALUES
  (7, 'corriere.rapido@esempio.example'), (12, 'logistica.golfo@esempio.example');
+
+INSERT INTO AA_AssociaConti (PdC, Gruppo, Riga, Banca) VALUES
+ ('AC0408010001', '', 0, 1), ('AC0408010002', '', 0, 1), ('AC0408010003', '', 0, 1);

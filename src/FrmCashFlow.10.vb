@@ -1,8 +1,8 @@
 Partial Public Class FrmCashFlow
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly RecS As Object
-    Private ReadOnly PrevExtra(,) As String
+    Private ReadOnly RecS As Object = New ADODB.Recordset
+    Private ReadOnly PrevExtra(8, 25) As String
 
     Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
         ComboBox2.Items.Clear()

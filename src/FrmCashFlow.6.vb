@@ -1,7 +1,7 @@
 Partial Public Class FrmCashFlow
     Inherits System.Windows.Forms.Form
 
-    ReadOnly PFileAA As String
+    ReadOnly PFileAA As String = "AA_"
 
     ''' <summary>
     ''' Builds one UNION ALL query over every cash-flow source for the given row, company and up to

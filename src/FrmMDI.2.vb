@@ -255,7 +255,7 @@ Partial Public Class FrmMDI
                     If frm_CashFlow_attivo = False Then
                         Application.DoEvents()
                         TipoTrasferimentoFattureAcq = 1
-                        Dim Nuovomaster As New FrmCashFlow_Weekly
+                        Dim Nuovomaster As New FrmCashFlow
                         frm_CashFlow_attivo = True
                         FrmCashFlow.MdiParent = Me
                         FrmCashFlow.Show()

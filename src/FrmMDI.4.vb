@@ -102,7 +102,7 @@ lst_elenco:
             System.Windows.Forms.Application.DoEvents()
             ' This is set before the cash-flow window is created and shown.
             TipoTrasferimentoFattureAcq = 1
-            Dim NuovaFrmCashFlow As New FrmCashFlow_Weekly
+            Dim NuovaFrmCashFlow As New FrmCashFlow
             frm_CashFlow_attivo = True
             'questa è la riga da attivare solo in stato finale
             FrmCashFlow.MdiParent = Me

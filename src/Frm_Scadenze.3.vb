@@ -9,6 +9,7 @@ Partial Public Class Frm_Scadenze
     Private NuovoRecord As Boolean
     Private Rxx As ADODB.Recordset
     Private Duplica As Boolean
+    Private Tabella As String
 
     Friend WithEvents ComboBoxAziende As System.Windows.Forms.ComboBox
     Friend WithEvents Scadenza As System.Windows.Forms.DateTimePicker
@@ -270,7 +271,7 @@ Partial Public Class Frm_Scadenze
         PreparaDatiPerStampa(1)
     End Sub
 
-    Private Sub Button8_Click(sender As Object, e As EventArgs)
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         RiempiLista(2)
 
         TipoStampa = 7013
@@ -278,7 +279,7 @@ Partial Public Class Frm_Scadenze
         PrintForm.Close()
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs)
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         Dim SaveExtract As New SaveFileDialog
         SaveExtract.Title = "Nome del file da esportare"
         SaveExtract.Filter = "All files (*.pdf;*.p7m)|*.pdf;*.p7m|All files (*.*)|*.*"
@@ -305,17 +306,17 @@ Partial Public Class Frm_Scadenze
         End If
     End Sub
 
-    Private Sub Button10_Click(sender As Object, e As EventArgs)
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         PreparaDatiPerStampa(2)
         ' RSElenco is shared. It must be closed after the dialog, because opening an already open
         ' ADO recordset fails.
         RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Riepilogo finanziario")
+        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Riepilogo finanziario", 0, 0, False)
         Frmelenco.ShowDialog()
         RSElenco.Close()
     End Sub
 
-    Private Sub Button11_Click(sender As Object, e As EventArgs)
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         Dim Qryln As String
 
         Qryln = "Select sc.Codice As Id, tipocontratto.Descrizione As TipoContratto, Oggetto, aziende.Descrizione As Società, CliFor, RagSocSoggetto As Soggetto, Scadenza, GG_Preavviso, Rinnovato, ContrattoChiuso "
@@ -329,12 +330,12 @@ Partial Public Class Frm_Scadenze
 
         QryElenco = Qryln
         RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Riepilogo polizze in essere")
+        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Riepilogo polizze in essere", 0, 0, False)
         Frmelenco.ShowDialog()
         RSElenco.Close()
     End Sub
 
-    Private Sub Button12_Click(sender As Object, e As EventArgs)
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         ' Each open contract with a future expiry can yield three reminder rows, one per flag
         ' Avviso1/2/3 still at 0. Subtracting an integer from a SQL Server datetime subtracts
         ' days, so the reminder date is Scadenza - GG_Preavviso - N + 1, with N = 60, 30 or 10.
@@ -353,7 +354,7 @@ Partial Public Class Frm_Scadenze
         Application.UseWaitCursor = True ' La clessidra fa il suo dovere
         Application.DoEvents()
         RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Riepilogo polizze in essere")
+        riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Riepilogo polizze in essere", 0, 0, False)
         Application.UseWaitCursor = False
         Application.DoEvents()
         Frmelenco.ShowDialog()

@@ -3,24 +3,24 @@ Imports ADODB
 Partial Public Class Frm_Scadenze
     Inherits System.Windows.Forms.Form
 
-    Private Sub CmdFine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdFine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFine.Click
         Close()
     End Sub
 
-    Private Sub CmdRinuncia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdRinuncia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRinuncia.Click
         Rinuncia()
     End Sub
 
-    Private Sub CmdRegistra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdRegistra_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRegistra.Click
         Registra()
     End Sub
 
-    Private Sub CmdCancella_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdCancella_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancella.Click
         Cancella()
         RiempiLista(1)
     End Sub
 
-    Private Sub ListView1_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub ListView1_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ListView1.ColumnClick
         ' Set the sort order and column number, and 
         ' sort with custom comparer.
         Select Case tipoColonnaListView(e.Column)
@@ -34,11 +34,11 @@ Partial Public Class Frm_Scadenze
 
         Colora_ListView(ListView1)
     End Sub
-    Private Sub ListView1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListView1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
         ListViewDblClick()
     End Sub
 
-    Private Sub ListView1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ListView1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
         If Asc(e.KeyChar.ToString) = 13 Then ListViewDblClick()
     End Sub
 
@@ -61,7 +61,7 @@ Partial Public Class Frm_Scadenze
 
     End Sub
 
-    Private Sub TxtCerca_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TxtCerca_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtCerca.TextChanged
         Dim I As Integer, NumCar As Integer
         NumCar = TxtCerca.TextLength
         For I = 0 To ListView1.Items.Count - 1
@@ -72,13 +72,13 @@ Partial Public Class Frm_Scadenze
         Next
     End Sub
 
-    Private Sub TxtCerca_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TxtCerca_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
         If Asc(e.KeyChar) = 13 Then
             e.Handled = True
             CercaRecord()
         End If
     End Sub
-    Private Sub FrmTest2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmTest2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then Close()
         If CmdNuovo.Visible = True And e.KeyCode = Keys.F5 Then
             NuovoRecord = True
@@ -90,11 +90,11 @@ Partial Public Class Frm_Scadenze
         If CmdRinuncia.Visible = True And e.KeyCode = Keys.Escape Then Rinuncia()
         If CmdRegistra.Visible = True And e.KeyCode = Keys.F9 Then Registra()
     End Sub
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ComboBoxAziende.Text = ""
         frm_Users_attivo = False
     End Sub
-    Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim Sql As String
         Me.Width = 995
         Me.Height = 660

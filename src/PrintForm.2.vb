@@ -6,7 +6,6 @@ Partial Public Class PrintForm
 
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents _PDoc As System.Drawing.Printing.PrintDocument
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
@@ -387,7 +386,7 @@ Partial Public Class PrintForm
         Combo1.Items.Add("25%")
         Combo1.Text = "125%"
         UltimaPaginaDI = 0
-        _PDoc = New System.Drawing.Printing.PrintDocument
+        PDoc = New System.Drawing.Printing.PrintDocument
         ' PrintDocument reports this name when Windows has no default printer. Load still
         ' continues after the warning.
         If _PDoc.PrinterSettings.PrinterName = "<no default printer>" Then
@@ -492,7 +491,7 @@ Partial Public Class PrintForm
     ''' TipoStampa picks the page routine. An unlisted code leaves HasMorePages False, giving one
     ''' empty page.
     ''' </summary>
-    Private Sub _PDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles _PDoc.PrintPage
+    Private Sub _PDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PDoc.PrintPage
         Select Case TipoStampa
             Case 1
                 StampaFORECASH(e)
@@ -511,14 +510,14 @@ Partial Public Class PrintForm
     ''' This runs at the start of every print or preview pass, so the fonts exist only until
     ''' EndPrint disposes them.
     ''' </summary>
-    Private Sub _PDoc_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles _PDoc.BeginPrint
+    Private Sub _PDoc_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PDoc.BeginPrint
         _currentPage = 0
         ' initializing a couple of fonts for output
         _headerFont = New Font("Arial", 24, FontStyle.Underline, GraphicsUnit.World)
         _bodyFont = New Font("Arial", 12, GraphicsUnit.World)
     End Sub
 
-    Private Sub _PDoc_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles _PDoc.EndPrint
+    Private Sub _PDoc_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PDoc.EndPrint
         ' disposing of the fonts so the GC can clean up resources
         _headerFont.Dispose()
         _bodyFont.Dispose()

@@ -1,6 +1,7 @@
 ' Stand-in for ADODB.Recordset, Fields and Field (ADO 2.x) as a client cursor: Open reads every
-' row into memory; AddNew / field assignment / Update write back to the table the SELECT reads,
-' by primary key (or by all original values when the table has none).
+' row into memory; AddNew / field assignment / Update write back to the first table after FROM,
+' by primary key (or by all original values when the table has none). Field.Type gives the ADO
+' DataTypeEnum code SQL Server's provider would give; tinyint(1) and bit(1) come back Boolean.
 Imports System.Collections
 Imports System.Collections.Generic
 Imports System.Data
@@ -151,6 +152,7 @@ Namespace ADODB
                 Return dt
             End Using
         End Function
+
         ''' <summary>The ADO DataTypeEnum code SQL Server's provider would give for a MariaDB column type.</summary>
         Private Shared Function TypeCode(typeName As String, t As Type, isColumn As Boolean) As DataTypeEnum
             If t Is GetType(Boolean) Then Return DataTypeEnum.adBoolean

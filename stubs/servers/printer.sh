@@ -4,19 +4,19 @@
 # printing user's ~/PDF (root: /root/PDF).
 #   printer.sh start | stop
 set -e
-running() { lpstat -r 2>/dev/null | grep -q 'is running'; }
+running() { LC_ALL=C lpstat -r 2>/dev/null | grep -q 'is running'; }
 case "${1:-start}" in
   start)
     if ! running; then
       mkdir -p /run/cups
       /usr/sbin/cupsd
-      for i in $(seq 40); do running && break; sleep 0.25; done
+      for i in $(seq 60); do running && break; sleep 0.5; done
       running || { echo "printer.sh: cupsd did not start" >&2; exit 1; }
     fi
     if ! lpstat -p PDF >/dev/null 2>&1; then   # lpadmin warns that drivers are deprecated: shown only on failure
       out=$(lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>&1) || { echo "$out" >&2; exit 1; }
     fi
-    [ "$(lpstat -d 2>/dev/null)" = "system default destination: PDF" ] || lpadmin -d PDF
+    [ "$(LC_ALL=C lpstat -d 2>/dev/null)" = "system default destination: PDF" ] || lpadmin -d PDF
     ;;
   stop)
     if running; then
