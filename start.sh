@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts the database and the local server stand-ins, builds the program if needed, and runs it under
-# Mono (on an Xvfb display when there is no DISPLAY). Arguments go to the program ("user,password" logs in).
+# Mono. With no DISPLAY it opens an Xvfb screen (:90) with a window manager, so the main window can be
+# maximised. Arguments go to the program ("user,password" logs in without the dialog).
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all LANG=it_IT.UTF-8
@@ -9,4 +10,9 @@ exe=src/bin/Debug/net48/USgo.exe
 stubs/servers/mariadb.sh start
 stubs/servers/hosts.sh
 for s in smtp ftp printer; do stubs/servers/$s.sh start; done
-if [ -n "${DISPLAY:-}" ]; then exec mono "$exe" "$@"; else exec xvfb-run -a -s "-screen 0 1280x1024x24" mono "$exe" "$@"; fi
+if [ -z "${DISPLAY:-}" ]; then
+  export DISPLAY=:90
+  xdpyinfo >/dev/null 2>&1 || { Xvfb :90 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
+  pgrep -x openbox >/dev/null || { openbox >/dev/null 2>&1 & }
+fi
+exec mono "$exe" "$@"

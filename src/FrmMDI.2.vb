@@ -323,6 +323,32 @@ Partial Public Class FrmMDI
         FrmUtenti.ShowDialog()
     End Sub
 
+    Private Sub MenuItem56_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem56.Click
+        Frm_TipoContratto.ShowDialog()
+    End Sub
+
+    Private Sub MenuItem58_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem58.Click
+        FrmUffici.ShowDialog()
+    End Sub
+
+    ' The File menu items run the same branch of ToolBar1_ButtonClick as the toolbar button with
+    ' the same Tag.
+    Private Sub MenuItem14_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
+        ToolBar1_ButtonClick(ToolBar1, New ToolBarButtonClickEventArgs(ToolBarButton6))
+    End Sub
+
+    Private Sub MenuItem53_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
+        ToolBar1_ButtonClick(ToolBar1, New ToolBarButtonClickEventArgs(ToolBarButton2))
+    End Sub
+
+    Private Sub MenuItem54_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem54.Click
+        ToolBar1_ButtonClick(ToolBar1, New ToolBarButtonClickEventArgs(ToolBarButton2))
+    End Sub
+
+    Private Sub MenuItem4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+        ToolBar1_ButtonClick(ToolBar1, New ToolBarButtonClickEventArgs(ToolBarButton1))
+    End Sub
+
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Dim RSUser As New ADODB.Recordset()
         RSUser.Open("SELECT CURRENT_TIMESTAMP", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
@@ -413,7 +439,7 @@ Partial Public Class FrmMDI
         ProgressBar1.Visible = False
     End Sub
 
-    Private Sub MenuItem42_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem42_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem42.Click
         Do While True
             '************* Elenco Verifica ACCONTI in USgo
             QryElenco = "Select XX_PartiteAcconti.* from XX_PartiteAcconti Left Join AA_Acconti On XX_PartiteAcconti.IdPartite = AA_Acconti.IdPartita " &

@@ -83,6 +83,14 @@ Partial Class FrmMDI
         Me.ElencoPartiteSenzaPrimanotaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ListaRigheIncompleteDaPartitariToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ListaRigheIncompleteBCORicalcolatoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ElencoPartiteMAGOConCommessaErrataToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItem42 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ToolStripMenuItem6 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GesationeAccontiToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem70 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem71 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem72 = New System.Windows.Forms.ToolStripSeparator()
@@ -501,7 +509,7 @@ Partial Class FrmMDI
         '
         'ToolStripMenuItem3
         '
-        Me.ToolStripMenuItem3.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem4, Me.ToolStripSeparator3, Me.ImportaDatiDaContabilitàToolStripMenuItem, Me.ToolStripSeparator4, Me.ToolStripMenuItem7, Me.ToolStripMenuItem8, Me.EliminaUnelaborazioneToolStripMenuItem, Me.ArchiviazioneStoricaDeiDatiCASHFLOWECreazioneFileExcelConIDettagliToolStripMenuItem, Me.SOLOArchiviazioneSuExcelToolStripMenuItem, Me.ToolStripSeparator1, Me.ElencoScritturePrimanotaDaRiclassificareMAGOToolStripMenuItem, Me.ListaClientiSenzaGruppoCommessaScritturePrimanotaToolStripMenuItem, Me.ListaPartiteIncompleteGruppoEoCommessaToolStripMenuItem, Me.ElencoScritturePrimaNotaMAGOConCommessaErrataToolStripMenuItem, Me.ElencoPartiteBloccateToolStripMenuItem, Me.ElencoPartiteAperteDalToolStripMenuItem, Me.ElencoPartiteSenzaPrimanotaToolStripMenuItem, Me.ToolStripSeparator2, Me.GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem})
+        Me.ToolStripMenuItem3.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem4, Me.ToolStripSeparator3, Me.ImportaDatiDaContabilitàToolStripMenuItem, Me.ToolStripSeparator4, Me.ToolStripMenuItem7, Me.ToolStripMenuItem8, Me.EliminaUnelaborazioneToolStripMenuItem, Me.ArchiviazioneStoricaDeiDatiCASHFLOWECreazioneFileExcelConIDettagliToolStripMenuItem, Me.SOLOArchiviazioneSuExcelToolStripMenuItem, Me.ToolStripSeparator1, Me.ElencoScritturePrimanotaDaRiclassificareMAGOToolStripMenuItem, Me.ListaClientiSenzaGruppoCommessaScritturePrimanotaToolStripMenuItem, Me.ListaPartiteIncompleteGruppoEoCommessaToolStripMenuItem, Me.ListaRigheIncompleteDaPartitariToolStripMenuItem, Me.ListaRigheIncompleteBCORicalcolatoToolStripMenuItem, Me.ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem, Me.ElencoScritturePrimaNotaMAGOConCommessaErrataToolStripMenuItem, Me.ElencoPartiteMAGOConCommessaErrataToolStripMenuItem, Me.ElencoPartiteBloccateToolStripMenuItem, Me.ElencoPartiteAperteDalToolStripMenuItem, Me.ElencoPartiteSenzaPrimanotaToolStripMenuItem, Me.ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem, Me.MenuItem42, Me.ToolStripMenuItem6, Me.ToolStripSeparator2, Me.GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem, Me.GesationeAccontiToolStripMenuItem})
         Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
         Me.ToolStripMenuItem3.Size = New System.Drawing.Size(68, 20)
         Me.ToolStripMenuItem3.Text = "Cashflow"
@@ -616,6 +624,54 @@ Partial Class FrmMDI
         Me.GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
         Me.GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem.Text = "Gestione registrazioni previsionali di fine mese"
         '
+        'ListaRigheIncompleteDaPartitariToolStripMenuItem
+        '
+        Me.ListaRigheIncompleteDaPartitariToolStripMenuItem.Name = "ListaRigheIncompleteDaPartitariToolStripMenuItem"
+        Me.ListaRigheIncompleteDaPartitariToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
+        Me.ListaRigheIncompleteDaPartitariToolStripMenuItem.Text = "Lista righe incomplete da partitari"
+        '
+        'ListaRigheIncompleteBCORicalcolatoToolStripMenuItem
+        '
+        Me.ListaRigheIncompleteBCORicalcolatoToolStripMenuItem.Name = "ListaRigheIncompleteBCORicalcolatoToolStripMenuItem"
+        Me.ListaRigheIncompleteBCORicalcolatoToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
+        Me.ListaRigheIncompleteBCORicalcolatoToolStripMenuItem.Text = "Lista righe incomplete BCO ricalcolato"
+        '
+        'ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem
+        '
+        Me.ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem.Name = "ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem"
+        Me.ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
+        Me.ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem.Text = "Elenco righe BCO prive di gruppo o commessa"
+        '
+        'ElencoPartiteMAGOConCommessaErrataToolStripMenuItem
+        '
+        Me.ElencoPartiteMAGOConCommessaErrataToolStripMenuItem.Name = "ElencoPartiteMAGOConCommessaErrataToolStripMenuItem"
+        Me.ElencoPartiteMAGOConCommessaErrataToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
+        Me.ElencoPartiteMAGOConCommessaErrataToolStripMenuItem.Text = "Elenco partite MAGO con commessa errata"
+        '
+        'ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem
+        '
+        Me.ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem.Name = "ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem"
+        Me.ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
+        Me.ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem.Text = "Elenco fatture senza riferimenti pagamento"
+        '
+        'MenuItem42
+        '
+        Me.MenuItem42.Name = "MenuItem42"
+        Me.MenuItem42.Size = New System.Drawing.Size(474, 22)
+        Me.MenuItem42.Text = "Verifica acconti"
+        '
+        'ToolStripMenuItem6
+        '
+        Me.ToolStripMenuItem6.Name = "ToolStripMenuItem6"
+        Me.ToolStripMenuItem6.Size = New System.Drawing.Size(474, 22)
+        Me.ToolStripMenuItem6.Text = "Interrogazione IVA per mese"
+        '
+        'GesationeAccontiToolStripMenuItem
+        '
+        Me.GesationeAccontiToolStripMenuItem.Name = "GesationeAccontiToolStripMenuItem"
+        Me.GesationeAccontiToolStripMenuItem.Size = New System.Drawing.Size(474, 22)
+        Me.GesationeAccontiToolStripMenuItem.Text = "Gestione acconti"
+        '
         'MenuItem70
         '
         Me.MenuItem70.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem71, Me.MenuItem72, Me.MenuItem73})
@@ -669,7 +725,7 @@ Partial Class FrmMDI
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.BackColor = System.Drawing.Color.Gray
         Me.ClientSize = New System.Drawing.Size(1329, 610)
@@ -701,5 +757,14 @@ Partial Class FrmMDI
         Me.PerformLayout()
 
     End Sub
+
+    Friend WithEvents ListaRigheIncompleteDaPartitariToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ListaRigheIncompleteBCORicalcolatoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ElencoPartiteMAGOConCommessaErrataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem42 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GesationeAccontiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

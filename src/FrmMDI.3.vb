@@ -275,7 +275,7 @@ Partial Public Class FrmMDI
         RSElenco.Close()
     End Sub
 
-    Private Sub ListaRigheIncompleteDaPartitariToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListaRigheIncompleteDaPartitariToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListaRigheIncompleteDaPartitariToolStripMenuItem.Click
         ' An open item counts as incomplete when its group is blank or Riga is 0. Items with
         ' Bloccata = 0 are the only ones listed.
         QryElenco = "SELECT * from XX_Partite where (Gruppo = '' or Riga = 0)  and Bloccata = 0 ORDER BY Azienda, IdPartite"
@@ -310,7 +310,7 @@ Partial Public Class FrmMDI
         RSElenco.Close()
     End Sub
 
-    Private Sub ElencoPartiteMAGOConCommessaErrataToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ElencoPartiteMAGOConCommessaErrataToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElencoPartiteMAGOConCommessaErrataToolStripMenuItem.Click
         ' Same join as the ledger check, applied to open items. Items with Bloccata = 0 are the
         ' only ones listed.
         QryElenco = "Select XX_Partite.* from XX_Partite Left Join AA_Commesse On XX_Partite.Azienda = AA_Commesse.Azienda And XX_Partite.Commessa = AA_Commesse.Commessa where AA_Commesse.Commessa Is Null And Bloccata = 0 "

@@ -54,14 +54,14 @@ lst_elenco:
         GoTo lst_elenco
     End Sub
 
-    Private Sub ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElencoRigheBCOPriveDiGruppoOCommessaToolStripMenuItem.Click
         QryElenco = "SELECT * from XX_BCORettificato_New where Riga = 0 ORDER BY Azienda, Pdc"
         RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Righe incomplete BCO", 1000L, 1000L, False, Nothing, 0, False)
         Frmelenco.ShowDialog()
         RSElenco.Close()
     End Sub
-    Private Sub ListaRigheIncompleteBCORicalcolatoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListaRigheIncompleteBCORicalcolatoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListaRigheIncompleteBCORicalcolatoToolStripMenuItem.Click
         ' NULL Gruppo or Riga counts as missing, the same as an empty or zero value.
         QryElenco = "SELECT * from XX_BCORettificato_New where Commessa = '' or ISNULL(Gruppo,'') = '' or ISNULL(Riga,0) = 0 ORDER BY Azienda, Pdc"
         RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
@@ -69,7 +69,7 @@ lst_elenco:
         Frmelenco.ShowDialog()
         RSElenco.Close()
     End Sub
-    Private Sub GesationeAccontiToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GesationeAccontiToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GesationeAccontiToolStripMenuItem.Click
 
         ' The flag is set before Show, so a second click brings up the warning instead of a second
         ' window.
@@ -111,7 +111,7 @@ lst_elenco:
             MsgBox("La finestra è già aperta.", 48 + 0, "Attenzione")
         End If
     End Sub
-    Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
         Dim MeseComp As String
 
         MeseComp = InputBox("Mese competenza:", "Iterrogazione conteggi IVA", 0)
@@ -135,11 +135,36 @@ lst_elenco:
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem8.Click
+    Private Sub ToolStripMenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem8.Click, MenuItem48.Click
         Frm_Fidi.ShowDialog()
     End Sub
 
-    Private Sub ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ImportaDatiDaContabilitàToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportaDatiDaContabilitàToolStripMenuItem.Click
+        Dim F As New FrmImporta
+        F.ShowDialog(Me)
+        F.Dispose()
+    End Sub
+
+    Private Sub EliminaUnelaborazioneToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EliminaUnelaborazioneToolStripMenuItem.Click
+        ' Mode 1 deletes an archived run (Frm_CancellaImportazione); Close disposes the default
+        ' instance, so the next opening reads the mode again.
+        ModoArchiviazione = 1
+        Frm_CancellaImportazione.ShowDialog()
+        Frm_CancellaImportazione.Close()
+    End Sub
+
+    Private Sub MenuItem76_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem76.Click
+        ' Its Load shows the form itself before filling it, so it opens as an MDI child.
+        Frm_RiclassificaConti_Patrimoniale.MdiParent = Me
+        Frm_RiclassificaConti_Patrimoniale.Show()
+        Frm_RiclassificaConti_Patrimoniale.Activate()
+    End Sub
+
+    Private Sub MenuItem71_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem71.Click
+        Frm_CtrlPartite.ShowDialog()
+    End Sub
+
+    Private Sub ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem.Click
         Dim QryStr As String
         Dim DataDal As Date
         Dim DataAl As Date

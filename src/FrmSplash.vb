@@ -13,4 +13,17 @@ Public Class FrmSplash
         End If
     End Sub
 
+    ' FrmMDI_Load closes the splash before the main window is on screen; where that close is
+    ' lost (Mono keeps such an MDI child), the splash closes itself two seconds after it shows.
+    Private WithEvents Chiusura As New Timer With {.Interval = 2000}
+
+    Private Sub FrmSplash_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        Chiusura.Start()
+    End Sub
+
+    Private Sub Chiusura_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Chiusura.Tick
+        Chiusura.Stop()
+        Me.Close()
+    End Sub
+
 End Class

@@ -1,8 +1,8 @@
-' Shared set-up of the tests: the ini read and the database opened as FrmMDI_Load does at start.
+' Shared set-up of the tests: the ini read and the database opened as FrmMDI_Load does at start,
+' or the whole start run through FrmMDI, and a user who answers the program's modal windows.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Module Ambiente
-    Private collegato As Boolean
 
     ' The program's default form instances (My.Forms), as its own code reaches them.
     ReadOnly Property Forms As WindowsApplication1.My.MyProject.MyForms
@@ -12,7 +12,7 @@ Module Ambiente
     End Property
 
     Sub Collega()
-        If collegato Then Exit Sub
+        If Db.State = 1 Then Exit Sub
         TipoDataBase = LeggiINI(fileini, "DataBase", "TipoDataBase")
         DataBaseXXX = LeggiINI(fileini, "DATABASE", "DataBase")
         ServerXXX = LeggiINI(fileini, "DATABASE", "host")
@@ -20,14 +20,81 @@ Module Ambiente
         PasswordXXX = LeggiINI(fileini, "DATABASE", "PassWord")
         DriverXXX = LeggiINI(fileini, "DATABASE", "Driver")
         Connettidb()
-        collegato = True
     End Sub
 
     ' First value of a query on the program's connection.
     Function Valore(ByVal sql As String) As Object
+        Collega()
         Dim rs As New ADODB.Recordset
         rs.Open(sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Valore = If(rs.EOF, Nothing, rs.Fields(0).Value)
         rs.Close()
+    End Function
+
+    ' Runs azione while a timer plays the user: each tick hands the topmost open form to risposta,
+    ' which fills it in and presses its buttons. Message boxes are closed and their text kept. Each
+    ' answer is posted to the form's message loop, so that a modal window it opens gets answered too.
+    Function ComeUtente(ByVal azione As Action, ByVal risposta As Action(Of Form)) As List(Of String)
+        Dim messaggi As New List(Of String)
+        Dim inAttesa As Boolean
+        Dim t As New Timer With {.Interval = 250}
+        AddHandler t.Tick,
+            Sub()
+                If inAttesa Then Exit Sub
+                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
+                If aperte.Count = 0 Then Exit Sub
+                Dim f = aperte.Last()
+                inAttesa = True
+                f.BeginInvoke(New Action(
+                    Sub()
+                        inAttesa = False
+                        If f.GetType().Name.Contains("MessageBox") Then
+                            messaggi.Add(TestoDi(f))
+                            f.Close()
+                        Else
+                            risposta(f)
+                        End If
+                    End Sub))
+            End Sub
+        t.Start()
+        Try
+            azione()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Return messaggi
+    End Function
+
+    ' The caption and the text a message box shows (Mono keeps the text in a field of the form).
+    Private Function TestoDi(ByVal f As Form) As String
+        Dim testi = f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(f)))
+        Return f.Text & ": " & String.Join(" ", testi)
+    End Function
+
+    Private avviato As Boolean
+
+    ' The start as the program runs it: FrmMDI's default instance shown, its Load reading the ini,
+    ' connecting, and asking the login, answered here as ADMIN. The daily deadline check is marked
+    ' done for today first, so that the start runs without its mails.
+    Function AvviaProgramma(Optional ByVal password As String = "admin") As List(Of String)
+        If avviato Then Return New List(Of String)
+        Collega()
+        Db.Execute("Update SC_UltimoControlloScadenze Set UltimaEsecuzione = CURDATE() where Id = 1")
+        Db.Close()
+        Dim tentativi As Integer = 0
+        Dim messaggi = ComeUtente(
+            Sub() Forms.FrmMDI.Show(),
+            Sub(f)
+                Dim login = TryCast(f, LoginForm1)
+                If login Is Nothing Then Exit Sub
+                login.UsernameTextBox.Text = "ADMIN"
+                login.PasswordTextBox.Text = If(tentativi = 0, password, "admin")
+                tentativi += 1
+                login.OK.PerformClick()
+            End Sub)
+        avviato = True
+        Return messaggi
     End Function
 End Module

@@ -4,9 +4,11 @@
 #   mariadb.sh start    start it (created and loaded the first time)
 #   mariadb.sh reload   drop and load every database again
 #   mariadb.sh stop
+# USGO_DB_PORT and USGO_DB_DIR give a second instance its own port and folder (default 3306 and
+# /var/tmp/usgo-mariadb); the ini's host then names it as 127.0.0.1,<port>.
 set -e
 here=$(cd "$(dirname "$0")" && pwd); root=$(cd "$here/../.." && pwd)
-data=/var/tmp/usgo-mariadb; sock=$data/mysqld.sock
+port=${USGO_DB_PORT:-3306}; data=${USGO_DB_DIR:-/var/tmp/usgo-mariadb}; sock=$data/mysqld.sock
 sql() { mariadb --socket="$sock" -uroot "$@"; }
 running() { mariadb-admin --socket="$sock" -uroot ping >/dev/null 2>&1; }
 load() {
@@ -29,7 +31,7 @@ load() {
 case "${1:-start}" in
   start)
     running && exit 0
-    (service mariadb stop || true) >/dev/null 2>&1
+    [ "$port" = 3306 ] && { (service mariadb stop || true) >/dev/null 2>&1; }
     fresh=0
     if [ ! -d "$data/mysql" ]; then
       mkdir -p "$data"; chown mysql:mysql "$data" 2>/dev/null || true
@@ -37,7 +39,7 @@ case "${1:-start}" in
         --lower-case-table-names=1 >/dev/null
       fresh=1
     fi
-    mariadbd --datadir="$data" --socket="$sock" --port=3306 --bind-address=127.0.0.1 --user=mysql \
+    mariadbd --datadir="$data" --socket="$sock" --port="$port" --bind-address=127.0.0.1 --user=mysql \
       --pid-file="$data/mysqld.pid" --log-error="$data/error.log" --lower-case-table-names=1 \
       --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci \
       --sql-mode=NO_BACKSLASH_ESCAPES,NO_ENGINE_SUBSTITUTION --skip-log-bin >/dev/null 2>&1 &
