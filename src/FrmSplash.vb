@@ -14,7 +14,8 @@ Public Class FrmSplash
     End Sub
 
     ' FrmMDI_Load closes the splash before the main window is on screen; where that close is
-    ' lost (Mono keeps such an MDI child), the splash closes itself two seconds after it shows.
+    ' lost (Mono keeps such an MDI child, and ignores a close while a modal window is up), the
+    ' splash closes itself two seconds after it shows.
     Private WithEvents Chiusura As New Timer With {.Interval = 2000}
 
     Private Sub FrmSplash_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -24,6 +25,7 @@ Public Class FrmSplash
     Private Sub Chiusura_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Chiusura.Tick
         Chiusura.Stop()
         Me.Close()
+        If Not Me.IsDisposed Then Me.Dispose()
     End Sub
 
 End Class
