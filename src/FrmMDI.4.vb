@@ -164,6 +164,57 @@ lst_elenco:
         Frm_CtrlPartite.ShowDialog()
     End Sub
 
+    ''' <summary>
+    ''' RalmeVio > Importazione anagrafica fornitori: the first sheet of the chosen workbook (row 1
+    ''' headings, column A the SupplierId, that is the number of the ERP code MPnnnn, column B the
+    ''' supplier's mail) replaces SeC_Suppliers, which Frm_CtrlPartite joins to the refunds. Rows are
+    ''' read until column A is empty; a bad row rolls the whole import back.
+    ''' </summary>
+    Private Sub MenuItem73_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem73.Click
+        Dim Percorso As String
+        Dim xlsApp As Object
+        Dim xlsRange As Microsoft.Office.Interop.Excel.Range
+        Dim i As Integer
+
+        With OpenFileDialog1
+            .FileName = ""
+            .Filter = "xls, xlsx files (*.xls, *.xlsx)|*.xls*|All files (*.*)|*.*"
+            .Title = "Importazione anagrafica fornitori"
+            .ShowDialog()
+            Percorso = .FileName
+        End With
+        If Percorso = "" Then
+            MsgBox("Importazione annullata.....", vbInformation, "Importazione anagrafica fornitori")
+            Exit Sub
+        End If
+        If MsgBox("Procedo con l'elaborazione del file " & Percorso & "?", vbQuestion + vbYesNo + vbDefaultButton2, "Importazione anagrafica fornitori") = vbNo Then
+            Exit Sub
+        End If
+
+        xlsApp = CreateObject("Excel.Application")
+        Try
+            xlsApp.Workbooks.Open(Percorso)
+            xlsRange = xlsApp.Worksheets(1).UsedRange
+            Db.BeginTrans()
+            Db.Execute("Delete from SeC_Suppliers")
+            i = 1
+            Do
+                i = i + 1
+                If xlsRange.Cells(i, 1).Value Is Nothing Then Exit Do
+                EseguiConParametri("Insert into SeC_Suppliers (SupplierId, SupplierMail) values (?, ?)",
+                                   CInt(xlsRange.Cells(i, 1).Value), Trim(CStr(xlsRange.Cells(i, 2).Value)))
+            Loop
+            Db.CommitTrans()
+        Catch ex As Exception
+            Db.RollbackTrans()
+            MsgBox("Importazione non eseguita" & If(i > 1, " (riga " & i & ")", "") & "." & Chr(13) & ex.Message, vbCritical, "Importazione anagrafica fornitori")
+            Exit Sub
+        Finally
+            xlsApp.Quit()
+        End Try
+        MsgBox("Importati " & (i - 2) & " fornitori.", vbInformation, "Importazione anagrafica fornitori")
+    End Sub
+
     Private Sub ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElencoFattureSenzaRiferimentiPagamentoToolStripMenuItem.Click
         Dim QryStr As String
         Dim DataDal As Date

@@ -14,6 +14,7 @@ Imports ADODB
 Public Class Frm_CreaMovSardinia
     Dim Rs As New ADODB.Recordset
     Dim LoadingThread As Threading.Thread
+    Dim LoadingForm As Frm_ElaborazioneInCorso
     ''' <summary>
     ''' This asks for a spreadsheet and, after confirmation, replaces the user's staging rows with
     ''' the ones read from its first sheet. It then lists the distinct days.
@@ -92,6 +93,7 @@ Public Class Frm_CreaMovSardinia
                     Db.CommitTrans()
                 Catch ex As Exception
                     Db.RollbackTrans()
+                    CloseLoading()
                     MsgBox(ErrorToString())
                     Exit Sub
                 End Try
@@ -108,9 +110,7 @@ Public Class Frm_CreaMovSardinia
                 Rs.Close()
 
                 objexecl.Workbooks.Close()
-                LoadingThread.Abort()
-                Frm_ElaborazioneInCorso.Hide()
-                Frm_ElaborazioneInCorso.Close()
+                CloseLoading()
                 Me.Show()
         End Select
     End Sub
@@ -119,12 +119,24 @@ Public Class Frm_CreaMovSardinia
     ''' </summary>
     Private Sub ShowLoading()
         Dim frmLoad As New Frm_ElaborazioneInCorso
+        LoadingForm = frmLoad
         frmLoad.ShowDialog()
         If Not frmLoad Is Nothing Then
             frmLoad.Dispose()
             frmLoad = Nothing
         End If
         LoadingThread.Abort(Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the progress dialog on its own thread and waits for the thread to end. Its modal loop
+    ''' then ends normally and enables the other windows again, which aborting the thread would skip.
+    ''' </summary>
+    Private Sub CloseLoading()
+        If LoadingThread Is Nothing Then Exit Sub
+        Do Until LoadingThread.Join(50)
+            If LoadingForm IsNot Nothing AndAlso LoadingForm.IsHandleCreated Then LoadingForm.BeginInvoke(New MethodInvoker(AddressOf LoadingForm.Close))
+        Loop
     End Sub
 
     ''' <summary>
@@ -217,19 +229,19 @@ Public Class Frm_CreaMovSardinia
             RsConn1("LastId").Value = 0
 
             Rs.Open("Select * from " & Db_Udc & ".dbo.MA_NonFiscalNumbers where convert(varchar, BalanceYear, 103) = '" & ComboBox1.Text.Substring(6, 4) & "' and CodeType = 3735558", MyConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
-            ' This takes the last two digits of the year plus the current LastDocNo padded to five
-            ' digits, so a year ending in 24 with LastDocNo 37 gives "24-00037". The counter is
-            ' incremented after it is read.
-            Dim Documento As String = ComboBox1.Text.Substring(8, 2) & "-" & Format(Rs("LastDocNo").Value, "00000")
+            ' LastDocNo is the last number issued, so the counter is incremented first. The document
+            ' takes the last two digits of the year plus the new LastDocNo padded to five digits, so a
+            ' year ending in 24 with LastDocNo 37 gives "24-00038".
             Rs("LastDocNo").Value += 1
+            Dim Documento As String = ComboBox1.Text.Substring(8, 2) & "-" & Format(Rs("LastDocNo").Value, "00000")
             Rs.Update()
             Rs.Close()
 
             ' One journal entry number covers the whole day.
             Nr_journal = Nr_journal + 1
             ' The text in ComboBox1 must match the style 103 conversion exactly. Each group is one
-            ' supplier and customer pair for that day.
-            Rs.Open("Select Fornitore, Sum(Importo) as Totale, Cliente from SeC_Scratch Group By  convert(varchar, Data, 103), Fornitore, Cliente having convert(varchar, Data, 103) = '" & ComboBox1.Text & "'", Db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+            ' supplier and customer pair of the current user's rows for that day.
+            Rs.Open("Select Fornitore, Sum(Importo) as Totale, Cliente from SeC_Scratch where [User] = '" & Replace(Environment.UserName.ToString, "'", "''") & "' Group By  convert(varchar, Data, 103), Fornitore, Cliente having convert(varchar, Data, 103) = '" & ComboBox1.Text & "'", Db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             RS_Input.Open("Select * from " & Db_Udc & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = 0", MyConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Rsdett.Open("Select * from " & Db_Udc & ".dbo.MA_PyblsRcvblsDetails where PymtSchedId = 0", MyConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             RsEstr.Open("Select * from " & Db_Udc & ".dbo.MA_PyblsRcvbls where PymtSchedId = 0", MyConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
@@ -352,7 +364,7 @@ Public Class Frm_CreaMovSardinia
             RS_Input.Update()
 
             Rs.Close()
-            Db.Execute("Delete from SeC_Scratch where convert(varchar, Data, 103) = '" & ComboBox1.Text & "'")
+            Db.Execute("Delete from SeC_Scratch where [User] = '" & Replace(Environment.UserName.ToString, "'", "''") & "' and convert(varchar, Data, 103) = '" & ComboBox1.Text & "'")
 
             ' The header is written last, once Totale and the number of detail lines are known.
             Rs.Open("Select * from " & Db_Udc & ".dbo.MA_JournalEntries where JournalEntryId = 0", MyConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
@@ -368,7 +380,7 @@ Public Class Frm_CreaMovSardinia
             Rs("AccrualDate").Value = ComboBox1.Text
             Rs("Currency").Value = "EUR"
             Rs("ValueDate").Value = ComboBox1.Text
-            Rs("LastSubId").Value = Cont_Dettaglio
+            Rs("LastSubId").Value = Cont_Dettaglio + 2
             Rs.Update()
 
             ' The counters are stored only here, after all rows using them have been added.
@@ -378,9 +390,7 @@ Public Class Frm_CreaMovSardinia
             RsConn1("LastId").Value = Nr_PySc
             RsConn1.Update()
 
-            LoadingThread.Abort()
-            Frm_ElaborazioneInCorso.Hide()
-            Frm_ElaborazioneInCorso.Close()
+            CloseLoading()
             Me.Show()
 
             Rs.Close()
@@ -397,6 +407,7 @@ Public Class Frm_CreaMovSardinia
 
         Catch ex As Exception
             MyConnection.RollbackTrans()
+            CloseLoading()
             MsgBox(ErrorToString())
             Exit Sub
         End Try

@@ -1,6 +1,16 @@
 ' Shared set-up of the tests: the ini read and the database opened as FrmMDI_Load does at start,
 ' or the whole start run through FrmMDI, and a user who answers the program's modal windows.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("WindowsApplication1.Tests.AvvioPerPrimo", "WindowsApplication1.Tests")>
+
+' StartTests runs first, the other classes after it in xunit's order: AvviaProgramma starts the
+' program once per run, and only that first start plays the wrong password StartTests checks.
+Public Class AvvioPerPrimo
+    Implements ITestCollectionOrderer
+    Public Function OrderTestCollections(ByVal collections As IEnumerable(Of Abstractions.ITestCollection)) As IEnumerable(Of Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return collections.OrderBy(Function(c) If(c.DisplayName.EndsWith(".StartTests"), 0, 1))
+    End Function
+End Class
 
 Module Ambiente
 

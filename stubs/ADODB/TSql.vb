@@ -46,10 +46,52 @@ Namespace ADODB
         ''' </summary>
         Public Shared Function Adapt(sql As String, Optional inTransaction As Boolean = False, Optional isDateColumn As Func(Of String, Boolean) = Nothing) As String
             If String.IsNullOrEmpty(sql) Then Return sql
-            Dim w As New Rewriter(Lex(sql), isDateColumn)
+            Dim w As New Rewriter(HavingToWhere(Lex(sql)), isDateColumn)
             Dim s = w.Scope(0, w.T.Count)
             If inTransaction Then s = Truncate.Replace(s, "DELETE FROM ", 1)
             Return s
+        End Function
+
+        ''' <summary>
+        ''' "WHERE w GROUP BY convert(varchar, Data, 103) HAVING convert(varchar, Data, 103) = '..'":
+        ''' SQL Server lets HAVING name a column inside a grouped expression, MariaDB does not. A
+        ''' HAVING of the outer query with no aggregate in it filters the same rows as a WHERE, so it
+        ''' is moved there ("WHERE (w) AND (h) GROUP BY ...").
+        ''' </summary>
+        Private Shared Function HavingToWhere(t As List(Of Tok)) As List(Of Tok)
+            Dim depth = 0, whereAt = -1, groupAt = -1, havingAt = -1, endAt = t.Count
+            For x = 0 To t.Count - 1
+                If t(x).Kind = K.Punct AndAlso t(x).Text = "(" Then depth += 1
+                If t(x).Kind = K.Punct AndAlso t(x).Text = ")" Then depth -= 1
+                If depth <> 0 OrElse t(x).Kind <> K.Word Then Continue For
+                Select Case t(x).Text.ToUpperInvariant()
+                    Case "UNION" : Return t
+                    Case "WHERE" : If groupAt < 0 Then whereAt = x
+                    Case "GROUP" : If groupAt < 0 Then groupAt = x
+                    Case "HAVING" : If groupAt >= 0 AndAlso havingAt < 0 Then havingAt = x
+                    Case "ORDER" : If havingAt >= 0 AndAlso endAt = t.Count Then endAt = x
+                    Case "SUM", "COUNT", "MAX", "MIN", "AVG" : If havingAt >= 0 AndAlso endAt = t.Count Then Return t
+                End Select
+            Next
+            If havingAt < 0 Then Return t
+            Dim r As New List(Of Tok)
+            If whereAt >= 0 Then
+                r.AddRange(t.GetRange(0, whereAt + 1))
+                r.Add(New Tok(K.Punct, "("))
+                r.AddRange(t.GetRange(whereAt + 1, groupAt - whereAt - 1))
+                r.Add(New Tok(K.Punct, ")"))
+                r.AddRange({New Tok(K.Space, " "), New Tok(K.Word, "AND"), New Tok(K.Space, " ")})
+            Else
+                r.AddRange(t.GetRange(0, groupAt))
+                r.AddRange({New Tok(K.Space, " "), New Tok(K.Word, "WHERE"), New Tok(K.Space, " ")})
+            End If
+            r.Add(New Tok(K.Punct, "("))
+            r.AddRange(t.GetRange(havingAt + 1, endAt - havingAt - 1))
+            r.Add(New Tok(K.Punct, ")"))
+            r.Add(New Tok(K.Space, " "))
+            r.AddRange(t.GetRange(groupAt, havingAt - groupAt))
+            r.AddRange(t.GetRange(endAt, t.Count - endAt))
+            Return r
         End Function
 
         Private Shared Function Split(words As String) As String()
