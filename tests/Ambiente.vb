@@ -1,16 +1,6 @@
 ' Shared set-up of the tests: the ini read and the database opened as FrmMDI_Load does at start,
 ' or the whole start run through FrmMDI, and a user who answers the program's modal windows.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-<Assembly: TestCollectionOrderer("WindowsApplication1.Tests.AvvioPerPrimo", "WindowsApplication1.Tests")>
-
-' StartTests runs first, the other classes after it in xunit's order: AvviaProgramma starts the
-' program once per run, and only that first start plays the wrong password StartTests checks.
-Public Class AvvioPerPrimo
-    Implements ITestCollectionOrderer
-    Public Function OrderTestCollections(ByVal collections As IEnumerable(Of Abstractions.ITestCollection)) As IEnumerable(Of Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
-        Return collections.OrderBy(Function(c) If(c.DisplayName.EndsWith(".StartTests"), 0, 1))
-    End Function
-End Class
 
 Module Ambiente
 
@@ -88,23 +78,21 @@ Module Ambiente
     ' The start as the program runs it: FrmMDI's default instance shown, its Load reading the ini,
     ' connecting, and asking the login, answered here as ADMIN. The daily deadline check is marked
     ' done for today first, so that the start runs without its mails.
-    Function AvviaProgramma(Optional ByVal password As String = "admin") As List(Of String)
-        If avviato Then Return New List(Of String)
+    Sub AvviaProgramma()
+        If avviato Then Exit Sub
         Collega()
         Db.Execute("Update SC_UltimoControlloScadenze Set UltimaEsecuzione = CURDATE() where Id = 1")
         Db.Close()
-        Dim tentativi As Integer = 0
-        Dim messaggi = ComeUtente(
-            Sub() Forms.FrmMDI.Show(),
-            Sub(f)
-                Dim login = TryCast(f, LoginForm1)
-                If login Is Nothing Then Exit Sub
-                login.UsernameTextBox.Text = "ADMIN"
-                login.PasswordTextBox.Text = If(tentativi = 0, password, "admin")
-                tentativi += 1
-                login.OK.PerformClick()
-            End Sub)
+        ComeUtente(Sub() Forms.FrmMDI.Show(), Sub(f) Accedi(f, "admin"))
         avviato = True
-        Return messaggi
-    End Function
+    End Sub
+
+    ' Answers the login as ADMIN with the given password.
+    Sub Accedi(ByVal f As Form, ByVal password As String)
+        Dim login = TryCast(f, LoginForm1)
+        If login Is Nothing Then Exit Sub
+        login.UsernameTextBox.Text = "ADMIN"
+        login.PasswordTextBox.Text = password
+        login.OK.PerformClick()
+    End Sub
 End Module
