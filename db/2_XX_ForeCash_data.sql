@@ -316,3 +316,8 @@ INSERT INTO SeC_Suppliers (SupplierId, SupplierMail) VALUES
 
 INSERT INTO AA_AssociaConti (PdC, Gruppo, Riga, Banca) VALUES
  ('AC0408010001', '', 0, 1), ('AC0408010002', '', 0, 1), ('AC0408010003', '', 0, 1);
+
+-- Fictitious month-end bank balance (read by the cash flow only at the Milano office), so that
+-- each of the 13 tables of the extraction has a row and the archive workbook a sheet for it.
+INSERT INTO XX_SaldiBancaMese_Fittizie (Azienda, PdC, Mese, Saldo, FixDate) VALUES
+ ('IE', 'AC0408010001', 4, 1000, '2026-04-02 09:30:00');

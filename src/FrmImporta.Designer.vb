@@ -26,7 +26,6 @@ Partial Class FrmImporta
         Me.LblEstrazione = New System.Windows.Forms.Label()
         Me.CmdImporta = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
         Me.CmdFine = New System.Windows.Forms.Button()
         Me.SuspendLayout()
@@ -62,26 +61,18 @@ Partial Class FrmImporta
         Me.Label1.Size = New System.Drawing.Size(520, 18)
         Me.Label1.TabIndex = 3
         '
-        'ProgressBar1
-        '
-        Me.ProgressBar1.Location = New System.Drawing.Point(12, 83)
-        Me.ProgressBar1.Name = "ProgressBar1"
-        Me.ProgressBar1.Size = New System.Drawing.Size(520, 18)
-        Me.ProgressBar1.TabIndex = 4
-        Me.ProgressBar1.Visible = False
-        '
         'TextBox1
         '
         Me.TextBox1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.TextBox1.BackColor = System.Drawing.SystemColors.Window
-        Me.TextBox1.Location = New System.Drawing.Point(12, 110)
+        Me.TextBox1.Location = New System.Drawing.Point(12, 86)
         Me.TextBox1.Multiline = True
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.ReadOnly = True
         Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.TextBox1.Size = New System.Drawing.Size(520, 230)
+        Me.TextBox1.Size = New System.Drawing.Size(520, 254)
         Me.TextBox1.TabIndex = 5
         Me.TextBox1.TabStop = False
         '
@@ -105,7 +96,6 @@ Partial Class FrmImporta
         Me.Controls.Add(Me.LblEstrazione)
         Me.Controls.Add(Me.CmdImporta)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.ProgressBar1)
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.CmdFine)
         Me.MaximizeBox = False
@@ -124,7 +114,6 @@ Partial Class FrmImporta
     Friend WithEvents LblEstrazione As System.Windows.Forms.Label
     Friend WithEvents CmdImporta As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents CmdFine As System.Windows.Forms.Button
 End Class

@@ -25,6 +25,11 @@ Partial Public Class FrmMDI
             '-----------------------------------------
             NomeArc = InputBox("Nome archiviazione", "Archiviazione periodo cashflow")
             '-----------------------------------------
+            ' Cancel gives an empty name too: nothing is exported nor archived.
+            If Trim(NomeArc) = "" Then
+                MsgBox("Archiviazione annullata: nessun nome indicato.", MsgBoxStyle.Exclamation, "Archiviazione periodo cashflow")
+                Exit Sub
+            End If
             Cursor.Current = Cursors.WaitCursor
             ' Label3 serves as the progress bar: its width goes back to zero before each table,
             ' and it is passed to the export together with the row count.
@@ -239,6 +244,58 @@ Partial Public Class FrmMDI
             Cursor.Current = Cursors.Default
             MsgBox("Fine esportazione", MsgBoxStyle.Information, "Esporta a Excel")
         End If
+    End Sub
+
+    ''' <summary>
+    ''' As MenuItem35 does for the jobs: in one transaction, the balance-sheet accounts of each
+    ''' company's chart of accounts are added to BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale with
+    ''' rows 0, to be set in "Gestione/riclassifica conti stato patrimoniale". Accounts already
+    ''' there keep their rows.
+    ''' </summary>
+    Private Sub MenuItem75_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem75.Click
+        Dim Azienda As String
+        Dim Cont As Integer = 0
+        Dim RsAz As New ADODB.Recordset()
+
+        Cursor.Current = Cursors.WaitCursor
+        Try
+            Db.BeginTrans()
+
+            RsAz.Open("Select Codice, DatabaseName from AA_Aziende", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+            ProgressBar1.Maximum = RsAz.RecordCount
+            ProgressBar1.Visible = True
+            Label1.Visible = True
+            Do While Not RsAz.EOF
+                NDataBase = RsAz.Fields("DatabaseName").Value
+                Azienda = RsAz.Fields("Codice").Value
+                Cont = Cont + 1
+                Label1.Text = "Importazione conti stato patrimoniale " & Azienda & "  (" & Cont & " di " & ProgressBar1.Maximum & ")...... Attendere."
+                ProgressBar1.Value = Cont
+                Label1.Refresh()
+
+                EseguiConParametri("INSERT INTO BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale (Id_Az, Conto, RigaDare, RigaAvere) " &
+                                   "Select ?, Account, 0, 0 from " & NDataBase & ".dbo.MA_ChartOfAccounts where BalanceSheet = '1' " &
+                                   "and Account not in (Select Conto from BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale where Id_Az = ?)", Azienda, Azienda)
+                RsAz.MoveNext()
+            Loop
+            RsAz.Close()
+
+            Db.CommitTrans()
+
+        Catch ex As Exception
+            Cursor.Current = Cursors.Default
+            Db.RollbackTrans()
+            Label1.Visible = False
+            ProgressBar1.Visible = False
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
+
+        Cursor.Current = Cursors.Default
+        MsgBox("Fine importazione")
+
+        Label1.Visible = False
+        ProgressBar1.Visible = False
     End Sub
 
     Private Sub ElencoScritturePrimanotaDaRiclassificareMAGOToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ElencoScritturePrimanotaDaRiclassificareMAGOToolStripMenuItem.Click

@@ -123,6 +123,8 @@ Public Class Frm_CancellaImportazione
                         Db.Execute("Delete From ZZ_SaldiBanca where FixDate = " + SqlDat)
                         Db.Execute("Delete From ZZ_SaldiBancaMese where FixDate = " + SqlDat)
                         Db.Execute("Delete From ZZ_SaldiBancaMese_Fittizie where FixDate = " + SqlDat)
+                        ' Its period goes too, or archiving the extraction again would repeat it.
+                        Db.Execute("Delete From ZZ_Periodi where FixDate = " + SqlDat)
 
                         Db.CommitTrans()
 

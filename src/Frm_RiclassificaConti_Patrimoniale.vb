@@ -35,9 +35,10 @@ Public Class Frm_RiclassificaConti_Patrimoniale
 
         ' Owner drawing lets DrawItem show the name beside each code.
         ComboBox1.DrawMode = DrawMode.OwnerDrawFixed
-        ' Throws if AA_Aziende has no rows; it also fires SelectedIndexChanged, which sets
-        ' NDataBase before RiempiLista joins on it.
+        ' Throws if AA_Aziende has no rows. The index is 0 already, so SelectedIndexChanged may not
+        ' fire: it is called here to set NDataBase before RiempiLista joins on it.
         ComboBox1.SelectedIndex = 0
+        ComboBox1_SelectedIndexChanged_1(ComboBox1, EventArgs.Empty)
 
         '*******************
         Application.DoEvents()
@@ -146,7 +147,9 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     End Sub
 
     Private Sub Grd2_AfterEdit(sender As Object, e As BaiqiSoft.GridControl.CellEventArgs) Handles Grd2.AfterEdit
-
+        ' Only Riga Dare (3) and Riga Avere (4) can be edited: the row is saved at once.
+        EseguiConParametri("Update BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale Set " & If(e.Col = 3, "RigaDare", "RigaAvere") & " = ? where Id_Az = ? and Conto = ?",
+                           CInt(Val(Grd2.Cell(e.Row, e.Col).Text)), Grd2.Cell(e.Row, 0).Text, Grd2.Cell(e.Row, 1).Text)
     End Sub
 
     Private Sub Grd2_CellLeave(sender As Object, e As BaiqiSoft.GridControl.CellEventArgs) Handles Grd2.CellLeave

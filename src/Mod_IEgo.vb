@@ -31,6 +31,12 @@ Module Mod_IEgo
         frm.ProgressBar1.Maximum = 16
         db.BeginTrans()
 
+        ' The FixDate of the extraction being archived (not the newest in the archive, which is
+        ' another one after an older extraction has been restored).
+        RSElenco.Open("Select Max(FixDate) as FixDate FROM XX_SaldiBancaMese", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+        Dim StrData = "CONVERT(DATETIME, '" & Format(RSElenco.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
+        RSElenco.Close()
+
         frm.Label1.Text = "Archiviazione tabella XX_Actual"
         Application.DoEvents()
         db.Execute("INSERT INTO ZZ_Actual Select * from XX_Actual")
@@ -136,10 +142,6 @@ Module Mod_IEgo
         frm.ProgressBar1.Update()
         Application.DoEvents()
 
-
-        RSElenco.Open("Select Max(FixDate) as FixDate FROM ZZ_SaldiBancaMese", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-        Dim StrData = "CONVERT(DATETIME, '" & Format(RSElenco.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
-        RSElenco.Close()
 
         Dim RsParametri As New Recordset
         Dim EsercizioOld As Integer

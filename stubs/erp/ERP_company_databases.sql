@@ -418,3 +418,14 @@ INSERT INTO PBM_Net.MA_PyblsRcvbls (PymtSchedId, LogNo, CustSuppType, CustSupp, 
 INSERT INTO PBM_Net.MA_PyblsRcvblsDetails (PymtSchedId, InstallmentNo, InstallmentType, CustSuppType, CustSupp, JournalEntryId, OpeningDate, InstallmentDate, ClosingType, PaymentTerm, DebitCreditSign, Amount, PayableAmountInBaseCurr) VALUES
  (3001, 1, 5505024, 3211265, 'MP0007', 0, '2026-12-01', '2026-12-01', 6946816, 2686982, 4980737, 150, 150),
  (3002, 1, 5505025, 3211265, 'MP0012', 0, '2026-12-01', '2026-12-01', 6946816, 2686982, 4980737,  80,  80);
+
+-- ---------------------------------------------------------------- balance-sheet accounts
+-- BalanceSheet '1' marks the accounts of the balance sheet (stato patrimoniale), which
+-- "Importa conti stato patrimoniale" copies into BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale;
+-- costs (CB) and revenues (RV) stay '0'.
+ALTER TABLE Briririo_Net.MA_ChartOfAccounts ADD BalanceSheet CHAR(1) NOT NULL DEFAULT '0';
+ALTER TABLE MINERA_Net.MA_ChartOfAccounts ADD BalanceSheet CHAR(1) NOT NULL DEFAULT '0';
+ALTER TABLE PBM_Net.MA_ChartOfAccounts ADD BalanceSheet CHAR(1) NOT NULL DEFAULT '0';
+UPDATE Briririo_Net.MA_ChartOfAccounts SET BalanceSheet = '1' WHERE Account NOT LIKE 'CB%' AND Account NOT LIKE 'RV%';
+UPDATE MINERA_Net.MA_ChartOfAccounts SET BalanceSheet = '1' WHERE Account NOT LIKE 'CB%' AND Account NOT LIKE 'RV%';
+UPDATE PBM_Net.MA_ChartOfAccounts SET BalanceSheet = '1' WHERE Account NOT LIKE 'CB%' AND Account NOT LIKE 'RV%';
