@@ -32,16 +32,18 @@ Module Ambiente
     End Function
 
     ' Runs azione while a timer plays the user: each tick hands the topmost open form to risposta,
-    ' which fills it in and presses its buttons. Message boxes are closed and their text kept. Each
-    ' answer is posted to the form's message loop, so that a modal window it opens gets answered too.
-    Function ComeUtente(ByVal azione As Action, ByVal risposta As Action(Of Form)) As List(Of String)
+    ' which fills it in and presses its buttons. Message boxes keep their text and are answered Yes
+    ' (No when si is False) where they ask, closed otherwise. Each answer is posted to the form's
+    ' message loop, so that a modal window it opens gets answered too. The "working" window shown
+    ' from its own thread is left alone.
+    Function ComeUtente(ByVal azione As Action, ByVal risposta As Action(Of Form), Optional ByVal si As Boolean = False) As List(Of String)
         Dim messaggi As New List(Of String)
         Dim inAttesa As Boolean
         Dim t As New Timer With {.Interval = 250}
         AddHandler t.Tick,
             Sub()
                 If inAttesa Then Exit Sub
-                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
+                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not TypeOf x Is Frm_ElaborazioneInCorso).ToList()
                 If aperte.Count = 0 Then Exit Sub
                 Dim f = aperte.Last()
                 inAttesa = True
@@ -50,7 +52,8 @@ Module Ambiente
                         inAttesa = False
                         If f.GetType().Name.Contains("MessageBox") Then
                             messaggi.Add(TestoDi(f))
-                            f.Close()
+                            Dim tasto = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = If(si, "Yes", "No"))
+                            If tasto IsNot Nothing Then tasto.PerformClick() Else f.Close()
                         Else
                             risposta(f)
                         End If

@@ -36,40 +36,9 @@ Public Class ImportArchiveTests
         IO.Directory.Delete(Cartella, True)
     End Sub
 
-    ' As ComeUtente, but a message box with Yes/No buttons (Mono's, in English) is answered Yes
-    ' (No when si is False).
+    ' As ComeUtente, answering Yes (No when si is False) where a message box asks.
     Private Function Utente(ByVal azione As Action, ByVal risposta As Action(Of Form), Optional ByVal si As Boolean = True) As List(Of String)
-        Dim messaggi As New List(Of String)
-        Dim inAttesa As Boolean
-        Dim t As New Timer With {.Interval = 250}
-        AddHandler t.Tick,
-            Sub()
-                If inAttesa Then Exit Sub
-                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
-                If aperte.Count = 0 Then Exit Sub
-                Dim f = aperte.Last()
-                inAttesa = True
-                f.BeginInvoke(New Action(
-                    Sub()
-                        inAttesa = False
-                        If f.GetType().Name.Contains("MessageBox") Then
-                            messaggi.Add(f.Text & ": " & String.Join(" ", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-                                Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(f)))))
-                            Dim tasto = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = If(si, "Yes", "No"))
-                            If tasto IsNot Nothing Then tasto.PerformClick() Else f.Close()
-                        Else
-                            risposta(f)
-                        End If
-                    End Sub))
-            End Sub
-        t.Start()
-        Try
-            azione()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-        Return messaggi
+        Return ComeUtente(azione, risposta, si)
     End Function
 
     ' The user's answers to the archive handlers: the file in the save dialog (Cancel when Nothing)

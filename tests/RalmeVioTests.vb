@@ -101,6 +101,8 @@ Public Class RalmeVioTests
             {"ORD-2", 7, #12/15/2026#, "Mario Rossi", "10,50 €", "PayPal"},
             {"ORD-3", 12, #12/15/2026#, "Anna Bianchi", "40,00 €", "Carta"},
             {"ORD-4", 7, #12/16/2026#, "Luca Verdi", "5,00 €", "PayPal"}))
+        Dim contatori = Valore("Select group_concat(LastId order by CodeType) from MINERA_Net.MA_IDNumbers where CodeType in (3801094, 3801095)").ToString().Split(","c)
+        Dim ultimoDoc = Valore("Select LastDocNo from MINERA_Net.MA_NonFiscalNumbers where CodeType = 3735558 and BalanceYear = 2026")
         Dim frm As Frm_CreaMovSardinia = Nothing
         Assert.True(ConAttesa(Sub() frm = ApriIncassi(file, True)))
         Try
@@ -114,7 +116,7 @@ Public Class RalmeVioTests
 
             frm.PasswordTextBox.Text = "utente_app"
             Dim messaggi As List(Of String) = Nothing
-            Assert.True(ConAttesa(Sub() messaggi = Utente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True)))
+            Assert.True(ConAttesa(Sub() messaggi = ComeUtente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True)))
             Assert.Contains(messaggi, Function(m) m.Contains("Elaborazione completata"))
 
             Assert.Equal("26-00002|75.5|4", CStr(Valore("Select concat(DocNo, '|', TotalAmount, '|', LastSubID) from MINERA_Net.MA_JournalEntries where JournalEntryId = 1001 and PostingDate = '2026-12-15' and AccTpl = 'MP'")))
@@ -136,6 +138,14 @@ Public Class RalmeVioTests
             Assert.True(Forms.FrmMDI.Enabled AndAlso frm.Enabled AndAlso Forms.Frm_Menu.Enabled)
         Finally
             frm.Close()
+            ' The posting is taken out again, so that the other tests read the company as shipped.
+            For Each t In {"MA_JournalEntries", "MA_JournalEntriesGLDetail", "MA_PyblsRcvbls", "MA_PyblsRcvblsDetails"}
+                Db.Execute("Delete from MINERA_Net." & t & " where JournalEntryId = 1001")
+            Next
+            Db.Execute("Delete from MINERA_Net.MA_CrossReferences where OriginDocId = 1001")
+            Db.Execute("Update MINERA_Net.MA_IDNumbers set LastId = " & contatori(0) & " where CodeType = 3801094")
+            Db.Execute("Update MINERA_Net.MA_IDNumbers set LastId = " & contatori(1) & " where CodeType = 3801095")
+            Db.Execute("Update MINERA_Net.MA_NonFiscalNumbers set LastDocNo = " & ultimoDoc & " where CodeType = 3735558 and BalanceYear = 2026")
         End Try
     End Sub
 
@@ -174,9 +184,9 @@ Public Class RalmeVioTests
         Dim frm = ApriIncassi(file, True)
         Try
             frm.ComboBox1.SelectedIndex = 0
-            Assert.Contains(Utente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True), Function(m) m.Contains("Digitare la password"))
+            Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True), Function(m) m.Contains("Digitare la password"))
             frm.PasswordTextBox.Text = "sbagliata"
-            Assert.Contains(Utente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True), Function(m) m.Contains("Impossibile Connettersi al database"))
+            Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True), Function(m) m.Contains("Impossibile Connettersi al database"))
             Assert.Equal({"22/12/2026"}, frm.ComboBox1.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
         Finally
             frm.Close()
@@ -209,7 +219,7 @@ Public Class RalmeVioTests
     ' file dialog) and answers the confirmation with sì. Gives back the form, left open.
     Private Function ApriIncassi(file As String, sì As Boolean, Optional ByRef messaggi As List(Of String) = Nothing) As Frm_CreaMovSardinia
         Assert.True(Forms.Frm_Menu.CmdSardinia.Visible)
-        messaggi = Utente(Sub() Forms.Frm_Menu.CmdSardinia.PerformClick(), Sub(f) ScegliFile(f, file), sì)
+        messaggi = ComeUtente(Sub() Forms.Frm_Menu.CmdSardinia.PerformClick(), Sub(f) ScegliFile(f, file), sì)
         Return Forms.Frm_CreaMovSardinia
     End Function
 
@@ -226,7 +236,7 @@ Public Class RalmeVioTests
     ' Runs RalmeVio > Importazione anagrafica fornitori on the workbook (Nothing: cancels the file
     ' dialog), answering the confirmation with sì.
     Private Function ImportaFornitori(file As String, sì As Boolean) As List(Of String)
-        Return Utente(Sub() Forms.FrmMDI.MenuItem73.PerformClick(), Sub(f) ScegliFile(f, file), sì)
+        Return ComeUtente(Sub() Forms.FrmMDI.MenuItem73.PerformClick(), Sub(f) ScegliFile(f, file), sì)
     End Function
 
     ' Runs RalmeVio > Controllo chiusura partite as the user: picks the day, starts the check on the
@@ -235,7 +245,7 @@ Public Class RalmeVioTests
     Private Function ControllaPartite(file As String, giorno As Date, ByRef elenco As List(Of String()), Optional sì As Boolean = True) As List(Of String)
         Dim avviato As Boolean
         Dim righe As List(Of String()) = Nothing
-        Dim messaggi = Utente(
+        Dim messaggi = ComeUtente(
             Sub() Forms.FrmMDI.MenuItem71.PerformClick(),
             Sub(f)
                 Dim frm = TryCast(f, Frm_CtrlPartite)
@@ -319,44 +329,4 @@ Public Class RalmeVioTests
             DirectCast(campo("openSaveButton"), Button).PerformClick()
         End If
     End Sub
-
-    ' As ComeUtente, but a Yes/No question gets the answer sì (Yes or No) instead of being closed;
-    ' the "working" splash shown from its own thread is left alone.
-    Private Shared Function Utente(azione As Action, risposta As Action(Of Form), sì As Boolean) As List(Of String)
-        Dim messaggi As New List(Of String)
-        Dim inAttesa As Boolean
-        Dim t As New Timer With {.Interval = 250}
-        AddHandler t.Tick,
-            Sub()
-                If inAttesa Then Exit Sub
-                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not TypeOf x Is Frm_ElaborazioneInCorso).ToList()
-                If aperte.Count = 0 Then Exit Sub
-                Dim f = aperte.Last()
-                inAttesa = True
-                f.BeginInvoke(New Action(
-                    Sub()
-                        inAttesa = False
-                        If f.GetType().Name.Contains("MessageBox") Then
-                            Dim campo = Function(n As String) f.GetType().GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
-                            messaggi.Add(f.Text & ": " & CStr(campo("msgbox_text")))
-                            Dim pulsanti = DirectCast(campo("buttons"), Button())
-                            If CType(campo("msgbox_buttons"), MessageBoxButtons) = MessageBoxButtons.YesNo Then
-                                pulsanti(If(sì, 0, 1)).PerformClick()
-                            Else
-                                f.Close()
-                            End If
-                        Else
-                            risposta(f)
-                        End If
-                    End Sub))
-            End Sub
-        t.Start()
-        Try
-            azione()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-        Return messaggi
-    End Function
 End Class
