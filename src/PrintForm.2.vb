@@ -335,6 +335,7 @@ Partial Public Class PrintForm
         Me.Controls.Add(Me.Label1)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.KeyPreview = True
+        Me.CancelButton = Me.Button8
         Me.Name = "PrintForm"
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         CType(Me.PictureBox5, System.ComponentModel.ISupportInitialize).EndInit()
@@ -460,6 +461,8 @@ Partial Public Class PrintForm
 
                 PrintPreviewControl1.Document.DocumentName = "Stampa richiesta acquisto"
                 QuerySet()
+            Case 7001
+                QuerySet()
             Case 7002, 7003, 7004
                 Dim papersz As New PaperSize("A4", 830, 1169) ' per carta A4 alta qualità 830 x 1169
                 _PDoc.DocumentName = "Stampa elenco scadenze"
@@ -479,6 +482,11 @@ Partial Public Class PrintForm
                 PrintPreviewControl1.Document.DocumentName = "Stampa elenco polizze"
                 QuerySet()
         End Select
+        ' Mono's preview draws every page PaperSize wide and high, ignoring Landscape: a landscape
+        ' sheet is given as a turned paper size, which prints the same.
+        With _PDoc.DefaultPageSettings
+            If .Landscape Then .PaperSize = New PaperSize(.PaperSize.PaperName, .PaperSize.Height, .PaperSize.Width) : .Landscape = False
+        End With
 
     End Sub
 
@@ -521,9 +529,28 @@ Partial Public Class PrintForm
         ' disposing of the fonts so the GC can clean up resources
         _headerFont.Dispose()
         _bodyFont.Dispose()
-        ' Clearing AvvioStampa lets Resize adjust the preview size again.
+        ' Clearing AvvioStampa lets Resize adjust the preview size again; under Mono the form is
+        ' maximised only after Load sized the preview, so the size is set here once more.
         UltimaPaginaDI = UltimaPagina
         AvvioStampa = False
+        PrintForm_Resize(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the page routines' unit, a hundredth of an inch. Under Mono, libgdiplus loses lines,
+    ''' fills and images drawn with PageUnit Inch, and places text in the surface's own unit
+    ''' whatever PageUnit says (pixels in the preview, points on the printer): so the unit is that
+    ''' one, scaled to hundredths of an inch.
+    ''' </summary>
+    Private Sub CentesimiDiPollice(ByVal g As Graphics)
+        g.ResetTransform()
+        If PDoc.PrintController.IsPreview Then
+            g.PageUnit = GraphicsUnit.Pixel
+            g.ScaleTransform(g.DpiX / 100, g.DpiY / 100)
+        Else
+            g.PageUnit = GraphicsUnit.Point
+            g.ScaleTransform(0.72F, 0.72F)
+        End If
     End Sub
 
     ' Draws a rectangle the old way.. VB6 style!

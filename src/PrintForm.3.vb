@@ -72,11 +72,9 @@ Partial Public Class PrintForm
         Dim SolidBrush As New SolidBrush(Color.FromArgb(240, 240, 240))
 
 
-        ' With inches and a 0.01 scale, one unit is a hundredth of an inch, the same unit as
-        ' MarginBounds. Every fixed coordinate below uses it. For example, the 1080 wide frames
-        ' are 10.8 inches.
-        e.Graphics.PageUnit = System.Drawing.GraphicsUnit.Inch
-        e.Graphics.PageScale = 0.01F
+        ' One unit is a hundredth of an inch, the same unit as MarginBounds. Every fixed
+        ' coordinate below uses it. For example, the 1080 wide frames are 10.8 inches.
+        CentesimiDiPollice(e.Graphics)
 
         ' Moves the origin left and up by mi.Left and mi.Top. leftMargin and topMargin subtract
         ' the same amounts so they land in this shifted space.
@@ -169,7 +167,7 @@ Partial Public Class PrintForm
         ' and has no upper limit. Past 999 the name grows to four digits.
         Do
             Try
-                d.SaveToFile("C:\windows\temp\Logo_" & Format(j, "000") & ".jpg", ADODB.SaveOptionsEnum.adSaveCreateOverWrite)
+                d.SaveToFile(IO.Path.GetTempPath() & "Logo_" & Format(j, "000") & ".jpg", ADODB.SaveOptionsEnum.adSaveCreateOverWrite)
                 Exit Do
             Catch ex As Exception
                 j = j + 1
@@ -178,7 +176,7 @@ Partial Public Class PrintForm
 
         ' Image.FromFile keeps the file open while the image is alive. A later print can therefore
         ' find Logo_000 in use and write the next index instead.
-        PictureBox9.Image = Image.FromFile("C:\windows\temp\Logo_" & Format(j, "000") & ".jpg")
+        PictureBox9.Image = Image.FromFile(IO.Path.GetTempPath() & "Logo_" & Format(j, "000") & ".jpg")
         ' The logo is 133 by 54 at (50, 30). The border below starts 2 units up and left and is 4
         ' units larger, leaving a 2-unit gap around it.
         e.Graphics.DrawImage(PictureBox9.Image, 50, 30, 133, 54)
@@ -674,7 +672,7 @@ Partial Public Class PrintForm
 
                 font4 = New Font("Arial", 10, GraphicsUnit.World)
 
-                For Riga = 13 To 25
+                For Riga = 13 To 25 + Mese
                     Alza += Col1
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -699,38 +697,38 @@ Partial Public Class PrintForm
                 Alza += 10
                 '******* DESCRIZIONE
                 font4 = New Font("Arial", 10, System.Drawing.FontStyle.Bold, GraphicsUnit.World)
-                e.Graphics.DrawString(.Cell(26, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
+                e.Graphics.DrawString(.Cell(26 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                 TestoLeftMargin += 160
                 ' ''********** MESI
                 For Col2 = 13 To Colonne
                     TestoLeftMargin += ColW
-                    stringSize = e.Graphics.MeasureString(.Cell(26, Col2).Text, font4)
-                    If .Cell(26, Col2).Text.ToString.Contains("(") Then
-                        e.Graphics.DrawString(.Cell(26, Col2).Text, font4, _defaultBrushRed, TestoLeftMargin - stringSize.Width, Alza)
+                    stringSize = e.Graphics.MeasureString(.Cell(26 + Mese, Col2).Text, font4)
+                    If .Cell(26 + Mese, Col2).Text.ToString.Contains("(") Then
+                        e.Graphics.DrawString(.Cell(26 + Mese, Col2).Text, font4, _defaultBrushRed, TestoLeftMargin - stringSize.Width, Alza)
                     Else
-                        e.Graphics.DrawString(.Cell(26, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
+                        e.Graphics.DrawString(.Cell(26 + Mese, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                     End If
                 Next
 
 
                 Alza += Col1
                 TestoLeftMargin = 50
-                e.Graphics.DrawString(.Cell(28, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
+                e.Graphics.DrawString(.Cell(28 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                 TestoLeftMargin += 160
                 ' Row 28 prints only columns 13 to 24.
                 For Col2 = 13 To Colonne - 1
                     TestoLeftMargin += ColW
-                    stringSize = e.Graphics.MeasureString(.Cell(28, Col2).Text, font4)
-                    If .Cell(28, Col2).Text.ToString.Contains("(") Then
-                        e.Graphics.DrawString(.Cell(28, Col2).Text, font4, _defaultBrushRed, TestoLeftMargin - stringSize.Width, Alza)
+                    stringSize = e.Graphics.MeasureString(.Cell(28 + Mese, Col2).Text, font4)
+                    If .Cell(28 + Mese, Col2).Text.ToString.Contains("(") Then
+                        e.Graphics.DrawString(.Cell(28 + Mese, Col2).Text, font4, _defaultBrushRed, TestoLeftMargin - stringSize.Width, Alza)
                     Else
-                        e.Graphics.DrawString(.Cell(28, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
+                        e.Graphics.DrawString(.Cell(28 + Mese, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                     End If
                 Next
 
                 '********** USCITE COMITTED
                 Alza += 20
-                For Riga = 30 To 30
+                For Riga = 30 + Mese To 30 + Mese
                     Alza += Col1
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -750,7 +748,7 @@ Partial Public Class PrintForm
                 ' This page adds 10 before the bank balance row, not 20, and does not draw
                 ' Saldo_Banche_1_1.
                 Alza += 10
-                For Riga = 31 To 31
+                For Riga = 31 + Mese To 31 + Mese
                     Alza += Col1
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -761,7 +759,7 @@ Partial Public Class PrintForm
 
                 DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
 
-                For Riga = 32 To 34
+                For Riga = 32 + Mese To 34 + Mese
                     Alza += Col1
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -791,22 +789,22 @@ Partial Public Class PrintForm
                 Alza += Col1
 
                 TestoLeftMargin = 50
-                e.Graphics.DrawString(.Cell(35, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
+                e.Graphics.DrawString(.Cell(35 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                 TestoLeftMargin += 160
                 For Col2 = 13 To Colonne
                     TestoLeftMargin += ColW
-                    stringSize = e.Graphics.MeasureString(.Cell(35, Col2).Text, font4)
-                    If .Cell(35, Col2).Text.ToString.Contains("(") Then
-                        e.Graphics.DrawString(.Cell(35, Col2).Text, font4, _defaultBrushRed, TestoLeftMargin - stringSize.Width, Alza)
+                    stringSize = e.Graphics.MeasureString(.Cell(35 + Mese, Col2).Text, font4)
+                    If .Cell(35 + Mese, Col2).Text.ToString.Contains("(") Then
+                        e.Graphics.DrawString(.Cell(35 + Mese, Col2).Text, font4, _defaultBrushRed, TestoLeftMargin - stringSize.Width, Alza)
                     Else
-                        e.Graphics.DrawString(.Cell(35, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
+                        e.Graphics.DrawString(.Cell(35 + Mese, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
 
                     End If
                 Next
             End With
-            ' On the second page the extra entries depend only on ComboBox1 being empty. Grd2 rows
-            ' 1 to 8 print, over columns 13 to 24.
-            If FrmCashFlow.ComboBox1.Text = "" Then
+            ' As on the first page, the extra entries show for the whole group when Mese is 0. Grd2
+            ' rows 1 to 8 print, over columns 13 to 24.
+            If FrmCashFlow.ComboBox1.Text = "" And Mese = 0 Then
                 Alza += Col1
                 DrawRect(e.Graphics, _defaultPen, 45, Alza, 1080, 2)
 

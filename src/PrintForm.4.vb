@@ -431,12 +431,18 @@ Partial Public Class PrintForm
         QuerySet()
 
         PDoc.PrinterSettings.PrinterName = Combo2.Text
+        ' On paper, even after a PDF export; under Mono the preview leaves its own controller on
+        ' the document.
+        PDoc.PrinterSettings.PrintToFile = False
+        PDoc.PrintController = New Printing.StandardPrintController
         ' Must follow the PrinterName assignment, because PaperSources belongs to the named
-        ' printer. The printer must report at least one source.
-        PDoc.PrinterSettings.DefaultPageSettings.PaperSource = PDoc.PrinterSettings.PaperSources(0)
+        ' printer, which may report none.
+        If PDoc.PrinterSettings.PaperSources.Count > 0 Then PDoc.PrinterSettings.DefaultPageSettings.PaperSource = PDoc.PrinterSettings.PaperSources(0)
 
         ' Print raises the page events synchronously, so QuerySet has to have run first.
         PDoc.Print()
+        ' The page routines have set the label back to page 1: so is the preview.
+        PrintPreviewControl1.StartPage = 0
 
     End Sub
 

@@ -24,27 +24,36 @@ Partial Public Class PrintForm
         Try
             ' Earlier temp PDFs are removed first. A failure, such as no match or a locked file,
             ' is ignored, and the numbered loop below then moves past any name still in use.
-            Kill("c:\windows\temp\Temp*.pdf")
+            Kill(Path.GetTempPath() & "Temp*.pdf")
         Catch ex As Exception
         End Try
 
-        ' Each failed Print moves on to the next numbered name (Temp_000.pdf, then Temp_001.pdf
-        ' and so on). The loop ends only when Print returns without an exception.
+        ' A file error moves on to the next numbered name (Temp_000.pdf, then Temp_001.pdf and so
+        ' on), up to Temp_999.pdf; any other error stops the export.
         Do While True
             Try
-                Dim Nome_PDF As String = "C:\windows\temp\Temp_" & Format$(idx, "000") & ".pdf"
-                _PDoc.PrinterSettings.PrintFileName = Nome_PDF
+                Dim Nome_PDF As String = Path.GetTempPath() & "Temp_" & Format$(idx, "000") & ".pdf"
+                ' Here the PDF printer is CUPS's "PDF" (cups-pdf). Under Mono, PrintToFile writes
+                ' PostScript to the file, and hands it to the printer as well, which keeps a copy
+                ' of its own: Ghostscript's ps2pdf turns the file into the PDF. The preview's own
+                ' controller is left on the document, hence the standard one.
+                _PDoc.PrinterSettings.PrintFileName = Nome_PDF & ".ps"
                 _PDoc.PrinterSettings.PrintToFile = True
-                _PDoc.PrinterSettings.PrinterName = "Microsoft Print to PDF"
+                _PDoc.PrinterSettings.PrinterName = "PDF"
+                _PDoc.PrintController = New StandardPrintController
                 _PDoc.Print()
+                Process.Start("ps2pdf", """" & Nome_PDF & ".ps"" """ & Nome_PDF & """").WaitForExit()
                 ' This remembers the name that actually printed, so the copy below reads that
                 ' file.
                 UltimoPDF = Nome_PDF
                 Exit Do
-            Catch ex As Exception
+            Catch ex As IOException When idx < 999
                 idx = idx + 1
             End Try
         Loop
+
+        ' The page routines have set the label back to page 1: so is the preview.
+        PrintPreviewControl1.StartPage = 0
 
         Dim saveFileDialog1 As Object = New SaveFileDialog()
         saveFileDialog1.Filter = "File PDF(*.pdf)|*.pdf;"
@@ -114,7 +123,8 @@ Partial Public Class PrintForm
         ' cleared to white before the next pass.
         Do While True
 
-            e.Graphics.DrawImage(PictureBox6.Image, 0, 0, 810, 1150)
+            ' The letterhead, when one has been given to PictureBox6.
+            If PictureBox6.Image IsNot Nothing Then e.Graphics.DrawImage(PictureBox6.Image, 0, 0, 810, 1150)
 
             ' This is reset on every pass and decided only after the loop.
             e.HasMorePages = False
@@ -145,8 +155,7 @@ Partial Public Class PrintForm
 
             ' From here on, units are hundredths of an inch, shifted by the margins MarginInfo
             ' reports.
-            e.Graphics.PageUnit = GraphicsUnit.Inch
-            e.Graphics.PageScale = 0.01F
+            CentesimiDiPollice(e.Graphics)
             e.Graphics.TranslateTransform(-margInfo.Left, -margInfo.Top)
 
             Dim greyBrush As Brush = Brushes.LightGray

@@ -43,9 +43,8 @@ NuovaPagina:
             e.Graphics.ReleaseHdc(hdc)
         End Try
         ' Units are hundredths of an inch, the same unit as MarginBounds. So the fixed coordinates
-        ' below are in that unit too: 800 is 8 inches and 1100 is 11 inches.
-        e.Graphics.PageUnit = GraphicsUnit.Inch
-        e.Graphics.PageScale = 0.01
+        ' below are in that unit too: 800 is 8 inches.
+        CentesimiDiPollice(e.Graphics)
 
         ' This shifts the origin back by the margins MarginInfo reads from the device, so the
         ' fixed coordinates are measured from that corner rather than from the printable area.
@@ -105,7 +104,8 @@ NuovaPagina:
         Call DisegnaBordo(e, _defaultPen, 275, 76, 450, 25, 0)
 
         _Font = New System.Drawing.Font("Arial", 8, GraphicsUnit.World)
-        e.Graphics.DrawString("Direzione amministrativa - " & Format(Now, "dd/MM/yyyy HH:mm:ss"), _Font, Brushes.DarkBlue, 50, 1100)
+        ' At the foot of the A4 landscape sheet (827 high), below the last row (at most 800).
+        e.Graphics.DrawString("Direzione amministrativa - " & Format(Now, "dd/MM/yyyy HH:mm:ss"), _Font, Brushes.DarkBlue, 50, 815)
 
         CurrentY = 150
         Y1 = 148

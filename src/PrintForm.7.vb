@@ -41,11 +41,9 @@ InizioPagina:
         Finally
             e.Graphics.ReleaseHdc(hDCSurface)
         End Try
-        ' Measure to the last pixel
-        e.Graphics.PageUnit = GraphicsUnit.Inch
         ' From here on, coordinates are in hundredths of an inch. For example, 1100 is 11 inches
         ' down and 50 is half an inch in.
-        e.Graphics.PageScale = 0.01
+        CentesimiDiPollice(e.Graphics)
 
         ' Translate the origin to the upper left
         ' corner of the drawable area

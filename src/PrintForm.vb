@@ -126,10 +126,10 @@ Partial Public Class PrintForm
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         If (m.Msg = WM_MOUSEWHEEL) Then
-            ' The high word of wParam is the signed wheel delta. The arithmetic shift keeps the
-            ' sign, so a value of 0xFF880000 gives -120. Negative means the wheel was turned
-            ' toward the user.
-            Dim delta As Integer = m.WParam.ToInt32() >> 16
+            ' The high word of wParam is the signed wheel delta: bits 16-31, moved to the top of a
+            ' Long and back with an arithmetic shift that keeps the sign, so 0xFF880000 gives -120
+            ' in a 64-bit process too. Negative means the wheel was turned toward the user.
+            Dim delta As Integer = CInt(m.WParam.ToInt64() << 32 >> 48)
 
             If (delta < 0) Then
                 ' Each wheel event moves one whole preview page, however large the delta is.
@@ -141,6 +141,10 @@ Partial Public Class PrintForm
             ' Closes the scroll sequence after the page move, as a scroll bar does when it is
             ' released.
             SendMessage(Me.PrintPreviewControl1.Handle, WM_VSCROLL, SB_ENDSCROLL, IntPtr.Zero)
+            ' Mono's preview leaves WM_VSCROLL unanswered: there its scroll bar is a child control
+            ' of its own (vbar), moved here by one screen the same way.
+            Dim barra = TryCast(GetType(PrintPreviewControl).GetField("vbar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(PrintPreviewControl1), ScrollBar)
+            If barra IsNot Nothing AndAlso barra.Visible Then barra.Value = Math.Max(barra.Minimum, Math.Min(barra.Maximum - barra.LargeChange + 1, barra.Value - Math.Sign(delta) * barra.LargeChange))
         End If
 
         ' This runs for every message, including the wheel, so default handling still happens
