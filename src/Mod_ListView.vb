@@ -163,6 +163,10 @@ Module Mod_ListView
 
             App.View = System.Windows.Forms.View.Details
             App.Visible = True
+            ' Mono shows no headers for columns added while the list was hidden until the style changes.
+            Dim Stile As ColumnHeaderStyle = App.HeaderStyle
+            App.HeaderStyle = ColumnHeaderStyle.None
+            App.HeaderStyle = Stile
 
             App = Nothing
 
@@ -171,6 +175,7 @@ Module Mod_ListView
         griglia.Focus()
 
         Cursor.Current = Cursors.Default
+        Frm_Attesa.Hide()
         Frm_Attesa.Close()
 
     End Sub
@@ -306,6 +311,7 @@ Module Mod_ListView
         griglia.Focus()
 
         Cursor.Current = Cursors.Default
+        Frm_Attesa.Hide()
         Frm_Attesa.Close()
 
     End Sub
@@ -419,6 +425,7 @@ Module Mod_ListView
         griglia.Focus()
 
         Cursor.Current = Cursors.Default
+        Frm_Attesa.Hide()
         Frm_Attesa.Close()
 
     End Sub
@@ -546,6 +553,7 @@ Module Mod_ListView
         griglia.Focus()
 
         Cursor.Current = Cursors.Default
+        Frm_Attesa.Hide()
         Frm_Attesa.Close()
 
     End Sub
