@@ -101,7 +101,9 @@ Public Class FrmUffici
     End Sub
 
     Private Sub FrmTest2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Width = 464
+        ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
+        ' follows the group box as scaled.
+        Me.Width = 464 * GroupBox1.Width / 440
         Me.Height = 424
 
 
@@ -136,8 +138,9 @@ Public Class FrmUffici
         ListView1.Sorting = Windows.Forms.SortOrder.None
         RSElenco.Open(Sql, Db, 3, 1)
         riempio_elenco(Me, "", ListView1, "", 0L, 0L, False, Nothing, 0, False)
-        ' The first item is selected only when the query returned rows.
-        If RSElenco.EOF = False Then ListView1.Items(0).Selected = True
+        ' riempio_elenco leaves RSElenco at EOF: the first item is selected when the list has rows,
+        ' so that Enter in the list opens it.
+        If ListView1.Items.Count > 0 Then ListView1.Items(0).Selected = True
         RSElenco.Close()
     End Sub
 
@@ -243,6 +246,8 @@ Public Class FrmUffici
         GroupBox2.Visible = True
         GroupBox1.Visible = False
         NuovoRecord = True
+        ' CercaRecord locks the key of an office opened from the list; a new one needs it typed.
+        TextBox1.Enabled = True
 
         TextBox1.Focus()
     End Sub

@@ -58,7 +58,7 @@ Public Class FrmUtenti
         Dim I As Integer
         Dim Lunghezza1 As Integer = TxtCerca.TextLength
         For I = 0 To ListView1.Items.Count - 1
-            If Mid(UCase(ListView1.Items(I).SubItems(1).Text), 1, Lunghezza1) = Mid(UCase(TxtCerca.Text), 1, Lunghezza1) Then
+            If Mid(UCase(ListView1.Items(I).SubItems(2).Text), 1, Lunghezza1) = Mid(UCase(TxtCerca.Text), 1, Lunghezza1) Then
                 ListView1.EnsureVisible(I)
                 Exit For
             End If
@@ -99,23 +99,30 @@ Public Class FrmUtenti
     End Sub
     Private Sub FrmTest2_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles MyBase.Load
-        Me.Width = 464
+        ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
+        ' follows the group box as scaled.
+        Me.Width = 464 * GroupBox1.Width / 440
         Me.Height = 583
         Me.KeyPreview = True
 
 
+        ' Load runs again each time the menu shows the form: the boxes move up only once.
+        Static Spostati As Boolean
         If Sede <> "MILANO" Then
             CheckBox9.Visible = False
             CheckBox3.Visible = False
             CheckBox13.Visible = False
             CheckBox8.Visible = False
             CheckBox12.Visible = False
-            With CheckBox7
-                .Top = .Top - 17
-            End With
-            With CheckBox11
-                .Top = .Top - 17
-            End With
+            If Not Spostati Then
+                With CheckBox7
+                    .Top = .Top - 17
+                End With
+                With CheckBox11
+                    .Top = .Top - 17
+                End With
+                Spostati = True
+            End If
             GroupBox5.Visible = False
 
         End If
@@ -128,6 +135,7 @@ Public Class FrmUtenti
             .Left = 8
             .Top = 8
         End With
+        ComboBox1.Items.Clear()
         ComboBox1.Items.Add("")
         Rs.Open("Select Ufficio from AA_Uffici order By Ufficio", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Do Until Rs.EOF
@@ -149,7 +157,9 @@ Public Class FrmUtenti
         ListView1.Sorting = Windows.Forms.SortOrder.None
         RSElenco.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0L, 0L, False, Nothing, 0, False)
-        If Not RSElenco.EOF Then
+        ' riempio_elenco leaves RSElenco at EOF: the first row is selected when the list has rows,
+        ' so that Enter in the list opens it.
+        If ListView1.Items.Count > 0 Then
             ListView1.Items.Item(0).Selected = True
         End If
         RSElenco.Close()
@@ -468,6 +478,7 @@ Public Class FrmUtenti
             End If
         Catch ex As Exception
             Cursor.Current = Cursors.Default
+            If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
             Db.RollbackTrans()
             MsgBox(ErrorToString())
         End Try
@@ -485,6 +496,7 @@ Public Class FrmUtenti
             Else
                 Exit Sub
             End If
+            RiempiLista()
             Call Rinuncia()
         Else
             MsgBox("Funzione non disponibile durante l'inserimento di un nuovo record!", MsgBoxStyle.Exclamation, " A T T E N Z I O N E !!!")

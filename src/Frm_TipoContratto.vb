@@ -74,9 +74,10 @@ Public Class Frm_TipoContratto
 
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
         ' Enter is marked handled so the text box does not also process it, then the typed code is
-        ' looked up.
+        ' looked up as a stored type (as from the list), also after a New given up.
         If Asc(e.KeyChar) = 13 Then
             e.Handled = True
+            NuovoRecord = False
             CercaRecord()
         End If
     End Sub
@@ -100,7 +101,9 @@ Public Class Frm_TipoContratto
     End Sub
 
     Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Width = 679 + 2
+        ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
+        ' follows the group box as scaled.
+        Width = (679 + 2) * GroupBox1.Width / 639
         Height = 547 + 3
         KeyPreview = True
         With GroupBox1
@@ -132,8 +135,9 @@ Public Class Frm_TipoContratto
         ListView1.Sorting = SortOrder.None
         RSElenco.Open(SQL, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0, 0, False, Nothing, 0, False)
-        ' EOF is read before Close; item 0 is selected only when the query returned rows.
-        If Not RSElenco.EOF Then
+        ' riempio_elenco leaves RSElenco at EOF: item 0 is selected when the list has rows, so that
+        ' Enter in the list opens it.
+        If ListView1.Items.Count > 0 Then
             ListView1.Items.Item(0).Selected = True
         End If
         RSElenco.Close()
@@ -165,7 +169,7 @@ Public Class Frm_TipoContratto
 
     Public Sub Inizializza()
         Dim SQL As String
-        Me.Text = "Gestione Scadenze"
+        Me.Text = "Gestione tipo contratto"
         Tabella = "SC_TipoContratto"
         SQL = "Select * from Sc_TipoContratto"
 
