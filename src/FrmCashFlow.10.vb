@@ -59,7 +59,7 @@ Partial Public Class FrmCashFlow
                             ' number. For example, 1234,5 becomes 1234.5.
                             Sql = Sql & Replace(CStr(VAppo), ",", ".") & ", "
 
-                            Grd2.Cell(Riga, Colonna).Text = Formatta(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
+                            Grd2.Cell(Riga, Colonna).Text = FormattaX(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
                         Next
                         If Sede.ToUpper = "MILANO" Then
                             ' Index 25 of each PrevExtra row holds the description, stored after
@@ -82,7 +82,7 @@ Partial Public Class FrmCashFlow
             Else
                 For Riga = 1 To 8
                     For Colonna = 1 To 24
-                        Grd2.Cell(Riga, Colonna).Text = Formatta(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
+                        Grd2.Cell(Riga, Colonna).Text = FormattaX(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
                     Next
                 Next
             End If
@@ -196,9 +196,9 @@ Partial Public Class FrmCashFlow
         Next
         Grd1.Row(1).BackColor = Color.Yellow
         Grd1.Row(12).BackColor = Color.Yellow
-        Grd1.Row(26).BackColor = Color.LightGray
-        Grd1.Row(33).BackColor = Color.LightCyan
-        Grd1.Row(35).BackColor = Color.LightCyan
+        Grd1.Row(26 + RigheGrd1).BackColor = Color.LightGray
+        Grd1.Row(33 + RigheGrd1).BackColor = Color.LightCyan
+        Grd1.Row(35 + RigheGrd1).BackColor = Color.LightCyan
 
         Grd2.Enabled = True
     End Sub
@@ -233,9 +233,9 @@ Partial Public Class FrmCashFlow
         Next
         Grd1.Row(1).BackColor = Color.Yellow
         Grd1.Row(12).BackColor = Color.Yellow
-        Grd1.Row(26).BackColor = Color.LightGray
-        Grd1.Row(33).BackColor = Color.LightCyan
-        Grd1.Row(35).BackColor = Color.LightCyan
+        Grd1.Row(26 + RigheGrd1).BackColor = Color.LightGray
+        Grd1.Row(33 + RigheGrd1).BackColor = Color.LightCyan
+        Grd1.Row(35 + RigheGrd1).BackColor = Color.LightCyan
     End Sub
 
     Private Sub FrmCashFlow_Resize(sender As Object, e As EventArgs) Handles Me.Resize

@@ -358,13 +358,10 @@ Partial Public Class FrmCashFlow
         AllineaCampi(TextBoxImporto)
 
 
-        ' EscludiAziende is loaded only for Milano. Elsewhere it keeps whatever value it already
-        ' had.
-        If Sede.ToUpper = "MILANO" Then
-            RecS.Open("Select * from AA_Parametri where Id = 17", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-            EscludiAziende = RecS.Fields("Valore").Value
-            RecS.Close()
-        End If
+        ' EscludiAziende, the companies left out of the group totals, is a ready SQL list.
+        RecS.Open("Select * from AA_Parametri where Id = 17", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+        EscludiAziende = RecS.Fields("Valore").Value
+        RecS.Close()
 
 
     End Sub

@@ -101,18 +101,20 @@ Partial Public Class FrmCashFlow
 
             Dim TotExtra As Double = 0
             Dim Attuale As Double
-            ' Row 37 is cumulative: actual row 35 plus the running sum of the extra totals in row
-            ' 9 up to that column. With extras 100 and 50 and actual 1000 in column 2, row 37
-            ' shows 1150. An empty actual counts as 0.
-            For I = 1 To ColonneCF - 1
-                TotExtra += CDbl(Grd2.Cell(9, I).Text)
-                If Grd1.Cell(35, I).Text <> "" Then
-                    Attuale = CDbl(Grd1.Cell(35, I).Text)
-                Else
-                    Attuale = 0
-                End If
-                Grd1.Cell(37, I).Text = Formatta(Grd1, Attuale + TotExtra, 37, I)
-            Next
+            ' Row 37 (Milano layout) is cumulative: actual row 35 plus the running sum of the extra
+            ' totals in row 9 up to that column. With extras 100 and 50 and actual 1000 in column 2,
+            ' row 37 shows 1150. An empty actual counts as 0.
+            If Sede.ToUpper = "MILANO" Then
+                For I = 1 To ColonneCF - 1
+                    TotExtra += CDbl(Grd2.Cell(9, I).Text)
+                    If Grd1.Cell(35, I).Text <> "" Then
+                        Attuale = CDbl(Grd1.Cell(35, I).Text)
+                    Else
+                        Attuale = 0
+                    End If
+                    Grd1.Cell(37, I).Text = Formatta(Grd1, Attuale + TotExtra, 37, I)
+                Next
+            End If
 
             'aggiorno quadro generale
             Cursor.Current = Cursors.WaitCursor
@@ -146,6 +148,8 @@ Partial Public Class FrmCashFlow
                     End If
                     Db.Execute(Sql)
                 Next
+                ' The rewrite above also covers the Totali column, so the totals are taken again.
+                CalcolaTotali()
 
                 Db.CommitTrans()
             Catch ex As Exception
@@ -259,7 +263,7 @@ Partial Public Class FrmCashFlow
         Else
             Sql += " and Azienda not in (" & EscludiAziende & ") "
         End If
-        Sql += "Union "
+        Sql += "Union All "
         Sql += "Select Sum(Dicembre) as Disponibilita from AA_Fidi "
         Sql += "where anno = " & CDbl(AnnoCorrente) - 1
         If Not ComboBox1.Text = "" Then

@@ -187,7 +187,8 @@ Partial Public Class FrmCashFlow
                 For Colonna = 6 To 31 + RigheGrd1
                     .Cells(Colonna, Grd1.ColCount).FormulaLocal = "=Somma(RC[-" & Grd1.ColCount - 2 & "]:RC[-1])"
                 Next
-                .Cells(33 + RigheGrd1, Grd1.ColCount).FormulaLocal = "=Somma(RC[-" & Grd1.ColCount - 2 & "]:RC[-1])"
+                ' The progressive flow ends the year at the December figure, as in the grid.
+                .Cells(33 + RigheGrd1, Grd1.ColCount).FormulaLocal = "=+RC[-1]"
                 For Colonna = 45 + RigheGrd1 To 52 + RigheGrd1 'Righe Extra
                     .Cells(Colonna, Grd1.ColCount).FormulaLocal = "=Somma(RC[-" & Grd1.ColCount - 2 & "]:RC[-1])"
                 Next

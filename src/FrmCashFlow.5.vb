@@ -123,7 +123,7 @@ Partial Public Class FrmCashFlow
                 End If
             Next
 
-            If Colonna <> ModVariabili.ColonneCF Then
+            If Colonna <> ColonneCF - Offset Then
                 Grd1.Cell(26 + RigheGrd1, Colonna).Text = Formatta(Grd1, TotColonna, 26 + RigheGrd1, Colonna)
             End If
             Grd1.Cell(1, Colonna).Text = Formatta(Grd1, TotColonna3, 1, Colonna)
@@ -141,13 +141,13 @@ Partial Public Class FrmCashFlow
 
         For Riga = 1 To 8
             TotRiga25 = 0
-            For Colonna = 1 To ColonneCF - 1
+            For Colonna = 1 To ColonneCF - Offset - 1
                 ' Empty bank cells are written as 0 so CDbl can read them. This also fills the
                 ' grid with zeros.
                 If Grd2.Cell(Riga, Colonna).Text = "" Then Grd2.Cell(Riga, Colonna).Text = 0
                 TotRiga25 = TotRiga25 + CDbl(Grd2.Cell(Riga, Colonna).Text)
             Next
-            Grd2.Cell(Riga, ColonneCF).Text = Formatta(Grd2, TotRiga25, Riga, ColonneCF)
+            Grd2.Cell(Riga, ColonneCF - Offset).Text = Formatta(Grd2, TotRiga25, Riga, ColonneCF - Offset)
         Next
 
         ' Row 28 + RigheGrd1 is a running total across columns. For example, grand totals of 100,
@@ -243,6 +243,15 @@ Partial Public Class FrmCashFlow
 
 
     Private Sub Grd2_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Grd2.DoubleClick
-
+        ' An extra entry (description or a month of rows 1-8) is typed in FrmInputGrd2, then taken as
+        ' an edit of the cell.
+        If Not Grd2.Editable Or Grd2.CurrentRowIndex < 1 Or Grd2.CurrentRowIndex > 8 Then Exit Sub
+        If Grd2.CurrentColIndex < 0 Or Grd2.CurrentColIndex >= If(ColonneCF24, 25, 13) Then Exit Sub
+        Grd2_Riga = Grd2.CurrentRowIndex
+        Grd2_Colonna = Grd2.CurrentColIndex
+        Dim Prima As String = Grd2.Cell(Grd2_Riga, Grd2_Colonna).Text
+        FrmInputGrd2.TextBox1.Text = Prima
+        FrmInputGrd2.ShowDialog()
+        If Grd2.Cell(Grd2_Riga, Grd2_Colonna).Text <> Prima Then Grd2_AfterEdit(Grd2, New BaiqiSoft.GridControl.CellEventArgs(Grd2_Riga, Grd2_Colonna))
     End Sub
 End Class

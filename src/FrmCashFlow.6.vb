@@ -49,7 +49,7 @@ Partial Public Class FrmCashFlow
             Sql = Sql & " and (" & PFile & "Actual.Commessa = '" & Commessa1 & "' or " & PFile & "Actual.Commessa = '" & Commessa2 & "' or " & PFile & "Actual.Commessa = '" & Commessa3 & "')"
         End If
         Sql = Sql & "UNION ALL "
-        Sql = "SELECT Azienda, Commessa, " & PFile & "Actual_Fittizie.PdC, '' as DescrizioneConto, Descri, PercIVA, Importo, Importo, IdMov, CliFor, '' as RagSoCliFor, Null as Scadenza, DataReg, 'Primanota fittizia' as Tipo "
+        Sql = Sql & "SELECT Azienda, Commessa, " & PFile & "Actual_Fittizie.PdC, '' as DescrizioneConto, Descri, PercIVA, Importo, Importo, IdMov, CliFor, '' as RagSoCliFor, Null as Scadenza, DataReg, 'Primanota fittizia' as Tipo "
         Sql = Sql & "FROM " & PFile & "Actual_Fittizie Left Join AA_PdC on " & PFile & "Actual_Fittizie.PdC = AA_PdC.PdC Where Riga = " & Riga & " and AnnoFin = " & Anno & " and MeseFin <= " & Mese
         Sql = Sql & " and FixDate = " & NuovaData
         If Azienda <> "" Then

@@ -83,7 +83,7 @@ Partial Public Class FrmCashFlow
             'Mese immediatamente successivo all'ultimo mese con dati reali (reg.fine mese, o primanota)
 
             If UltimoMeseAct = 0 Then
-                Sql = "Select 	Azienda, Commessa, '' AS PdC, '' AS DescrizioneConto, '' AS Descri, 0 AS PercIVA, Importo, Null as DtaReg, '' AS CliFor, RagSoCliFor, Gruppo, Riga, '' as IdRec, '' as IdMov, '' as RigaMov, 'Reg.fine mese' AS Tipo "
+                Sql = "Select * from (Select 	Azienda, Commessa, '' AS PdC, '' AS DescrizioneConto, '' AS Descri, 0 AS PercIVA, Importo, Null as DtaReg, '' AS CliFor, RagSoCliFor, Gruppo, Riga, '' as IdRec, '' as IdMov, '' as RigaMov, 'Reg.fine mese' AS Tipo "
                 Sql = Sql & "FROM " & PFile & "RegFineMese "
                 Sql = Sql & "Where Riga = " & Riga & " and Left(PrevistoSaldo,4) = " & AnnoRif & " and Right(PrevistoSaldo,2) = " & MeseRif
                 Sql = Sql & " and FixDate = " & DataAppoggio
@@ -113,17 +113,6 @@ Partial Public Class FrmCashFlow
                     Sql = Sql & " and (" & PFile & "Actual.Commessa = '" & Commessa1 & "' or " & PFile & "Actual.Commessa = '" & Commessa2 & "' or " & PFile & "Actual.Commessa = '" & Commessa3 & "')"
                 End If
 
-                Sql = Sql & " UNION ALL "
-
-                'Reg.fine mese (risconti + impegnato escluse partite)
-                Sql = Sql & "SELECT Azienda, Commessa, '' as Pdc, '' as DescrizioneConto, '' as Descri, 0 as PercIVA, Importo, Cast(Importo as Decimal(15,2)) as ImportoTot, IdPartita, '' as CliFor, RagSoCliFor, " &
-                                     "Null as DtaDocumento, " &
-                                      "'' as a, " &
-                                      "'' as b, " &
-                                      "'' as c, " &
-                                      "'Reg.fine mese' as Tipo "
-                Sql = Sql & "FROM " & PFile & "RegFineMese "
-                Sql = Sql & "WHERE Left(PrevistoSaldo,4) = " & AnnoRif & " and Right(PrevistoSaldo,2) = " & MeseRif & " and Riga = " & Riga & " and FixDate = " & DataAppoggio
                 Sql = Sql & ") as Tbl Where Importo <> 0 "
                 If Azienda <> "" Then
                     'Se passo l'azienda filtro solo per quella azienda
@@ -271,25 +260,6 @@ Partial Public Class FrmCashFlow
                     Sql = Sql & " and (Tbl.Commessa = '" & Commessa1 & "' or Tbl.Commessa = '" & Commessa2 & "' or Tbl.Commessa = '" & Commessa3 & "')"
                 End If
 
-
-                Sql = Sql & " UNION ALL "
-                Sql = Sql & "SELECT Azienda, Commessa, '' as Pdc, '' as DescrizioneConto, '' as Descri, 0 as PercIVA, Importo, Cast(Importo as Decimal(15,2)) as ImportoTot, IdPartita, '' as CliFor, RagSoCliFor, " &
-                                     vbTab & "NULL AS Scadenza, " &
-                                     "Null as DtaDocumento, " &
-                                     "'Reg.fine mese' as Tipo "
-
-                Sql = Sql & "FROM " & PFile & "RegFineMese "
-                Sql = Sql & "WHERE Left(PrevistoSaldo,4) = " & AnnoRif & " and Right(PrevistoSaldo,2) = " & MeseRif & " and Riga = " & Riga & " and FixDate = " & DataAppoggio
-                Sql = Sql & "Where Importo <> 0 "
-                If Azienda <> "" Then
-                    'Se passo l'azienda filtro solo per quella azienda
-                    Sql = Sql & " and Tbl.Azienda = '" & Azienda & "' "
-                Else
-                    Sql = Sql & " and Tbl.Azienda not in (" & EscludiAziende & ") "
-                End If
-                If Commessa1 <> "" Then
-                    Sql = Sql & " and (Tbl.Commessa = '" & Commessa1 & "' or Tbl.Commessa = '" & Commessa2 & "' or Tbl.Commessa = '" & Commessa3 & "')"
-                End If
             End If
             '--------------------------------------------------------------------------------------------------------------------------------
         ElseIf Colonna <= 12 Then   'Da Feb a Dic anno attuale

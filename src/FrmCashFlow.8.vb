@@ -271,7 +271,7 @@ Partial Public Class FrmCashFlow
             Riga = RecS.Fields("Riga").Value
             If Riga <> 0 Then
                 ' The budget result goes into the single column right after the last actual month.
-                Grd1.Cell(Riga, UltimoMeseAct + 1).Text = FormattaX(Grd1, RecS.Fields("Importo").Value, Riga, Colonna)
+                Grd1.Cell(Riga, UltimoMeseAct + 1).Text = FormattaX(Grd1, RecS.Fields("Importo").Value, Riga, UltimoMeseAct + 1)
             End If
             RecS.MoveNext()
         End While
@@ -749,7 +749,7 @@ Partial Public Class FrmCashFlow
                 If IsNumeric(Grd1.Cell(32 + RigheGrd1, Colonna).Text) Then
                     Saldo = Saldo - CDbl(Grd1.Cell(32 + RigheGrd1, Colonna).Text)
                 End If
-                Grd1.Cell(39 + RigheGrd1, Colonna).Text = FormattaX(Grd1, Saldo, 39 + RigheGrd1, Colonna)
+                Grd1.Cell(39 + RigheGrd1, Colonna).Text = Formatta(Grd1, Saldo, 39 + RigheGrd1, Colonna)
             Next Colonna
 
             RSElenco.Close()

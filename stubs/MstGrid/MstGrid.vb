@@ -593,9 +593,19 @@ Namespace BaiqiSoft.GridControl
             End If
         End Sub
 
+        ' A double-click opens the editor on the cell, unless the DoubleClick handler took the
+        ' focus away (a window of its own, say) meanwhile.
         Protected Overrides Sub OnDoubleClick(e As EventArgs)
+            FocusLost = False
             MyBase.OnDoubleClick(e)
-            If HitTest(PointToClient(MousePosition)) = New Point(m_CurCol, m_CurRow) Then BeginEdit(Nothing)
+            If Not FocusLost AndAlso HitTest(PointToClient(MousePosition)) = New Point(m_CurCol, m_CurRow) Then BeginEdit(Nothing)
+        End Sub
+
+        Private FocusLost As Boolean
+
+        Protected Overrides Sub OnLostFocus(e As EventArgs)
+            FocusLost = True
+            MyBase.OnLostFocus(e)
         End Sub
 
         Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
