@@ -343,8 +343,8 @@ Partial Public Class FrmCashFlow
         End Try
 
         ' The grid cell changes only after the commit succeeds. On error the Catch exits first,
-        ' leaving the cell as it was.
-        Grd1.Cell(RigaTemp, ColTemp).Text = Formatta(Grd1, CDbl(Grd1.Cell(RigaTemp, ColTemp).Text) + TextBoxImporto.Text, RigaTemp, ColTemp)
+        ' leaving the cell as it was. In the thousands view the amount is added in thousands.
+        Grd1.Cell(RigaTemp, ColTemp).Text = Formatta(Grd1, CDbl(Grd1.Cell(RigaTemp, ColTemp).Text) + CDbl(TextBoxImporto.Text) / IIf(CheckBox2.Checked, 1000, 1), RigaTemp, ColTemp)
         CalcolaTotali()
         VisualizzaAnalitica(RigaTemp, ColTemp, Mid(ComboBox1.Text, 1, 2), ComboBox2.Text, ComboBox4.Text, ComboBox5.Text)
     End Sub

@@ -103,6 +103,18 @@ Partial Public Class FrmCashFlow
             End If
         Next
 
+        ' The row totals of the extras come first, so that their total row adds them up too.
+        For Riga = 1 To 8
+            TotRiga25 = 0
+            For Colonna = 1 To ColonneCF - Offset - 1
+                ' Empty bank cells are written as 0 so CDbl can read them. This also fills the
+                ' grid with zeros.
+                If Grd2.Cell(Riga, Colonna).Text = "" Then Grd2.Cell(Riga, Colonna).Text = 0
+                TotRiga25 = TotRiga25 + CDbl(Grd2.Cell(Riga, Colonna).Text)
+            Next
+            Grd2.Cell(Riga, ColonneCF - Offset).Text = Formatta(Grd2, TotRiga25, Riga, ColonneCF - Offset)
+        Next
+
         For Colonna = 1 To ColonneCF
             TotColonna = 0
             TotColonna3 = 0
@@ -138,17 +150,6 @@ Partial Public Class FrmCashFlow
             Grd2.Cell(9, Colonna).Text = Formatta(Grd2, TotRiga25, 9, Colonna)
         Next
 
-
-        For Riga = 1 To 8
-            TotRiga25 = 0
-            For Colonna = 1 To ColonneCF - Offset - 1
-                ' Empty bank cells are written as 0 so CDbl can read them. This also fills the
-                ' grid with zeros.
-                If Grd2.Cell(Riga, Colonna).Text = "" Then Grd2.Cell(Riga, Colonna).Text = 0
-                TotRiga25 = TotRiga25 + CDbl(Grd2.Cell(Riga, Colonna).Text)
-            Next
-            Grd2.Cell(Riga, ColonneCF - Offset).Text = Formatta(Grd2, TotRiga25, Riga, ColonneCF - Offset)
-        Next
 
         ' Row 28 + RigheGrd1 is a running total across columns. For example, grand totals of 100,
         ' -40 and 0 give 100, 60 and 60.

@@ -65,7 +65,7 @@ Partial Public Class FrmCashFlow
         ' 14:30:00 becomes 2024-03-05 14:30:00. Any other layout yields a wrong or invalid date.
         DataDB = "CONVERT(DATETIME, '" & Replace(Mid(d, 7, 4) & "-" & Mid(d, 4, 2) & "-" & Mid(d, 1, 2) & " " & Mid(d, 12, 8), "'", "''") & "', 102)"
 
-        SqlStr = "Select Top 1 AnnoFin from XX_Actual where FixDate = " & DataDB
+        SqlStr = "Select Top 1 AnnoFin from " & PFile & "Actual where FixDate = " & DataDB
         ' In ADODB, 3 and 1 are adOpenStatic and adLockReadOnly. RecNV must be closed before it is
         ' reopened.
         RecNV.Open(SqlStr, Db, 3, 1)

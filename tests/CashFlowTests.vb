@@ -226,6 +226,8 @@ Public Class CashFlowTests
             ' January-February closed; March, the next month, has nothing due.
             Assert.Equal("30.000|30.000||30.500", Riga(2, 1, 4))
             Assert.Equal("140.000|161.000|161.000|179.000", Riga(42, 1, 4))
+            ' Its journal is of 2026: the row labels since 2021.
+            Assert.Equal("Rimborsi verso banche", f.Grd1.Cell(22, 0).Text)
         Finally
             f.RadioButton3.PerformClick()
         End Try
@@ -369,6 +371,7 @@ Public Class CashFlowTests
             Assert.Equal("1.200", f.Grd2.Cell(3, 4).Text)
             Assert.Equal("1.200", f.Grd2.Cell(9, 4).Text)
             Assert.Equal("1.200", f.Grd2.Cell(3, 13).Text)
+            Assert.Equal("3.200", f.Grd2.Cell(9, 13).Text)
             Assert.Equal(1200, CDbl(Valore("Select Mese04 from XX_PrevisionaliExtra where Id = 3")))
             Assert.Equal(8, CInt(Valore("Select Count(*) from XX_PrevisionaliExtra where FixDate = '2026-04-02 09:30:00'")))
             ' Nothing written in the layout's blank row 37.
@@ -419,7 +422,16 @@ Public Class CashFlowTests
             Assert.Equal("21.000", f.Grd1.Cell(2, 5).Text)
             Assert.Contains(f.ListView1.Items.Cast(Of ListViewItem)(), Function(i) i.SubItems(5).Text = "Incasso previsto")
             Assert.Equal(21000, Somma(8))
+            ' In the thousands view the cell grows by the amount in thousands.
+            f.CmdRinuncia.PerformClick()
+            f.CheckBox2.Checked = True
+            DoppioClic(f.Grd1, 2, 6)
+            f.CmdNuovaRiga.PerformClick()
+            f.TextBoxImporto.Text = "500"
+            f.CmdRegistra.PerformClick()
+            Assert.Equal("14,7", f.Grd1.Cell(2, 6).Text)
         Finally
+            f.CheckBox2.Checked = False
             f.CmdRinuncia.PerformClick()
             Db.Execute("Delete FROM XX_Partite where Note = 'Incasso previsto'")
             Rielabora()
@@ -451,6 +463,7 @@ Public Class CashFlowTests
             Assert.Equal(189900, ws.Cell(7, 14).GetDouble())
             Assert.Equal(2000, ws.Cell(64, 14).GetDouble())
             Assert.Equal("#,##0.0;(#,##0.0)", ws.Cell(7, 2).Style.NumberFormat.Format)
+            Assert.Equal(Color.Red.ToArgb(), ws.Cell(18, 2).Style.Font.FontColor.Color.ToArgb())
             Assert.True(ws.IsProtected)
         End Using
     End Sub
@@ -505,5 +518,6 @@ Public Class CashFlowTests
         ' It opens again.
         Forms.FrmMDI.ToolStripMenuItem4.PerformClick()
         Assert.True(Forms.FrmCashFlow.Visible)
+        Assert.Equal("2.000", Forms.FrmCashFlow.Grd2.Cell(9, 13).Text)
     End Sub
 End Class
