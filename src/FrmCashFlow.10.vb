@@ -2,7 +2,9 @@ Partial Public Class FrmCashFlow
     Inherits System.Windows.Forms.Form
 
     Private ReadOnly RecS As Object = New ADODB.Recordset
-    Private ReadOnly PrevExtra(8, 25) As String
+    ' The extras by Grd2 row (1-8, and 9, the total row, which can be typed into too) and month
+    ' (1-24), the description at 25.
+    Private ReadOnly PrevExtra(9, 25) As String
 
     Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
         ComboBox2.Items.Clear()

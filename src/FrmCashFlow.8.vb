@@ -296,7 +296,7 @@ Partial Public Class FrmCashFlow
         SqlStr = SqlStr & "FROM ("
         SqlStr = SqlStr & "SELECT TmpTbl.Riga, '' as Gruppo, AnnoFin, MeseFin, SUM ( NuovoImporto * ( 1 + PercIVA / 100 )) AS Importo FROM "
         SqlStr = SqlStr & "(SELECT dbo." & PFile & "BCORettificato_New.* FROM dbo." & PFile & "BCORettificato_New "
-        SqlStr = SqlStr & "WHERE Importo <> 0  and FixDate = " & DataDB
+        SqlStr = SqlStr & "WHERE NuovoImporto <> 0  and FixDate = " & DataDB
         If Azienda <> "" Then
             SqlStr = SqlStr & " and dbo." & PFile & "BCORettificato_New.Azienda = '" & Azienda & "' "
         Else
@@ -416,7 +416,7 @@ Partial Public Class FrmCashFlow
             End If
             SqlStr = SqlStr & " Group by " & PFile & "Partite.Riga, " & PFile & "Partite.Gruppo, Year(Scadenza), Month(Scadenza) "
 
-            SqlStr = SqlStr & "UNION ALL Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(IVA) as Importo From " & PFile & "IVA where IVA <> 0 "
+            SqlStr = SqlStr & "UNION ALL Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(IVA) as Importo From " & PFile & "IVA where IVA <> 0 and FixDate = " & DataDB & " "
             If Azienda <> "" Then
                 SqlStr = SqlStr & " and Azienda = '" & Azienda & "' "
             Else

@@ -34,11 +34,11 @@ Partial Public Class FrmCashFlow
             If ColonnaGriglia = 0 Then Exit Sub
             If Grd1.Cell(RigaGriglia, ColonnaGriglia).Text = "" Then Exit Sub
 
-            If ColonnaGriglia < 13 Then 'Visualizza ListView1SE E' RIGA 33.
+            If ColonnaGriglia < 25 Then 'Visualizza ListView1SE E' RIGA 33.
                 Dim MeseTabella As String = ""
-                ' The Italian month name is put straight into the query as a column name. Only
-                ' columns 1-12 map to a month, so these names must match the column names in the
-                ' database.
+                ' The Italian month name is put straight into the query as a column name, so these
+                ' names must match the column names in the database. The next year's columns
+                ' (13-24) show December's lines, as the grid does.
                 Select Case ColonnaGriglia
                     Case Is = 1
                         MeseTabella = "Gennaio"
@@ -62,12 +62,10 @@ Partial Public Class FrmCashFlow
                         MeseTabella = "Ottobre"
                     Case Is = 11
                         MeseTabella = "Novembre"
-                    Case Is = 12
+                    Case Is >= 12
                         MeseTabella = "Dicembre"
                 End Select
 
-                ' Sql is only built for columns 1-12 in this row. For the other columns, the query
-                ' text already in Sql is what gets opened.
                 Sql = "Select TbA.Azienda, TbA.Pdc, DescrizioneConto, " & MeseTabella & " from " & PFile & "Fidi as TbA" _
                       & " LEFT JOIN " & PFile & "SaldiBancaMese as TbB on TbA.Pdc = TbB.Pdc and TbB.Mese = 12 and TbA.Azienda = TbB.Azienda" _
                       & " where " & MeseTabella & " <> 0 " _
@@ -303,17 +301,17 @@ Partial Public Class FrmCashFlow
         If RecS.Fields("BC").Value = 1 Then BC = True
         RecS.Close()
 
-        If BC = False Then
-            Try
-                ' Lists without a column 16 throw here and are skipped, the same as rows whose
-                ' source is not "Primanota".
-                If ListView1.SelectedItems(0).SubItems(16).Text <> "Primanota" Then
-                    Exit Sub
-                End If
-            Catch ex As Exception
+        ' Only journal rows are moved or corrected. Lists without a column 16 throw here and are
+        ' skipped, the same as rows whose source is not "Primanota".
+        Try
+            If ListView1.SelectedItems(0).SubItems(16).Text <> "Primanota" Then
                 Exit Sub
-            End Try
+            End If
+        Catch ex As Exception
+            Exit Sub
+        End Try
 
+        If BC = False Then
             If (TipoUtente = 0 Or TipoUtente = 3) And RadioButton1.Checked = True Then
                 ' TipoCorrMAGO is 2 only while the dialog is open and goes back to 1 afterwards.
                 TipoCorrMAGO = 2

@@ -150,6 +150,19 @@ Public Class CashFlowTests
         f.CmdRinuncia.PerformClick()
     End Sub
 
+    <Fact>
+    Sub A_budget_line_added_by_the_revision_counts_in_its_month()
+        ' A line with no original budget (Importo 0), 500 after the revision, in August.
+        Db.Execute("Insert INTO XX_BCORettificato_New (Azienda, NProg, IdMov, PdC, Commessa, Gruppo, Riga, AnnoFin, MeseFin, MeseComp, Importo, NuovoImporto, PercIVA, FixDate) Values ('PB', 9, 0, 'RV0102010001', 'PB-001', 'LOCAZIONI', 4, 2026, 8, 8, 0, 500, 0, '2026-04-02 09:30:00')")
+        Try
+            Rielabora()
+            Assert.Equal("500", f.Grd1.Cell(4, 8).Text)
+        Finally
+            Db.Execute("Delete FROM XX_BCORettificato_New where Azienda = 'PB' and NProg = 9")
+            Rielabora()
+        End Try
+    End Sub
+
     ' ------------------------------------------------------------------ views
 
     <Fact>
@@ -198,6 +211,10 @@ Public Class CashFlowTests
             Assert.Equal("2.000", f.Grd2.Cell(9, 25).Text)
             DoppioClic(f.Grd1, 2, 13)
             Assert.Equal(10000, Somma(8))
+            f.CmdRinuncia.PerformClick()
+            ' The next year's credit lines are December's.
+            DoppioClic(f.Grd1, 43, 13)
+            Assert.Equal(50000, Somma(4))
             f.CmdRinuncia.PerformClick()
         Finally
             f.RadioButton1.Checked = True
@@ -306,6 +323,13 @@ Public Class CashFlowTests
     Sub A_bank_entry_moved_to_another_row_from_the_list()
         Rielabora()
         Try
+            ' An open item of US is no journal entry: nothing to move.
+            DoppioClic(f.Grd1, 2, 4)
+            f.ListView1.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(1).Text = "US").Selected = True
+            Dim aperte As New List(Of String)
+            Assert.Empty(ComeUtente(Sub() DoppioClic(f.ListView1), Sub(x) aperte.Add(x.Text)))
+            Assert.DoesNotContain("Riclassifica scrittura", aperte)
+            f.CmdRinuncia.PerformClick()
             ' US (bank movements reclassified, BC = 1): its January receipt to row 3.
             DoppioClic(f.Grd1, 2, 1)
             Dim us = f.ListView1.Items.Cast(Of ListViewItem)().Single(Function(i) i.SubItems(1).Text = "US")
@@ -376,6 +400,10 @@ Public Class CashFlowTests
             Assert.Equal(8, CInt(Valore("Select Count(*) from XX_PrevisionaliExtra where FixDate = '2026-04-02 09:30:00'")))
             ' Nothing written in the layout's blank row 37.
             Assert.Equal("", f.Grd1.Cell(37, 4).Text)
+            ' A figure typed in the total row gives way to the total.
+            f.Grd2.Cell(9, 4).Text = "999,00"
+            Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(9, 4))
+            Assert.Equal("1.200", f.Grd2.Cell(9, 4).Text)
         Finally
             f.Grd2.Cell(3, 4).Text = "0"
             Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(3, 4))
