@@ -2,7 +2,9 @@ Partial Public Class FrmCashFlow
     Inherits System.Windows.Forms.Form
 
     Private ReadOnly RecS As Object = New ADODB.Recordset
-    Private ReadOnly PrevExtra(8, 25) As String
+    ' The extras by Grd2 row (1-8, and 9, the total row, which can be typed into too) and month
+    ' (1-24), the description at 25.
+    Private ReadOnly PrevExtra(9, 25) As String
 
     Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
         ComboBox2.Items.Clear()
@@ -59,7 +61,7 @@ Partial Public Class FrmCashFlow
                             ' number. For example, 1234,5 becomes 1234.5.
                             Sql = Sql & Replace(CStr(VAppo), ",", ".") & ", "
 
-                            Grd2.Cell(Riga, Colonna).Text = Formatta(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
+                            Grd2.Cell(Riga, Colonna).Text = FormattaX(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
                         Next
                         If Sede.ToUpper = "MILANO" Then
                             ' Index 25 of each PrevExtra row holds the description, stored after
@@ -82,7 +84,7 @@ Partial Public Class FrmCashFlow
             Else
                 For Riga = 1 To 8
                     For Colonna = 1 To 24
-                        Grd2.Cell(Riga, Colonna).Text = Formatta(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
+                        Grd2.Cell(Riga, Colonna).Text = FormattaX(Grd2, PrevExtra(Riga, Colonna), Riga, Colonna)
                     Next
                 Next
             End If
@@ -196,9 +198,9 @@ Partial Public Class FrmCashFlow
         Next
         Grd1.Row(1).BackColor = Color.Yellow
         Grd1.Row(12).BackColor = Color.Yellow
-        Grd1.Row(26).BackColor = Color.LightGray
-        Grd1.Row(33).BackColor = Color.LightCyan
-        Grd1.Row(35).BackColor = Color.LightCyan
+        Grd1.Row(26 + RigheGrd1).BackColor = Color.LightGray
+        Grd1.Row(33 + RigheGrd1).BackColor = Color.LightCyan
+        Grd1.Row(35 + RigheGrd1).BackColor = Color.LightCyan
 
         Grd2.Enabled = True
     End Sub
@@ -233,9 +235,9 @@ Partial Public Class FrmCashFlow
         Next
         Grd1.Row(1).BackColor = Color.Yellow
         Grd1.Row(12).BackColor = Color.Yellow
-        Grd1.Row(26).BackColor = Color.LightGray
-        Grd1.Row(33).BackColor = Color.LightCyan
-        Grd1.Row(35).BackColor = Color.LightCyan
+        Grd1.Row(26 + RigheGrd1).BackColor = Color.LightGray
+        Grd1.Row(33 + RigheGrd1).BackColor = Color.LightCyan
+        Grd1.Row(35 + RigheGrd1).BackColor = Color.LightCyan
     End Sub
 
     Private Sub FrmCashFlow_Resize(sender As Object, e As EventArgs) Handles Me.Resize
@@ -343,8 +345,8 @@ Partial Public Class FrmCashFlow
         End Try
 
         ' The grid cell changes only after the commit succeeds. On error the Catch exits first,
-        ' leaving the cell as it was.
-        Grd1.Cell(RigaTemp, ColTemp).Text = Formatta(Grd1, CDbl(Grd1.Cell(RigaTemp, ColTemp).Text) + TextBoxImporto.Text, RigaTemp, ColTemp)
+        ' leaving the cell as it was. In the thousands view the amount is added in thousands.
+        Grd1.Cell(RigaTemp, ColTemp).Text = Formatta(Grd1, CDbl(Grd1.Cell(RigaTemp, ColTemp).Text) + CDbl(TextBoxImporto.Text) / IIf(CheckBox2.Checked, 1000, 1), RigaTemp, ColTemp)
         CalcolaTotali()
         VisualizzaAnalitica(RigaTemp, ColTemp, Mid(ComboBox1.Text, 1, 2), ComboBox2.Text, ComboBox4.Text, ComboBox5.Text)
     End Sub

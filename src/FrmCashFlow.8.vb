@@ -65,7 +65,7 @@ Partial Public Class FrmCashFlow
         ' 14:30:00 becomes 2024-03-05 14:30:00. Any other layout yields a wrong or invalid date.
         DataDB = "CONVERT(DATETIME, '" & Replace(Mid(d, 7, 4) & "-" & Mid(d, 4, 2) & "-" & Mid(d, 1, 2) & " " & Mid(d, 12, 8), "'", "''") & "', 102)"
 
-        SqlStr = "Select Top 1 AnnoFin from XX_Actual where FixDate = " & DataDB
+        SqlStr = "Select Top 1 AnnoFin from " & PFile & "Actual where FixDate = " & DataDB
         ' In ADODB, 3 and 1 are adOpenStatic and adLockReadOnly. RecNV must be closed before it is
         ' reopened.
         RecNV.Open(SqlStr, Db, 3, 1)
@@ -271,7 +271,7 @@ Partial Public Class FrmCashFlow
             Riga = RecS.Fields("Riga").Value
             If Riga <> 0 Then
                 ' The budget result goes into the single column right after the last actual month.
-                Grd1.Cell(Riga, UltimoMeseAct + 1).Text = FormattaX(Grd1, RecS.Fields("Importo").Value, Riga, Colonna)
+                Grd1.Cell(Riga, UltimoMeseAct + 1).Text = FormattaX(Grd1, RecS.Fields("Importo").Value, Riga, UltimoMeseAct + 1)
             End If
             RecS.MoveNext()
         End While
@@ -296,7 +296,7 @@ Partial Public Class FrmCashFlow
         SqlStr = SqlStr & "FROM ("
         SqlStr = SqlStr & "SELECT TmpTbl.Riga, '' as Gruppo, AnnoFin, MeseFin, SUM ( NuovoImporto * ( 1 + PercIVA / 100 )) AS Importo FROM "
         SqlStr = SqlStr & "(SELECT dbo." & PFile & "BCORettificato_New.* FROM dbo." & PFile & "BCORettificato_New "
-        SqlStr = SqlStr & "WHERE Importo <> 0  and FixDate = " & DataDB
+        SqlStr = SqlStr & "WHERE NuovoImporto <> 0  and FixDate = " & DataDB
         If Azienda <> "" Then
             SqlStr = SqlStr & " and dbo." & PFile & "BCORettificato_New.Azienda = '" & Azienda & "' "
         Else
@@ -416,7 +416,7 @@ Partial Public Class FrmCashFlow
             End If
             SqlStr = SqlStr & " Group by " & PFile & "Partite.Riga, " & PFile & "Partite.Gruppo, Year(Scadenza), Month(Scadenza) "
 
-            SqlStr = SqlStr & "UNION ALL Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(IVA) as Importo From " & PFile & "IVA where IVA <> 0 "
+            SqlStr = SqlStr & "UNION ALL Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(IVA) as Importo From " & PFile & "IVA where IVA <> 0 and FixDate = " & DataDB & " "
             If Azienda <> "" Then
                 SqlStr = SqlStr & " and Azienda = '" & Azienda & "' "
             Else
@@ -749,7 +749,7 @@ Partial Public Class FrmCashFlow
                 If IsNumeric(Grd1.Cell(32 + RigheGrd1, Colonna).Text) Then
                     Saldo = Saldo - CDbl(Grd1.Cell(32 + RigheGrd1, Colonna).Text)
                 End If
-                Grd1.Cell(39 + RigheGrd1, Colonna).Text = FormattaX(Grd1, Saldo, 39 + RigheGrd1, Colonna)
+                Grd1.Cell(39 + RigheGrd1, Colonna).Text = Formatta(Grd1, Saldo, 39 + RigheGrd1, Colonna)
             Next Colonna
 
             RSElenco.Close()
