@@ -316,3 +316,8 @@ INSERT INTO SeC_Suppliers (SupplierId, SupplierMail) VALUES
 
 INSERT INTO AA_AssociaConti (PdC, Gruppo, Riga, Banca) VALUES
  ('AC0408010001', '', 0, 1), ('AC0408010002', '', 0, 1), ('AC0408010003', '', 0, 1);
+
+-- Budget history already holding IE-001/CC01 (5,000): the start-up top-up adds only the missing
+-- job/cost-centre pairs of Briririo_Net's budget lines, each with budget 0.
+INSERT INTO CC_BudgetStorico_CC (Commessa, CentroDiCosto, Budget) VALUES
+ ('IE-001', 'CC01', 5000);

@@ -294,8 +294,11 @@ Partial Public Class FrmMDI
 
                 End Try
 
-                FTP_Dwl.Download("www.updates.example/download/update/AxInterop.AcroPDFLib.dll", "AxInterop.AcroPDFLib.dll", True)
-                FTP_Dwl.Download("www.updates.example/download/update/Interop.AcroPDFLib.dll", "Interop.AcroPDFLib.dll", True)
+                Try
+                    FTP_Dwl.Download("www.updates.example/download/update/AxInterop.AcroPDFLib.dll", "AxInterop.AcroPDFLib.dll", True)
+                    FTP_Dwl.Download("www.updates.example/download/update/Interop.AcroPDFLib.dll", "Interop.AcroPDFLib.dll", True)
+                Catch ex As Exception
+                End Try
 
                 Try
                     Rename(Application.StartupPath + "\USgo.exe", Application.StartupPath + "\FC.xxx")
@@ -308,7 +311,8 @@ Partial Public Class FrmMDI
                     Cursor.Current = Cursors.Default
                     MsgBox("Programma aggiornato. Il programma viene chiuso e riavviato automaticamente. ")
 
-                    Shell(Application.StartupPath + "\USgo.exe " + UserPGM + "," + PasswordPGM, 2)
+                    ' With "\" Mono runs the new program without its USgo.exe.config (binding redirects).
+                    Shell(Application.StartupPath + "/USgo.exe " + UserPGM + "," + PasswordPGM, 2)
                     End
                 Catch ex As Exception
                     Rename(Application.StartupPath + "\FC.xxx", Application.StartupPath + "\USgo.exe")

@@ -17,6 +17,8 @@ Partial Public Class FrmMDI
         Dim Result As String
 
         Result = ChiediData("Elenco delle partite aperte dal giorno ......")
+        ' Cancel gives "" and ends the job.
+        If Result = "" Then Exit Sub
         ' ChiediData returns dd/mm/yyyy, and the slices are reordered to year-month-day;
         ' "05/03/2021" gives '2021-03-05 00:00'.
         QryElenco = "Select XX_Partite.* from XX_Partite where TbModified >= CONVERT(DATETIME, '" & Format(Fix(Val(Mid(Result, 7, 4))), "0000") & "-" & Format(Fix(Val(Mid(Result, 4, 2))), "00") & "-" & Format(Fix(Val(Mid(Result, 1, 2))), "00") & " 00:00', 102) and Bloccata = 0"
@@ -170,8 +172,13 @@ lst_elenco:
         Dim DataAl As Date
         Dim Num As Long
 
-        DataDal = ChiediData("Estrai dalla data protocollo:")
-        DataAl = ChiediData("alla data protocollo:")
+        ' Cancel on either date gives "" and ends the job.
+        Dim Risposta As String = ChiediData("Estrai dalla data protocollo:")
+        If Risposta = "" Then Exit Sub
+        DataDal = Risposta
+        Risposta = ChiediData("alla data protocollo:")
+        If Risposta = "" Then Exit Sub
+        DataAl = Risposta
 
 lst_elenco:
         QryStr = "Select Id, Barcode, CliFor, TipoDocumento, Numero, Data, Protocollo, DataProtocollo from DW_Documenti where CodDocumento in ('FTA', 'FTE', 'FNS') and RIF_PAGAMENTO = '' and "
@@ -179,6 +186,8 @@ lst_elenco:
         ' documents dated DataAl are included.
         QryStr = QryStr & "DataProtocollo >= Convert(DateTime, '" & Format(DataDal, "MM-dd-yyyy") & " 00:00:00', 102) and DataProtocollo <= Convert(DateTime, '" & Format(DataAl, "MM-dd-yyyy") & " 23:59:59', 102) "
         QryStr = QryStr & "order by Barcode"
+        ' F5 in the list exports QryElenco.
+        QryElenco = QryStr
         RSElenco.Open(QryStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Frmelenco, "", Frmelenco.ListView1, "Righe incomplete partitari", 1000L, 1000L, False, Nothing, 0, False)
         Frmelenco.ShowDialog()

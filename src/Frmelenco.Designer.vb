@@ -45,6 +45,9 @@ Partial Class Frmelenco
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MinimizeBox = False
+        ' riempio_elenco sets the height to 22 px a row plus 40; below this a one-row list would
+        ' show only its header and scroll bar.
+        Me.MinimumSize = New System.Drawing.Size(300, 150)
         Me.Name = "Frmelenco"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
