@@ -321,3 +321,7 @@ INSERT INTO AA_AssociaConti (PdC, Gruppo, Riga, Banca) VALUES
 -- each of the 13 tables of the extraction has a row and the archive workbook a sheet for it.
 INSERT INTO XX_SaldiBancaMese_Fittizie (Azienda, PdC, Mese, Saldo, FixDate) VALUES
  ('IE', 'AC0408010001', 4, 1000, '2026-04-02 09:30:00');
+-- Budget history already holding IE-001/CC01 (5,000): the start-up top-up adds only the missing
+-- job/cost-centre pairs of Briririo_Net's budget lines, each with budget 0.
+INSERT INTO CC_BudgetStorico_CC (Commessa, CentroDiCosto, Budget) VALUES
+ ('IE-001', 'CC01', 5000);

@@ -515,9 +515,7 @@ Public Class CashFlowTests
         Return pagine
     End Function
 
-    ' Skipped until PrintForm saves the company logo where it can (issue 6): as it stands the page
-    ' routine loops on C:\windows\temp (PrintForm.3.vb:168-175). Passes with that mended.
-    <Fact(Skip:="PrintForm.3.vb:168-175 loops saving the logo to C:\windows\temp (issue 6)")>
+    <Fact>
     Sub Stampa_previews_the_grid_on_one_page_or_two()
         Rielabora()
         Assert.Equal(1, Anteprima())
