@@ -5,6 +5,7 @@ Imports System.Windows.Forms.Application
 
 Public Class Frm_ControlloScadenze
     Dim LoadingThread As Thread
+    Dim LoadingForm As Frm_ElaborazioneInCorso
     Private Sub Frm_ControlloScadenze_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         System.Windows.Forms.Application.DoEvents()
 
@@ -278,7 +279,12 @@ Public Class Frm_ControlloScadenze
             Rs.Fields(1).Value = 0
             Rs.Update()
             Rs.Close()
-            LoadingThread.Abort()
+            ' The waiting form is closed on its own thread: under Mono an aborted thread leaves its
+            ' window on screen and its modal loop unended, and this dialog then never closes.
+            Do While LoadingForm Is Nothing OrElse Not LoadingForm.IsHandleCreated
+                Thread.Sleep(10)
+            Loop
+            LoadingForm.Invoke(New MethodInvoker(AddressOf LoadingForm.Close))
 
         End If
 
@@ -295,9 +301,9 @@ Public Class Frm_ControlloScadenze
     ''' Shows the waiting form until it is closed, then ends its own thread.
     ''' </summary>
     Private Sub ShowLoading()
-        Dim loadingForm As New Frm_ElaborazioneInCorso()
-        loadingForm.ShowDialog()
-        loadingForm.Dispose()
+        LoadingForm = New Frm_ElaborazioneInCorso()
+        LoadingForm.ShowDialog()
+        LoadingForm.Dispose()
         LoadingThread.Abort(Nothing)
     End Sub
 
