@@ -8,8 +8,9 @@ Public Class Frm_NoteTesoreriaScadenze
     ''' </summary>
     Private Sub CmdRegistra_Click(sender As Object, e As EventArgs) Handles CmdRegistra.Click
         NoteTesoreriaTesto = Me.TextBoxNote.Text
-        ' Keeps only the first character of the "Codice - Descrizione" entry.
-        NoteTesoreriaTipologia = Me.ComboBox2.Text.Substring(0, 1)
+        ' Keeps only the first character of the "Codice - Descrizione" entry, none when no
+        ' tipologia is chosen.
+        NoteTesoreriaTipologia = Strings.Left(Me.ComboBox2.Text, 1)
         NoteTesoreriaRamo = Me.ComboBox1.Text
         Me.Close()
     End Sub

@@ -476,7 +476,7 @@ Partial Public Class Frm_Scadenze
         Stream1.Write(Rxx.Fields("PDF").Value)
 
         Try
-            Kill("c:\windows\temp\Tmp*.pdf")
+            Kill(Path.GetTempPath() & "Tmp*.pdf")
         Catch ex As Exception
 
         End Try
@@ -484,7 +484,7 @@ Partial Public Class Frm_Scadenze
 
         Do
             Try
-                Stream1.SaveToFile("C:\windows\temp\Tmp_" & Format(myTimeStamp, "000") & ".pdf", SaveOptionsEnum.adSaveCreateOverWrite)
+                Stream1.SaveToFile(Path.GetTempPath() & "Tmp_" & Format(myTimeStamp, "000") & ".pdf", SaveOptionsEnum.adSaveCreateOverWrite)
             Catch ex As Exception
                 myTimeStamp = myTimeStamp + 1
                 Continue Do
@@ -495,7 +495,7 @@ Partial Public Class Frm_Scadenze
         Rxx.Close()
         Stream1 = Nothing
 
-        Process.Start("C:\windows\temp\Tmp_" & Format(myTimeStamp, "000") & ".pdf")
+        Process.Start(Path.GetTempPath() & "Tmp_" & Format(myTimeStamp, "000") & ".pdf")
     End Sub
 
     Private Sub Grd1_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Grd1.GotFocus

@@ -193,7 +193,7 @@ Partial Public Class Frm_Scadenze
                 Qry = Qry & " and Azienda = '" & Replace(Mid(ComboBox1.Text, 1, 2), "'", "''") & "' "
             End If
         Else
-            Qry = "Select sc.Codice as Id, tipocontratto.Descrizione as TipoContratto, aziende.Descrizione as Società, CliFor, RagSocSoggetto as Soggetto, Scadenza, DateAdd(day, -GG_Preavviso, Scadenza) as LimitePreavviso, Rinnovato, ContrattoChiuso, Oggetto, GG_Preavviso, UfficioCompetente, NoteTesoreria, NoteTesoreriaTipologia, NoteTesoreriaRamo "
+            Qry = "Select sc.Codice as Id, tipocontratto.Descrizione as TipoContratto, aziende.Descrizione as Società, CliFor, RagSocSoggetto as Soggetto, DataContratto, Scadenza, DateAdd(day, -GG_Preavviso, Scadenza) as LimitePreavviso, Rinnovato, ContrattoChiuso, Oggetto, GG_Preavviso, UfficioCompetente, NoteTesoreria, NoteTesoreriaTipologia, NoteTesoreriaRamo "
 
             Qry = Qry & "from SC_Scadenze as sc JOIN SC_TipoContratto as tipocontratto on TipoContratto = codiceTipoContratto JOIN AA_Aziende as aziende on Azienda = aziende.Codice "
             If Trim(ComboBox1.Text) = "" Then

@@ -75,6 +75,7 @@ Partial Public Class Frm_Scadenze
     Private Sub TxtCerca_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
         If Asc(e.KeyChar) = 13 Then
             e.Handled = True
+            NuovoRecord = False
             CercaRecord()
         End If
     End Sub
@@ -85,7 +86,7 @@ Partial Public Class Frm_Scadenze
             Nuovo()
         End If
         If TxtCerca.Visible = True And e.KeyCode = Keys.F4 Then TxtCerca.Focus()
-        If CmdCancella.Visible = True And e.KeyCode = Keys.F3 Then Cancella()
+        If CmdCancella.Visible = True And CmdCancella.Enabled And e.KeyCode = Keys.F3 Then Cancella() : RiempiLista(1)
         If CmdRinuncia.Visible = True And e.KeyCode = Keys.F7 Then Rinuncia()
         If CmdRinuncia.Visible = True And e.KeyCode = Keys.Escape Then Rinuncia()
         If CmdRegistra.Visible = True And e.KeyCode = Keys.F9 Then Registra()
@@ -111,6 +112,7 @@ Partial Public Class Frm_Scadenze
 
         Rs = New ADODB.Recordset
         Rx = New ADODB.Recordset
+        Rxx = New ADODB.Recordset
         If ScadenzeReadOnly Then
             CmdCancella.Enabled = False
             CmdCancellaPDF.Enabled = False
@@ -222,7 +224,7 @@ Partial Public Class Frm_Scadenze
         If Tipo = 2 Then
             Sql = Sql & " and tipocontratto.Assicurazione = 1 and ContrattoChiuso = 0 "
             If ComboBox4.Text <> "" Then 'filtro mese scadenza
-                Sql = Sql & " and Month(Scadenza) = " & ComboBox4.SelectedIndex & " and Year(Scadenza) = " & NumericUpDown1.Value
+                Sql = Sql & " and Month(Scadenza) = " & ComboBox4.SelectedIndex + 1 & " and Year(Scadenza) = " & NumericUpDown1.Value
             End If
         End If
 
@@ -402,7 +404,7 @@ Partial Public Class Frm_Scadenze
         If Not Rx.EOF Then
             Label11.Text = Rx.Fields("Address").Value
             Label12.Text = Rx.Fields("City").Value
-            Label13.Text = "Cod.Fisc." & Rx.Fields("TaxIdNumber").Value & " - P.IVA " & Rx.Fields("FiscalCode").Value
+            Label13.Text = "Cod.Fisc." & Rx.Fields("FiscalCode").Value & " - P.IVA " & Rx.Fields("TaxIdNumber").Value
         Else
             Label11.Text = ""
             Label12.Text = ""
@@ -437,7 +439,7 @@ Partial Public Class Frm_Scadenze
             Sql = "Select descrizione, '' as valore from SC_TipoContrattoDettagli where codiceContratto = " & Val(TextBoxTipoContratto.Text)
             Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             If Not Rxx.EOF Then
-                Call SvuotaGriglia()
+                Call SvuotaGrigliaInNuovo()
                 Call riempiGriglia()
 
             End If

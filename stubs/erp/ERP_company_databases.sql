@@ -418,3 +418,8 @@ INSERT INTO PBM_Net.MA_PyblsRcvbls (PymtSchedId, LogNo, CustSuppType, CustSupp, 
 INSERT INTO PBM_Net.MA_PyblsRcvblsDetails (PymtSchedId, InstallmentNo, InstallmentType, CustSuppType, CustSupp, JournalEntryId, OpeningDate, InstallmentDate, ClosingType, PaymentTerm, DebitCreditSign, Amount, PayableAmountInBaseCurr) VALUES
  (3001, 1, 5505024, 3211265, 'MP0007', 0, '2026-12-01', '2026-12-01', 6946816, 2686982, 4980737, 150, 150),
  (3002, 1, 5505025, 3211265, 'MP0012', 0, '2026-12-01', '2026-12-01', 6946816, 2686982, 4980737,  80,  80);
+
+-- A customer of Briririo whose fiscal code differs from its VAT number (a sole trader), so the
+-- contract card can be checked to show each under its own label.
+INSERT INTO Briririo_Net.MA_CustSupp (CustSuppType, CustSupp, CompanyName, Address, City, ZipCode, County, TaxIdNumber, FiscalCode) VALUES
+ (3211264, '10003', 'Studio Tecnico Rossi Mario', 'Via Garibaldi 1', 'Cagliari', '09124', 'CA', '01987650921', 'RSSMRA70A01B354K');
