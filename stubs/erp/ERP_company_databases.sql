@@ -429,3 +429,7 @@ ALTER TABLE PBM_Net.MA_ChartOfAccounts ADD BalanceSheet CHAR(1) NOT NULL DEFAULT
 UPDATE Briririo_Net.MA_ChartOfAccounts SET BalanceSheet = '1' WHERE Account NOT LIKE 'CB%' AND Account NOT LIKE 'RV%';
 UPDATE MINERA_Net.MA_ChartOfAccounts SET BalanceSheet = '1' WHERE Account NOT LIKE 'CB%' AND Account NOT LIKE 'RV%';
 UPDATE PBM_Net.MA_ChartOfAccounts SET BalanceSheet = '1' WHERE Account NOT LIKE 'CB%' AND Account NOT LIKE 'RV%';
+-- A customer of Briririo whose fiscal code differs from its VAT number (a sole trader), so the
+-- contract card can be checked to show each under its own label.
+INSERT INTO Briririo_Net.MA_CustSupp (CustSuppType, CustSupp, CompanyName, Address, City, ZipCode, County, TaxIdNumber, FiscalCode) VALUES
+ (3211264, '10003', 'Studio Tecnico Rossi Mario', 'Via Garibaldi 1', 'Cagliari', '09124', 'CA', '01987650921', 'RSSMRA70A01B354K');
