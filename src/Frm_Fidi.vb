@@ -16,7 +16,8 @@ Public Class Frm_Fidi
         For i As Integer = 2018 To 2030
             ComboBox2.Items.Add(i)
         Next i
-        ' Setting the year raises TextChanged, which loads the list and sets up the grid headers.
+        ' Setting the year selects it and raises SelectedIndexChanged (a DropDownList raises no TextChanged on
+        ' Mono), which loads the list and sets up the grid headers.
         ComboBox2.Text = Year(Now)
 
         TextBox1.Tag = "3,20,0,S,PdC,true"
@@ -111,7 +112,8 @@ Public Class Frm_Fidi
 
             Cursor.Current = Cursors.Default
             ' Exit Sub skips the list refresh and leaves the group enabled, so the entry can be
-            ' corrected and saved again.
+            ' corrected and saved again (RS, left open by a failure after its Open, is closed).
+            If RS.State <> 0 Then RS.Close()
             Db.RollbackTrans()
             MsgBox(ErrorToString())
             Exit Sub
@@ -213,7 +215,7 @@ Public Class Frm_Fidi
 
     End Sub
 
-    Private Sub ComboBox2_TextChanged(sender As Object, e As EventArgs) Handles ComboBox2.TextChanged
+    Private Sub ComboBox2_TextChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
 
         QryElenco = "SELECT * from AA_Fidi WHERE Anno = " & Val(ComboBox2.Text) & " ORDER BY Anno, Azienda, PdC"
         RSElenco.Open(QryElenco, Db, 3, 1)
