@@ -30,8 +30,7 @@ Partial Public Class PrintForm
             e.Graphics.ReleaseHdc(hdc)
         End Try
         ' Hundredths of an inch, as the other lists: the landscape A4 sheet is 1169 x 827.
-        e.Graphics.PageUnit = GraphicsUnit.Inch
-        e.Graphics.PageScale = 0.01
+        CentesimiDiPollice(e.Graphics)
         e.Graphics.TranslateTransform(-margin.Left, -margin.Top)
 
         NCol = Math.Min(RS.Fields.Count, 50)
