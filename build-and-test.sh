@@ -9,4 +9,6 @@ for s in stubs/servers/hosts.sh stubs/servers/smtp.sh stubs/servers/ftp.sh stubs
   [ -x "$s" ] && "$s" start
 done
 dotnet build src/WindowsApplication1.vbproj -nologo -v q
+# Mono's file dialogs open in the last folder used or in the Desktop, and stop on one that is missing.
+mkdir -p "$HOME/Desktop"
 xvfb-run -a dotnet test tests/WindowsApplication1.Tests.vbproj -nologo

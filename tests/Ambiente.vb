@@ -33,31 +33,47 @@ Module Ambiente
 
     ' Runs azione while a timer plays the user: each tick hands the topmost open form to risposta,
     ' which fills it in and presses its buttons. Message boxes keep their text and are answered Yes
-    ' (No when si is False) where they ask, closed otherwise. Each answer is posted to the form's
-    ' message loop, so that a modal window it opens gets answered too. The "working" window shown
-    ' from its own thread is left alone.
+    ' (No when si is False) where they ask, closed otherwise.
     Function ComeUtente(ByVal azione As Action, ByVal risposta As Action(Of Form), Optional ByVal si As Boolean = False) As List(Of String)
         Dim messaggi As New List(Of String)
-        Dim inAttesa As Boolean
+        Gioca(azione,
+            Sub(f)
+                If f.GetType().Name.Contains("MessageBox") Then
+                    messaggi.Add(TestoDi(f))
+                    Dim tasto = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = If(si, "Yes", "No"))
+                    If tasto IsNot Nothing Then tasto.PerformClick() Else f.Close()
+                Else
+                    risposta(f)
+                End If
+            End Sub)
+        Return messaggi
+    End Function
+
+    ' Runs azione while a timer hands the topmost open form, message boxes too, to gestisci. Each
+    ' hand-over is posted to the form's message loop, so that a modal window it opens gets its turn
+    ' too; one that its window dropped (a window that went away first) is given up after two
+    ' seconds. The "working" window shown from its own thread is left alone.
+    Sub Gioca(ByVal azione As Action, ByVal gestisci As Action(Of Form))
+        Dim inAttesa, ultima As Integer
+        Dim postata As DateTime
         Dim t As New Timer With {.Interval = 250}
         AddHandler t.Tick,
             Sub()
-                If inAttesa Then Exit Sub
-                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not TypeOf x Is Frm_ElaborazioneInCorso).ToList()
-                If aperte.Count = 0 Then Exit Sub
-                Dim f = aperte.Last()
-                inAttesa = True
-                f.BeginInvoke(New Action(
-                    Sub()
-                        inAttesa = False
-                        If f.GetType().Name.Contains("MessageBox") Then
-                            messaggi.Add(TestoDi(f))
-                            Dim tasto = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = If(si, "Yes", "No"))
-                            If tasto IsNot Nothing Then tasto.PerformClick() Else f.Close()
-                        Else
-                            risposta(f)
-                        End If
-                    End Sub))
+                If inAttesa <> 0 AndAlso (Now - postata).TotalSeconds < 2 Then Exit Sub
+                Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso Not TypeOf x Is Frm_ElaborazioneInCorso)
+                If f Is Nothing Then Exit Sub
+                ultima += 1 : inAttesa = ultima : postata = Now
+                Dim questa = ultima
+                Try
+                    f.BeginInvoke(New Action(
+                        Sub()
+                            If inAttesa <> questa Then Exit Sub
+                            inAttesa = 0
+                            gestisci(f)
+                        End Sub))
+                Catch ex As InvalidOperationException
+                    inAttesa = 0
+                End Try
             End Sub
         t.Start()
         Try
@@ -66,11 +82,10 @@ Module Ambiente
             t.Stop()
             t.Dispose()
         End Try
-        Return messaggi
-    End Function
+    End Sub
 
     ' The caption and the text a message box shows (Mono keeps the text in a field of the form).
-    Private Function TestoDi(ByVal f As Form) As String
+    Function TestoDi(ByVal f As Form) As String
         Dim testi = f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
             Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(f)))
         Return f.Text & ": " & String.Join(" ", testi)

@@ -15,43 +15,13 @@ Public Class DeadlinesTests
 
     ' ------------------------------------------------------------------------------------ helpers
 
-    ' Runs azione while a timer plays the user: a message box is answered with the button named
-    ' risposta (its only button when it has no such one) and its text kept; any other window on top
-    ' goes to finestra, which fills it in and presses its buttons.
+    ' Ambiente.ComeUtente: a message box is answered with the button named risposta ("Yes" or
+    ' "No") and its text kept; any other window on top goes to finestra, which fills it in and
+    ' presses its buttons.
     Private Function Utente(ByVal azione As Action, Optional ByVal finestra As Action(Of Form) = Nothing, Optional ByVal risposta As String = "Yes") As List(Of String)
-        Dim messaggi As New List(Of String)
-        Dim inAttesa As Boolean
-        Dim t As New Timer With {.Interval = 250}
-        AddHandler t.Tick,
-            Sub()
-                If inAttesa Then Exit Sub
-                Dim aperte = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
-                If aperte.Count = 0 Then Exit Sub
-                Dim f = aperte.Last()
-                inAttesa = True
-                f.BeginInvoke(New Action(
-                    Sub()
-                        inAttesa = False
-                        If f.GetType().Name.Contains("MessageBox") Then
-                            Dim testi = f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).
-                                Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(f)))
-                            messaggi.Add(f.Text & ": " & String.Join(" ", testi))
-                            Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text = risposta)
-                            If b Is Nothing Then b = f.Controls.OfType(Of Button)().First()
-                            b.PerformClick()
-                        ElseIf finestra IsNot Nothing Then
-                            finestra(f)
-                        End If
-                    End Sub))
-            End Sub
-        t.Start()
-        Try
-            azione()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-        Return messaggi
+        If finestra Is Nothing Then finestra = Sub(f)
+                                               End Sub
+        Return ComeUtente(azione, finestra, risposta = "Yes")
     End Function
 
     ' A private handler or routine of a form, run as the form runs it.

@@ -273,7 +273,7 @@ Public Class MainWindowTests
                       ElseIf InputBoxAperto(f) Then
                           Scrivi(f, "42")
                       ElseIf Messaggio(f) Then
-                          conferme.Add(TestoMessaggio(f))
+                          conferme.Add(TestoDi(f))
                           Premi(f, "Yes")
                       End If
                   End Sub)
@@ -404,40 +404,16 @@ Public Class MainWindowTests
     ' too (to press Yes or No); their texts are returned.
     Private Function Gioca(ByVal azione As Action, ByVal risposta As Action(Of Form)) As List(Of String)
         Dim messaggi As New List(Of String)
-        Dim inAttesa As Boolean
-        Dim t As New Timer With {.Interval = 250}
-        AddHandler t.Tick,
-            Sub()
-                If inAttesa Then Exit Sub
-                Dim f = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).LastOrDefault()
-                If f Is Nothing Then Exit Sub
-                inAttesa = True
-                f.BeginInvoke(New Action(
-                    Sub()
-                        inAttesa = False
-                        If Messaggio(f) AndAlso Not messaggi.Contains(TestoMessaggio(f)) Then messaggi.Add(TestoMessaggio(f))
-                        risposta(f)
-                    End Sub))
-            End Sub
-        t.Start()
-        Try
-            azione()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
+        Ambiente.Gioca(azione,
+            Sub(f)
+                If Messaggio(f) AndAlso Not messaggi.Contains(TestoDi(f)) Then messaggi.Add(TestoDi(f))
+                risposta(f)
+            End Sub)
         Return messaggi
     End Function
 
     Private Shared Function Messaggio(ByVal f As Form) As Boolean
         Return f.GetType().Name.Contains("MessageBox")
-    End Function
-
-    ' The caption and the text of a message box (Mono keeps the text in a field of the form).
-    Private Shared Function TestoMessaggio(ByVal f As Form) As String
-        Dim testi = f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-            Where(Function(c) c.FieldType Is GetType(String)).Select(Function(c) CStr(c.GetValue(f)))
-        Return f.Text & ": " & String.Join(" ", testi)
     End Function
 
     ' Mono's InputBox is a plain Form with a text box (ChiediData's window has a date instead).

@@ -37,34 +37,6 @@ Public Class MaintenanceTests
         Return lv.Items(riga).SubItems(Colonna(lv, campo)).Text
     End Function
 
-    ' Like ComeUtente, but a question box is answered Yes.
-    Private Shared Function ConfermandoSi(ByVal azione As Action) As List(Of String)
-        Dim testi As New List(Of String)
-        Dim t As New Timer With {.Interval = 250}
-        AddHandler t.Tick,
-            Sub()
-                Dim f = Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).LastOrDefault()
-                If f Is Nothing OrElse Not f.GetType().Name.Contains("MessageBox") Then Exit Sub
-                t.Stop()
-                f.BeginInvoke(New Action(
-                    Sub()
-                        Dim si = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.Yes OrElse
-                                                                                      {"Yes", "Sì", "Si"}.Contains(b.Text.Replace("&", "")))
-                        testi.Add(f.Text)
-                        If si IsNot Nothing Then si.PerformClick() Else f.Close()
-                        t.Start()
-                    End Sub))
-            End Sub
-        t.Start()
-        Try
-            azione()
-        Finally
-            t.Stop()
-            t.Dispose()
-        End Try
-        Return testi
-    End Function
-
     ' Answers the Mago dialog: the values given (Nothing leaves a field as shown), then Registra.
     ' What it showed is kept in visto: title, then the fields.
     Private Shared Function Mago(ByVal azione As Action, ByVal valori As Dictionary(Of String, String), ByVal visto As List(Of String)) As List(Of String)
@@ -235,7 +207,8 @@ Public Class MaintenanceTests
             Assert.Contains(no, Function(m) m.Contains("cancellare la riga"))
             Assert.Equal(2, f.ListView2.Items.Count)
             Seleziona(f.ListView2, "IdAcconto", "5")
-            ConfermandoSi(Sub() f.CmdCancella.PerformClick())
+            ComeUtente(Sub() f.CmdCancella.PerformClick(), Sub(x)
+                                                                End Sub, True)
             Assert.Equal(0L, CLng(Valore("Select Count(*) from AA_Acconti where IdAcconto = 5")))
             Assert.Equal(1L, CLng(Valore("Select Count(*) from AA_Acconti")))
             Assert.Equal(1, f.ListView2.Items.Count)
@@ -336,7 +309,8 @@ Public Class MaintenanceTests
         Dim f = ApriRegFineMese("IE")
         Try
             Seleziona(f.ListView2, "Id", "7")
-            ConfermandoSi(Sub() f.CmdCancella.PerformClick())
+            ComeUtente(Sub() f.CmdCancella.PerformClick(), Sub(x)
+                                                                End Sub, True)
             Assert.Equal(0L, CLng(Valore("Select Count(*) from AA_RegFineMese where Id = 7")))
             Assert.Equal(2L, CLng(Valore("Select Count(*) from AA_RegFineMese")))
             Assert.Equal(1, f.ListView2.Items.Count)
@@ -604,7 +578,7 @@ Public Class MaintenanceTests
 #Region "Frm_Fidi"
 
     ' Opens Gestione fidi from the Cashflow menu and runs azione on it while it is shown.
-    Private Shared Function Fidi(ByVal azione As Action(Of Frm_Fidi)) As List(Of String)
+    Private Shared Function Fidi(ByVal azione As Action(Of Frm_Fidi), Optional ByVal si As Boolean = False) As List(Of String)
         Dim fatto As Boolean
         Dim errore As Exception = Nothing
         Dim messaggi = ComeUtente(Sub() Forms.FrmMDI.ToolStripMenuItem8.PerformClick(),
@@ -620,7 +594,7 @@ Public Class MaintenanceTests
                     End Try
                 End If
                 fi.Close()
-            End Sub)
+            End Sub, si)
         Forms.Frm_Fidi = Nothing
         If errore IsNot Nothing Then Throw New Exception("Frm_Fidi", errore)
         Return messaggi
@@ -712,6 +686,27 @@ Public Class MaintenanceTests
             Assert.Equal(241000.0, CDbl(Valore(sql)))
         Finally
             Db.Execute("Update AA_Fidi set Maggio = 20000 where Azienda = 'IE' and Anno = 2026")
+        End Try
+    End Sub
+
+    <Fact>
+    Sub Cancella_deletes_the_credit_line_opened_only_once_confirmed()
+        Dim righe As New List(Of Integer)
+        Dim sql = "Select Count(*) from AA_Fidi where Azienda = 'US' and Anno = 2025"
+        Try
+            For Each conferma In {False, True}
+                Fidi(Sub(f)
+                         f.ComboBox2.Text = "2025"
+                         Seleziona(f.ListView1, "Azienda", "US")
+                         f.grigliadclick()
+                         f.CmdCancella.PerformClick()
+                         righe.Add(f.ListView1.Items.Count)
+                         righe.Add(CInt(Valore(sql)))
+                     End Sub, conferma)
+            Next
+            Assert.Equal({2, 1, 1, 0}, righe)
+        Finally
+            If CInt(Valore(sql)) = 0 Then Db.Execute("Insert INTO AA_Fidi Values ('US', 'AC0408010002', 30000,30000,30000,30000,30000,30000,30000,30000,30000,30000,30000,30000, 2025)")
         End Try
     End Sub
 

@@ -45,7 +45,7 @@ case "${1:-start}" in
       --sql-mode=NO_BACKSLASH_ESCAPES,NO_ENGINE_SUBSTITUTION --skip-log-bin >/dev/null 2>&1 &
     for i in $(seq 60); do running && break; sleep 0.5; done
     running || { cat "$data/error.log"; exit 1; }
-    [ $fresh = 1 ] && load
+    if [ $fresh = 1 ]; then load; fi
     ;;
   reload)
     "$0" start
