@@ -61,20 +61,20 @@ Namespace ADODB
 
         ''' <summary>Value converted to the parameter's ADO type.</summary>
         Friend Function Converted() As Object
-            If Value Is Nothing OrElse IsDBNull(Value) Then Return DBNull.Value
+            Dim t As System.Type = Nothing
             Select Case Type
                 Case DataTypeEnum.adChar, DataTypeEnum.adVarChar, DataTypeEnum.adLongVarChar, DataTypeEnum.adWChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar, DataTypeEnum.adBSTR
-                    Return CStr(Value)
-                Case DataTypeEnum.adDouble : Return CDbl(Value)
-                Case DataTypeEnum.adSingle : Return CSng(Value)
-                Case DataTypeEnum.adInteger : Return CInt(Value)
-                Case DataTypeEnum.adSmallInt, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt : Return CShort(Value)
-                Case DataTypeEnum.adBigInt : Return CLng(Value)
-                Case DataTypeEnum.adCurrency, DataTypeEnum.adDecimal, DataTypeEnum.adNumeric : Return CDec(Value)
-                Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp : Return CDate(Value)
-                Case DataTypeEnum.adBoolean : Return CBool(Value)
+                    t = GetType(String)
+                Case DataTypeEnum.adDouble : t = GetType(Double)
+                Case DataTypeEnum.adSingle : t = GetType(Single)
+                Case DataTypeEnum.adInteger : t = GetType(Integer)
+                Case DataTypeEnum.adSmallInt, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt : t = GetType(Short)
+                Case DataTypeEnum.adBigInt : t = GetType(Long)
+                Case DataTypeEnum.adCurrency, DataTypeEnum.adDecimal, DataTypeEnum.adNumeric : t = GetType(Decimal)
+                Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp : t = GetType(Date)
+                Case DataTypeEnum.adBoolean : t = GetType(Boolean)
             End Select
-            Return Value
+            Return Field.CoerceTo(Value, t)
         End Function
     End Class
 

@@ -423,22 +423,27 @@ Namespace ADODB
             End Set
         End Property
 
-        ''' <summary>v converted to the column's type, the way a VB variant converts (strings by the current culture).</summary>
+        ''' <summary>v converted to the column's type.</summary>
         Friend Function Coerce(v As Object) As Object
+            Return CoerceTo(v, NetType)
+        End Function
+
+        ''' <summary>v converted to t, the way a VB variant converts (strings by the current culture); Nothing or DBNull gives DBNull, no t leaves v as it is.</summary>
+        Friend Shared Function CoerceTo(v As Object, t As Type) As Object
             If v Is Nothing OrElse IsDBNull(v) Then Return DBNull.Value
-            If NetType Is Nothing OrElse NetType Is GetType(Object) OrElse NetType.IsInstanceOfType(v) Then Return v
-            If NetType Is GetType(Byte()) Then Return CType(v, Byte())
-            If NetType Is GetType(Boolean) Then Return CBool(v)
-            If NetType Is GetType(String) Then Return CStr(v)
-            If NetType Is GetType(Date) Then Return CDate(v)
-            If NetType Is GetType(Decimal) Then Return CDec(v)
-            If NetType Is GetType(Double) Then Return CDbl(v)
-            If NetType Is GetType(Single) Then Return CSng(v)
-            If NetType Is GetType(Long) Then Return CLng(v)
-            If NetType Is GetType(Integer) Then Return CInt(v)
-            If NetType Is GetType(Short) Then Return CShort(v)
-            If NetType Is GetType(Byte) Then Return CByte(v)
-            Return Convert.ChangeType(v, NetType)
+            If t Is Nothing OrElse t Is GetType(Object) OrElse t.IsInstanceOfType(v) Then Return v
+            If t Is GetType(Byte()) Then Return CType(v, Byte())
+            If t Is GetType(Boolean) Then Return CBool(v)
+            If t Is GetType(String) Then Return CStr(v)
+            If t Is GetType(Date) Then Return CDate(v)
+            If t Is GetType(Decimal) Then Return CDec(v)
+            If t Is GetType(Double) Then Return CDbl(v)
+            If t Is GetType(Single) Then Return CSng(v)
+            If t Is GetType(Long) Then Return CLng(v)
+            If t Is GetType(Integer) Then Return CInt(v)
+            If t Is GetType(Short) Then Return CShort(v)
+            If t Is GetType(Byte) Then Return CByte(v)
+            Return Convert.ChangeType(v, t)
         End Function
     End Class
 

@@ -529,8 +529,9 @@ Namespace BaiqiSoft.GridControl
             g.FillRectangle(SystemBrushes.Window, ClientRectangle)
             g.SetClip(a)
             Dim gridPen As New Pen(Color.FromArgb(208, 215, 229))
-            For Each sr In ShownRows()
-                For Each sc In ShownCols()
+            Dim rows = ShownRows(), cols = ShownCols()
+            For Each sr In rows
+                For Each sc In cols
                     PaintCell(g, sr(0), sc(0), New Rectangle(sc(1), sr(1), sc(2), sr(2)), gridPen)
                 Next
             Next
@@ -538,8 +539,8 @@ Namespace BaiqiSoft.GridControl
             If m_FocusRect <> FocusRectMode.None AndAlso CellAt(m_CurRow, m_CurCol) IsNot Nothing AndAlso m_CurRow > 0 Then
                 Dim rc = CellRect(m_CurRow, m_CurCol)
                 If m_FocusRect = FocusRectMode.Row Then
-                    Dim sr = ShownRows().FirstOrDefault(Function(v) v(0) = m_CurRow)
-                    rc = If(sr Is Nothing, Rectangle.Empty, New Rectangle(a.Left, sr(1), ShownCols().Sum(Function(v) v(2)), sr(2)))
+                    Dim sr = rows.FirstOrDefault(Function(v) v(0) = m_CurRow)
+                    rc = If(sr Is Nothing, Rectangle.Empty, New Rectangle(a.Left, sr(1), cols.Sum(Function(v) v(2)), sr(2)))
                 End If
                 If Not rc.IsEmpty Then
                     Using p As New Pen(SystemColors.Highlight, 2)
