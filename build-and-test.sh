@@ -5,9 +5,8 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all LANG=it_IT.UTF-8
 stubs/servers/mariadb.sh reload
-for s in stubs/servers/hosts.sh stubs/servers/smtp.sh stubs/servers/ftp.sh stubs/servers/printer.sh; do
-  [ -x "$s" ] && "$s" start
-done
+stubs/servers/hosts.sh
+for s in smtp ftp printer; do stubs/servers/$s.sh start; done
 dotnet build src/WindowsApplication1.vbproj -nologo -v q
 # Mono's file dialogs open in the last folder used or in the Desktop, and stop on one that is missing.
 mkdir -p "$HOME/Desktop"
