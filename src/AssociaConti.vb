@@ -37,7 +37,7 @@ Public Class AssociaConti
         ListView1.BeginUpdate()
         ListView1.Items.Clear()
         Try
-            Rs.Open(Comando(Sql, Trim(TextBoxConto.Text) & "%", "%" & Trim(TextBoxDescrizione.Text) & "%"), Type.Missing, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Rs.Open(NuovoComando(Sql, Trim(TextBoxConto.Text) & "%", "%" & Trim(TextBoxDescrizione.Text) & "%"), Type.Missing, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             Do While Not Rs.EOF
                 Voce = ListView1.Items.Add(Testo(Rs.Fields("PdC").Value))
                 Voce.SubItems.Add(Testo(Rs.Fields("DescrizioneConto").Value))
@@ -98,17 +98,16 @@ Public Class AssociaConti
         Dim Banca As Integer = IIf(CheckBoxBanca.Checked, 1, 0)
 
         Try
-            Dim Rs As New ADODB.Recordset
+            Dim Rs As ADODB.Recordset
             Dim Esiste As Boolean
-            Rs.Open(Comando("Select Count(*) as N from AA_AssociaConti where PdC = ?", Conto), Type.Missing, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Rs = ApriConParametri("Select Count(*) as N from AA_AssociaConti where PdC = ?", Conto)
             Esiste = (Numero(Rs.Fields("N").Value) > 0)
             Rs.Close()
 
-            Dim RecAff As Object = Nothing
             If Esiste Then
-                Comando("Update AA_AssociaConti Set Gruppo = ?, Riga = ?, Banca = ? where PdC = ?", Gruppo, Riga, Banca, Conto).Execute(RecAff)
+                EseguiConParametri("Update AA_AssociaConti Set Gruppo = ?, Riga = ?, Banca = ? where PdC = ?", Gruppo, Riga, Banca, Conto)
             Else
-                Comando("Insert into AA_AssociaConti (PdC, Gruppo, Riga, Banca) Values (?, ?, ?, ?)", Conto, Gruppo, Riga, Banca).Execute(RecAff)
+                EseguiConParametri("Insert into AA_AssociaConti (PdC, Gruppo, Riga, Banca) Values (?, ?, ?, ?)", Conto, Gruppo, Riga, Banca)
             End If
         Catch ex As Exception
             MsgBox("Impossibile salvare l'associazione: " & ex.Message, MsgBoxStyle.Critical, Me.Text)
@@ -133,22 +132,6 @@ Public Class AssociaConti
     Private Sub CmdFine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFine.Click
         Me.Close()
     End Sub
-
-    ''' <summary>An ADODB.Command on Db whose ? markers take Valori in order.</summary>
-    Private Function Comando(ByVal Sql As String, ByVal ParamArray Valori() As Object) As ADODB.Command
-        Dim Cmd As New ADODB.Command
-        Cmd.ActiveConnection = Db
-        Cmd.CommandText = Sql
-        For Each Valore As Object In Valori
-            If TypeOf Valore Is String Then
-                ' A zero size is refused for variable-length parameters, hence at least 1.
-                Cmd.Parameters.Append(Cmd.CreateParameter("", DataTypeEnum.adVarWChar, ParameterDirectionEnum.adParamInput, Math.Max(1, Len(Valore)), Valore))
-            Else
-                Cmd.Parameters.Append(Cmd.CreateParameter("", DataTypeEnum.adInteger, ParameterDirectionEnum.adParamInput, 0, CInt(Valore)))
-            End If
-        Next
-        Return Cmd
-    End Function
 
     Private Shared Function Testo(ByVal Valore As Object) As String
         If Valore Is Nothing OrElse IsDBNull(Valore) Then Return ""
