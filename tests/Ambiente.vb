@@ -32,9 +32,9 @@ Module Ambiente
     End Function
 
     ' Runs azione while a timer plays the user: each tick hands the topmost open form to risposta,
-    ' which fills it in and presses its buttons. Message boxes keep their text and are answered Yes
-    ' (No when si is False) where they ask, closed otherwise.
-    Function ComeUtente(ByVal azione As Action, ByVal risposta As Action(Of Form), Optional ByVal si As Boolean = False) As List(Of String)
+    ' which fills it in and presses its buttons (none when risposta is Nothing). Message boxes keep
+    ' their text and are answered Yes (No when si is False) where they ask, closed otherwise.
+    Function ComeUtente(ByVal azione As Action, Optional ByVal risposta As Action(Of Form) = Nothing, Optional ByVal si As Boolean = False) As List(Of String)
         Dim messaggi As New List(Of String)
         Gioca(azione,
             Sub(f)
@@ -42,7 +42,7 @@ Module Ambiente
                     messaggi.Add(TestoDi(f))
                     Dim tasto = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = If(si, "Yes", "No"))
                     If tasto IsNot Nothing Then tasto.PerformClick() Else f.Close()
-                Else
+                ElseIf risposta IsNot Nothing Then
                     risposta(f)
                 End If
             End Sub)
@@ -83,6 +83,11 @@ Module Ambiente
             t.Dispose()
         End Try
     End Sub
+
+    ' A handler or routine of a form, private ones too, run as the form runs it.
+    Function Chiama(ByVal f As Object, ByVal metodo As String, ParamArray args() As Object) As Object
+        Return f.GetType().GetMethod(metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(f, args)
+    End Function
 
     ' The caption and the text a message box shows (Mono keeps the text in a field of the form).
     Function TestoDi(ByVal f As Form) As String

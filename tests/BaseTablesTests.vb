@@ -68,13 +68,8 @@ Public Class BaseTablesTests
         Return messaggi
     End Function
 
-    ' A private handler of a form, called as its event would call it.
-    Private Shared Sub Evento(ByVal f As Object, ByVal nome As String, ByVal sender As Object, ByVal e As EventArgs)
-        f.GetType().GetMethod(nome, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {sender, e})
-    End Sub
-
     Private Shared Sub Invio(ByVal f As Object, ByVal nome As String, ByVal sender As Object)
-        Evento(f, nome, sender, New KeyPressEventArgs(ChrW(13)))
+        Chiama(f, nome, sender, New KeyPressEventArgs(ChrW(13)))
     End Sub
 
     Private Shared Function Colonna(ByVal lista As ListView, ByVal c As Integer) As String()
@@ -103,9 +98,9 @@ Public Class BaseTablesTests
                 Utenti.CmdRinuncia.PerformClick()
                 nomi = Colonna(Utenti.ListView1, 1)
                 codici = Colonna(Utenti.ListView1, 2)
-                Evento(Utenti, "ListView1_ColumnClick", Utenti.ListView1, New ColumnClickEventArgs(2))
+                Chiama(Utenti, "ListView1_ColumnClick", Utenti.ListView1, New ColumnClickEventArgs(2))
                 dopo1 = Colonna(Utenti.ListView1, 2)
-                Evento(Utenti, "ListView1_ColumnClick", Utenti.ListView1, New ColumnClickEventArgs(2))
+                Chiama(Utenti, "ListView1_ColumnClick", Utenti.ListView1, New ColumnClickEventArgs(2))
                 dopo2 = Colonna(Utenti.ListView1, 2)
                 Utenti.CmdFine.PerformClick()
             End Sub)
@@ -176,7 +171,7 @@ Public Class BaseTablesTests
             Sub(f)
                 Utenti.TxtCerca.Text = "DEMO"
                 Invio(Utenti, "TxtCerca_KeyPress", Utenti.TxtCerca)
-                Evento(Utenti, "TextBox3_KeyDown", Utenti.TextBox3, New KeyEventArgs(Keys.F4))
+                Chiama(Utenti, "TextBox3_KeyDown", Utenti.TextBox3, New KeyEventArgs(Keys.F4))
                 conF4 = Utenti.TextBox3.Text & " " & Utenti.Label7.Text
                 Utenti.Button3.PerformClick()
                 conTasto = Utenti.TextBox3.Text & " " & Utenti.Label7.Text
@@ -197,7 +192,7 @@ Public Class BaseTablesTests
         Dim elenco = DirectCast(f, Frmelenco)
         elenco.ListView1.SelectedItems.Clear()
         elenco.ListView1.Items.Cast(Of ListViewItem)().First(Function(i) i.SubItems(1).Text = testo).Selected = True
-        Evento(elenco, "ListView1_DoubleClick", elenco.ListView1, EventArgs.Empty)
+        Chiama(elenco, "ListView1_DoubleClick", elenco.ListView1, EventArgs.Empty)
     End Sub
 
     ' A new user gets the password 1234567890 expiring in 60 days and the rights ticked; logging in
@@ -431,9 +426,9 @@ Public Class BaseTablesTests
                 Uffici.CmdRinuncia.PerformClick()
                 prima = Colonna(Uffici.ListView1, 1)
                 mail = Uffici.ListView1.Items(2).SubItems(2).Text
-                Evento(Uffici, "ListView1_ColumnClick", Uffici.ListView1, New ColumnClickEventArgs(1))
+                Chiama(Uffici, "ListView1_ColumnClick", Uffici.ListView1, New ColumnClickEventArgs(1))
                 dopo1 = Colonna(Uffici.ListView1, 1)
-                Evento(Uffici, "ListView1_ColumnClick", Uffici.ListView1, New ColumnClickEventArgs(1))
+                Chiama(Uffici, "ListView1_ColumnClick", Uffici.ListView1, New ColumnClickEventArgs(1))
                 dopo2 = Colonna(Uffici.ListView1, 1)
                 Uffici.CmdFine.PerformClick()
             End Sub)
@@ -485,7 +480,7 @@ Public Class BaseTablesTests
                 Sub(f)
                     Uffici.ListView1.SelectedItems.Clear()
                     Uffici.ListView1.Items(2).Selected = True
-                    Evento(Uffici, "ListView1_DoubleClick", Uffici.ListView1, EventArgs.Empty)
+                    Chiama(Uffici, "ListView1_DoubleClick", Uffici.ListView1, EventArgs.Empty)
                     chiave = Uffici.TextBox1.Enabled
                     Uffici.TextBox2.Text = "ufficio.legale@azienda.example"
                     Uffici.CmdRegistra.PerformClick()
@@ -593,11 +588,11 @@ Public Class BaseTablesTests
                 primo = Tipi.TextBoxDescrizione.Text
                 Tipi.CmdRinuncia.PerformClick()
                 prima = Colonna(Tipi.ListView1, 1)
-                Evento(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(1))
+                Chiama(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(1))
                 dopo1 = Colonna(Tipi.ListView1, 1)
-                Evento(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(1))
+                Chiama(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(1))
                 dopo2 = Colonna(Tipi.ListView1, 1)
-                Evento(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(2))
+                Chiama(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(2))
                 descr = Colonna(Tipi.ListView1, 2)
                 Tipi.CmdFine.PerformClick()
             End Sub)
@@ -617,7 +612,7 @@ Public Class BaseTablesTests
             Sub(f)
                 Tipi.ListView1.SelectedItems.Clear()
                 Tipi.ListView1.Items(0).Selected = True
-                Evento(Tipi, "ListView1_DoubleClick", Tipi.ListView1, EventArgs.Empty)
+                Chiama(Tipi, "ListView1_DoubleClick", Tipi.ListView1, EventArgs.Empty)
                 descr = Tipi.TextBoxDescrizione.Text
                 righe1 = Righe()
                 Tipi.CmdRinuncia.PerformClick()

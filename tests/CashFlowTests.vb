@@ -36,7 +36,7 @@ Public Class CashFlowTests
 
     ' A private handler of the form, called as its control would call it.
     Private Sub Gestore(ByVal nome As String, ByVal sender As Object, ByVal e As EventArgs)
-        GetType(FrmCashFlow).GetMethod(nome, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {sender, e})
+        Chiama(f, nome, sender, e)
     End Sub
 
     ' A double-click on a control; on a grid, on cell (r, c), which becomes the current one first.

@@ -19,14 +19,7 @@ Public Class DeadlinesTests
     ' "No") and its text kept; any other window on top goes to finestra, which fills it in and
     ' presses its buttons.
     Private Function Utente(ByVal azione As Action, Optional ByVal finestra As Action(Of Form) = Nothing, Optional ByVal risposta As String = "Yes") As List(Of String)
-        If finestra Is Nothing Then finestra = Sub(f)
-                                               End Sub
         Return ComeUtente(azione, finestra, risposta = "Yes")
-    End Function
-
-    ' A private handler or routine of a form, run as the form runs it.
-    Private Function Chiama(ByVal f As Object, ByVal metodo As String, ParamArray args() As Object) As Object
-        Return f.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(f, args)
     End Function
 
     Private Function Tutti(ByVal c As Control) As List(Of Control)

@@ -37,7 +37,7 @@ Public Class ImportArchiveTests
     End Sub
 
     ' As ComeUtente, answering Yes (No when si is False) where a message box asks.
-    Private Function Utente(ByVal azione As Action, ByVal risposta As Action(Of Form), Optional ByVal si As Boolean = True) As List(Of String)
+    Private Function Utente(ByVal azione As Action, Optional ByVal risposta As Action(Of Form) = Nothing, Optional ByVal si As Boolean = True) As List(Of String)
         Return ComeUtente(azione, risposta, si)
     End Function
 
@@ -60,10 +60,6 @@ Public Class ImportArchiveTests
     Private Shared Function Righe(ByVal tabella As String, Optional ByVal dove As String = "1 = 1") As Integer
         Return CInt(Valore("Select Count(*) from " & tabella & " where " & dove))
     End Function
-
-    Private Shared Sub Invoca(ByVal f As Object, ByVal metodo As String, ByVal ParamArray argomenti() As Object)
-        f.GetType().GetMethod(metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, argomenti)
-    End Sub
 
     ' ------------------------------------------------------------------ 1. import from accounting
 
@@ -297,11 +293,9 @@ Public Class ImportArchiveTests
     ' Archivia takes the FixDate of the extraction it moves, also when the archive holds a newer one.
     <Fact>
     Sub A_resumed_extraction_is_archived_again_under_its_own_date()
-        Utente(Sub() Archivia("Chiusura marzo 2026"), Sub(f)
-                                                      End Sub)
+        Utente(Sub() Archivia("Chiusura marzo 2026"))
         Scegli(Sub() Forms.Frm_Menu.CmdRiprendi.PerformClick(), "03/03/2026 09:30:00 - Chiusura febbraio 2026")
-        Utente(Sub() Archivia("Febbraio rivisto"), Sub(f)
-                                                   End Sub)
+        Utente(Sub() Archivia("Febbraio rivisto"))
         Assert.Equal("Febbraio rivisto", CStr(Valore("Select Descrizione from ZZ_Periodi where FixDate = '2026-03-03 09:30:00'")))
         Assert.Equal("Chiusura marzo 2026", CStr(Valore("Select Descrizione from ZZ_Periodi where FixDate = '2026-04-02 09:30:00'")))
         Assert.Equal(2, Righe("ZZ_Periodi"))
@@ -312,8 +306,7 @@ Public Class ImportArchiveTests
 
     <Fact>
     Sub Importa_conti_stato_patrimoniale_adds_each_companys_balance_sheet_accounts()
-        Dim messaggi = Utente(Sub() Invoca(Forms.FrmMDI, "MenuItem75_Click", Forms.FrmMDI.MenuItem75, EventArgs.Empty), Sub(f)
-                                                                                                                     End Sub)
+        Dim messaggi = Utente(Sub() Chiama(Forms.FrmMDI, "MenuItem75_Click", Forms.FrmMDI.MenuItem75, EventArgs.Empty))
         Assert.Single(messaggi)
         Assert.Contains("Fine importazione", messaggi(0))
         ' Ten balance-sheet accounts in each chart; the rows already set are kept.
@@ -328,11 +321,8 @@ Public Class ImportArchiveTests
 
     <Fact>
     Sub Riclassifica_conti_patrimoniale_lists_the_accounts_and_saves_the_rows_edited_in_the_grid()
-        Console.WriteLine("A " & Db.State)
         Forms.FrmMDI.MenuItem76.PerformClick()
-        Console.WriteLine("B " & Db.State)
         Dim frm = Forms.Frm_RiclassificaConti_Patrimoniale
-        Console.WriteLine("C " & Db.State & " " & frm.Visible)
         Try
             Dim g = frm.Grd2
             Assert.Equal(3, g.RowCount)
@@ -341,9 +331,9 @@ Public Class ImportArchiveTests
 
             ' The user types 12 in Riga Dare and 14 in Riga Avere of the bank account.
             g.Cell(1, 3).Text = "12"
-            Invoca(frm, "Grd2_AfterEdit", g, New BaiqiSoft.GridControl.CellEventArgs(1, 3))
+            Chiama(frm, "Grd2_AfterEdit", g, New BaiqiSoft.GridControl.CellEventArgs(1, 3))
             g.Cell(1, 4).Text = "14"
-            Invoca(frm, "Grd2_AfterEdit", g, New BaiqiSoft.GridControl.CellEventArgs(1, 4))
+            Chiama(frm, "Grd2_AfterEdit", g, New BaiqiSoft.GridControl.CellEventArgs(1, 4))
             Assert.Equal(1, Righe("BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale", "Id_Az = 'IE' and Conto = 'AC0408010001' and RigaDare = 12 and RigaAvere = 14"))
             Assert.Equal(1, Righe("BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale", "Id_Az = 'IE' and Conto = 'CB0301010001' and RigaDare = 25 and RigaAvere = 25"))
 

@@ -387,10 +387,10 @@ Public Class MainWindowTests
     Sub Timer1_queries_the_database_every_minute_and_closing_the_window_closes_RSElenco_and_Db()
         Assert.True(Forms.FrmMDI.Timer1.Enabled)
         Assert.Equal(60000, Forms.FrmMDI.Timer1.Interval)
-        Gestore("Timer1_Tick").Invoke(Forms.FrmMDI, {Forms.FrmMDI.Timer1, EventArgs.Empty})
+        Chiama(Forms.FrmMDI, "Timer1_Tick", Forms.FrmMDI.Timer1, EventArgs.Empty)
         Try
             RSElenco.Open("Select * from AA_Parametri", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
-            Gestore("FrmMDI_Closing").Invoke(Forms.FrmMDI, {Forms.FrmMDI, New ComponentModel.CancelEventArgs})
+            Chiama(Forms.FrmMDI, "FrmMDI_Closing", Forms.FrmMDI, New ComponentModel.CancelEventArgs)
             Assert.Equal(0, CInt(RSElenco.State))
             Assert.Equal(0, CInt(Db.State))
         Finally
@@ -462,13 +462,8 @@ Public Class MainWindowTests
     End Sub
 
     Private Shared Sub Tasto(ByVal f As Form, ByVal tasto As Keys)
-        f.GetType().GetMethod("Frmelenco_KeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-            Invoke(f, {f, New KeyEventArgs(tasto)})
+        Chiama(f, "Frmelenco_KeyDown", f, New KeyEventArgs(tasto))
     End Sub
-
-    Private Shared Function Gestore(ByVal nome As String) As Reflection.MethodInfo
-        Return GetType(FrmMDI).GetMethod(nome, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-    End Function
 
     ' The login's check: a row of AA_Utenti with that code and the MD5 of that password.
     Private Shared Function Accede(ByVal utente As String, ByVal password As String) As Boolean

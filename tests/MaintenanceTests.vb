@@ -10,12 +10,6 @@ Public Class MaintenanceTests
 
 #Region "Helpers"
 
-    ' Runs a form's own handler, as its control would.
-    Private Shared Sub Chiama(ByVal f As Object, ByVal nome As String)
-        Dim m = f.GetType().GetMethod(nome, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
-        m.Invoke(f, If(m.GetParameters().Length = 0, Nothing, New Object() {Nothing, EventArgs.Empty}))
-    End Sub
-
     ' Selects the row of a list filled by riempio_elenco whose column headed campo reads testo.
     Private Shared Sub Seleziona(ByVal lv As ListView, ByVal campo As String, ByVal testo As String)
         Dim c = Colonna(lv, campo)
@@ -70,7 +64,7 @@ Public Class MaintenanceTests
         Forms.FrmMDI.GesationeAccontiToolStripMenuItem.PerformClick()
         Dim f = Forms.FrmAcconti
         Seleziona(f.ListView1, "Codice", azienda)
-        Chiama(f, "ListView1_Click")
+        Chiama(f, "ListView1_Click", Nothing, EventArgs.Empty)
         Return f
     End Function
 
@@ -78,7 +72,7 @@ Public Class MaintenanceTests
         Forms.FrmMDI.GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem.PerformClick()
         Dim f = Forms.FrmRegFineMese
         Seleziona(f.ListView1, "Codice", azienda)
-        Chiama(f, "ListView1_Click")
+        Chiama(f, "ListView1_Click", Nothing, EventArgs.Empty)
         Return f
     End Function
 
@@ -86,7 +80,7 @@ Public Class MaintenanceTests
         Forms.FrmMDI.ElencoScritturePrimanotaDaRiclassificareMAGOToolStripMenuItem.PerformClick()
         Dim f = Forms.FrmCheckScritture
         Seleziona(f.ListView1, "Codice", azienda)
-        Chiama(f, "ListView1_Click")
+        Chiama(f, "ListView1_Click", Nothing, EventArgs.Empty)
         Return f
     End Function
 
@@ -153,7 +147,7 @@ Public Class MaintenanceTests
             Assert.Equal("Bianchi Edicole S.n.c.", Cella(f.ListView2, 0, "RagSoCliFor"))
             Assert.Equal("2000,00", Cella(f.ListView2, 0, "Importo"))
             Seleziona(f.ListView1, "Codice", "PB")
-            Chiama(f, "ListView1_Click")
+            Chiama(f, "ListView1_Click", Nothing, EventArgs.Empty)
             Assert.Equal(0, f.ListView2.Items.Count)
         Finally
             If Not f.IsDisposed Then f.Close()
@@ -184,7 +178,7 @@ Public Class MaintenanceTests
         Dim visto As New List(Of String)
         Try
             Seleziona(f.ListView2, "IdAcconto", "1")
-            Mago(Sub() Chiama(f, "ListView2_DoubleClick"), Valori("TxtImporto", "2500", "TxtPrevisto", "202607"), visto)
+            Mago(Sub() Chiama(f, "ListView2_DoubleClick", Nothing, EventArgs.Empty), Valori("TxtImporto", "2500", "TxtPrevisto", "202607"), visto)
             Assert.Equal({"Modifica acconto", "IE", "CLIENTI", "IE-001", "2", "202606", "2000,00"}, visto.Take(7))
             Assert.Equal(2500.0, CDbl(Valore("Select Importo from AA_Acconti where IdAcconto = 1 and PrevistoSaldo = 202607 and IdPartita = 501")))
             Assert.Equal("2500,00", Cella(f.ListView2, 0, "Importo"))
@@ -202,13 +196,11 @@ Public Class MaintenanceTests
         Dim f = ApriAcconti("IE")
         Try
             Seleziona(f.ListView2, "IdAcconto", "5")
-            Dim no = ComeUtente(Sub() f.CmdCancella.PerformClick(), Sub(x)
-                                                                       End Sub)
+            Dim no = ComeUtente(Sub() f.CmdCancella.PerformClick())
             Assert.Contains(no, Function(m) m.Contains("cancellare la riga"))
             Assert.Equal(2, f.ListView2.Items.Count)
             Seleziona(f.ListView2, "IdAcconto", "5")
-            ComeUtente(Sub() f.CmdCancella.PerformClick(), Sub(x)
-                                                                End Sub, True)
+            ComeUtente(Sub() f.CmdCancella.PerformClick(), si:=True)
             Assert.Equal(0L, CLng(Valore("Select Count(*) from AA_Acconti where IdAcconto = 5")))
             Assert.Equal(1L, CLng(Valore("Select Count(*) from AA_Acconti")))
             Assert.Equal(1, f.ListView2.Items.Count)
@@ -291,7 +283,7 @@ Public Class MaintenanceTests
         Dim visto As New List(Of String)
         Try
             Seleziona(f.ListView2, "Id", "1")
-            Mago(Sub() Chiama(f, "ListView2_DoubleClick"), Valori("TxtImporto", "-1200,40", "TxtRiga", "27"), visto)
+            Mago(Sub() Chiama(f, "ListView2_DoubleClick", Nothing, EventArgs.Empty), Valori("TxtImporto", "-1200,40", "TxtRiga", "27"), visto)
             Assert.Equal({"Modifica registrazione di fine mese", "IE", "FORNITORI", "IE-001", "26", "202604", "-1000,00"}, visto.Take(7))
             Assert.Equal(-1200.4, CDbl(Valore("Select Importo from AA_RegFineMese where Id = 1 and Riga = 27 and Note = 'Bolletta energia marzo da ricevere'")))
             Assert.Equal("-1200,40", Cella(f.ListView2, 0, "Importo"))
@@ -309,8 +301,7 @@ Public Class MaintenanceTests
         Dim f = ApriRegFineMese("IE")
         Try
             Seleziona(f.ListView2, "Id", "7")
-            ComeUtente(Sub() f.CmdCancella.PerformClick(), Sub(x)
-                                                                End Sub, True)
+            ComeUtente(Sub() f.CmdCancella.PerformClick(), si:=True)
             Assert.Equal(0L, CLng(Valore("Select Count(*) from AA_RegFineMese where Id = 7")))
             Assert.Equal(2L, CLng(Valore("Select Count(*) from AA_RegFineMese")))
             Assert.Equal(1, f.ListView2.Items.Count)
@@ -368,7 +359,7 @@ Public Class MaintenanceTests
         Try
             Assert.Equal({"109", "107"}, f.ListView2.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(Colonna(f.ListView2, "IdMov")).Text).OrderByDescending(Function(s) s))
             f.CheckBox1.Checked = True
-            Chiama(f, "ListView1_Click")
+            Chiama(f, "ListView1_Click", Nothing, EventArgs.Empty)
             Assert.Equal(1, f.ListView2.Items.Count)
             Assert.Equal("109", Cella(f.ListView2, 0, "IdMov"))
         Finally
@@ -482,8 +473,7 @@ Public Class MaintenanceTests
         Forms.FrmMDI.GesationeAccontiToolStripMenuItem.PerformClick()
         Dim f = Forms.FrmAcconti
         Try
-            Dim messaggi = ComeUtente(Sub() f.CmdNuovo.PerformClick(), Sub(x)
-                                                                         End Sub)
+            Dim messaggi = ComeUtente(Sub() f.CmdNuovo.PerformClick())
             Assert.Contains(messaggi, Function(m) m.Contains("Selezionare prima un'azienda"))
             Assert.Equal(1L, CLng(Valore("Select Count(*) from AA_Acconti")))
         Finally
@@ -496,10 +486,10 @@ Public Class MaintenanceTests
         Dim f = ApriAcconti("IE")
         Try
             Seleziona(f.ListView2, "IdAcconto", "1")
-            Dim mese = Mago(Sub() Chiama(f, "ListView2_DoubleClick"), Valori("TxtPrevisto", "202613"), New List(Of String))
+            Dim mese = Mago(Sub() Chiama(f, "ListView2_DoubleClick", Nothing, EventArgs.Empty), Valori("TxtPrevisto", "202613"), New List(Of String))
             Assert.Contains(mese, Function(m) m.Contains("aaaamm"))
             Seleziona(f.ListView2, "IdAcconto", "1")
-            Dim importo = Mago(Sub() Chiama(f, "ListView2_DoubleClick"), Valori("TxtImporto", "duemila"), New List(Of String))
+            Dim importo = Mago(Sub() Chiama(f, "ListView2_DoubleClick", Nothing, EventArgs.Empty), Valori("TxtImporto", "duemila"), New List(Of String))
             Assert.Contains(importo, Function(m) m.Contains("importo non è un numero"))
             Assert.Equal(1L, CLng(Valore("Select Count(*) from AA_Acconti where Importo = 2000 and PrevistoSaldo = 202606")))
         Finally
@@ -513,7 +503,7 @@ Public Class MaintenanceTests
         Try
             Seleziona(f.ListView2, "IdAcconto", "1")
             Db.Execute("Update AA_Acconti set IdAcconto = 9 where IdAcconto = 1")
-            Dim messaggi = Mago(Sub() Chiama(f, "ListView2_DoubleClick"), Valori("TxtImporto", "2100"), New List(Of String))
+            Dim messaggi = Mago(Sub() Chiama(f, "ListView2_DoubleClick", Nothing, EventArgs.Empty), Valori("TxtImporto", "2100"), New List(Of String))
             Assert.Contains(messaggi, Function(m) m.Contains("non è più presente"))
             Assert.Equal(1L, CLng(Valore("Select Count(*) from AA_Acconti")))
             Assert.Equal(2000.0, CDbl(Valore("Select Importo from AA_Acconti where IdAcconto = 9")))
@@ -560,8 +550,7 @@ Public Class MaintenanceTests
         Try
             f.ListView1.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "CB0501010001").Selected = True
             f.TextBoxRiga.Text = "100"
-            Dim messaggi = ComeUtente(Sub() f.CmdSalva.PerformClick(), Sub(x)
-                                                                         End Sub)
+            Dim messaggi = ComeUtente(Sub() f.CmdSalva.PerformClick())
             Assert.Contains(messaggi, Function(m) m.Contains("da 0 a 99"))
             Assert.Equal(0L, CLng(Valore("Select Count(*) from AA_AssociaConti where PdC = 'CB0501010001'")))
             ' The three bank accounts are mapped (Banca = 1): the others are left.

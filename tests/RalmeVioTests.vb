@@ -116,7 +116,7 @@ Public Class RalmeVioTests
 
             frm.PasswordTextBox.Text = "utente_app"
             Dim messaggi As List(Of String) = Nothing
-            Assert.True(ConAttesa(Sub() messaggi = ComeUtente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True)))
+            Assert.True(ConAttesa(Sub() messaggi = ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True)))
             Assert.Contains(messaggi, Function(m) m.Contains("Elaborazione completata"))
 
             Assert.Equal("26-00002|75.5|4", CStr(Valore("Select concat(DocNo, '|', TotalAmount, '|', LastSubID) from MINERA_Net.MA_JournalEntries where JournalEntryId = 1001 and PostingDate = '2026-12-15' and AccTpl = 'MP'")))
@@ -184,9 +184,9 @@ Public Class RalmeVioTests
         Dim frm = ApriIncassi(file, True)
         Try
             frm.ComboBox1.SelectedIndex = 0
-            Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True), Function(m) m.Contains("Digitare la password"))
+            Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True), Function(m) m.Contains("Digitare la password"))
             frm.PasswordTextBox.Text = "sbagliata"
-            Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), Sub(f) Return, True), Function(m) m.Contains("Impossibile Connettersi al database"))
+            Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True), Function(m) m.Contains("Impossibile Connettersi al database"))
             Assert.Equal({"22/12/2026"}, frm.ComboBox1.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
         Finally
             frm.Close()
