@@ -89,6 +89,24 @@ Module Ambiente
         Return f.GetType().GetMethod(metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(f, args)
     End Function
 
+    ' Mono's open or save file dialog answered with a path typed in, or cancelled when file is Nothing.
+    Sub ScegliFile(f As Form, file As String)
+        If f.GetType().Name <> "DialogForm" Then Exit Sub
+        Dim dlg = f.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
+        Dim campo = Function(n As String) GetType(FileDialog).GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dlg)
+        If file Is Nothing Then
+            DirectCast(campo("cancelButton"), Button).PerformClick()
+        Else
+            DirectCast(campo("fileNameComboBox"), ComboBox).Text = file
+            DirectCast(campo("openSaveButton"), Button).PerformClick()
+        End If
+    End Sub
+
+    ' The controls of c, theirs too.
+    Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
+    End Function
+
     ' The caption and the text a message box shows (Mono keeps the text in a field of the form).
     Function TestoDi(ByVal f As Form) As String
         Dim testi = f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).

@@ -22,25 +22,15 @@ Public Class DeadlinesTests
         Return ComeUtente(azione, finestra, risposta = "Yes")
     End Function
 
-    Private Function Tutti(ByVal c As Control) As List(Of Control)
-        Dim l As New List(Of Control)
-        For Each x As Control In c.Controls
-            l.Add(x)
-            l.AddRange(Tutti(x))
-        Next
-        Return l
-    End Function
-
     ' The file dialogs (Mono's own form): the file name typed in and Open / Save pressed; the
     ' InputBox: the text typed in and OK pressed. True when w was one of them.
     Private Function Dialogo(ByVal w As Form, ByVal file As String, ByVal testo As String) As Boolean
         If w.GetType().Name = "DialogForm" Then
-            Tutti(w).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-            Tutti(w).OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+            ScegliFile(w, file)
             Return True
-        ElseIf w.GetType() Is GetType(Form) AndAlso Tutti(w).OfType(Of TextBox)().Count = 1 Then
-            Tutti(w).OfType(Of TextBox)().First().Text = testo
-            Tutti(w).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+        ElseIf w.GetType() Is GetType(Form) AndAlso Controlli(w).OfType(Of TextBox)().Count = 1 Then
+            Controlli(w).OfType(Of TextBox)().First().Text = testo
+            Controlli(w).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
             Return True
         End If
         Return False

@@ -45,12 +45,7 @@ Public Class ImportArchiveTests
     ' and the name in the InputBox.
     Private Sub Rispondi(ByVal f As Form, ByVal file As String, ByVal nome As String)
         If f.Text = "Scegliere dove esportare" Then
-            If file Is Nothing Then
-                f.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.Cancel).PerformClick()
-            Else
-                f.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = file
-                f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-            End If
+            ScegliFile(f, file)
         ElseIf f.Text = "Archiviazione periodo cashflow" Then
             f.Controls.OfType(Of TextBox)().First().Text = nome
             f.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = DialogResult.OK).PerformClick()

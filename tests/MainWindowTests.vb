@@ -421,10 +421,6 @@ Public Class MainWindowTests
         Return f.GetType() Is GetType(Form) AndAlso Controlli(f).OfType(Of TextBox)().Any()
     End Function
 
-    Private Shared Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controlli(x)))
-    End Function
-
     ' Presses the button with that text.
     Private Shared Sub Premi(ByVal f As Form, ByVal testo As String)
         Controlli(f).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = testo).PerformClick()

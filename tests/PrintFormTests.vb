@@ -80,10 +80,7 @@ Public Class PrintFormTests
             Sub(f)
                 Dim p = TryCast(f, PrintForm)
                 If p Is Nothing Then
-                    Dim nome = Trova(Of ComboBox)(f).FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle <> ComboBoxStyle.DropDownList)
-                    If nome Is Nothing OrElse f.AcceptButton Is Nothing Then Exit Sub
-                    nome.Text = salvaCome
-                    CType(f.AcceptButton, Button).PerformClick()
+                    ScegliFile(f, salvaCome)
                 ElseIf passi = 0 Then
                     If Not p.Label1.Text.StartsWith("Pagina") AndAlso (Now - avvio).TotalSeconds < 30 Then Exit Sub
                     passi = 1
@@ -96,15 +93,6 @@ Public Class PrintFormTests
         Forms.PrintForm.Close()
         messaggi.AddRange(note)
         Return messaggi
-    End Function
-
-    Private Shared Function Trova(Of T As Control)(ByVal c As Control) As List(Of T)
-        Dim l As New List(Of T)
-        For Each x As Control In c.Controls
-            If TypeOf x Is T Then l.Add(CType(x, T))
-            l.AddRange(Trova(Of T)(x))
-        Next
-        Return l
     End Function
 
     ' The text of one page of a PDF, or of all of it (page 0), laid out as on the page, with the

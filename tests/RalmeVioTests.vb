@@ -316,17 +316,4 @@ Public Class RalmeVioTests
         End Try
         Return visto
     End Function
-
-    ' The open file dialog answered with a path typed in, or cancelled when file is Nothing.
-    Private Shared Sub ScegliFile(f As Form, file As String)
-        If f.GetType().Name <> "DialogForm" Then Exit Sub
-        Dim dlg = f.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)
-        Dim campo = Function(n As String) GetType(FileDialog).GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dlg)
-        If file Is Nothing Then
-            DirectCast(campo("cancelButton"), Button).PerformClick()
-        Else
-            DirectCast(campo("fileNameComboBox"), ComboBox).Text = file
-            DirectCast(campo("openSaveButton"), Button).PerformClick()
-        End If
-    End Sub
 End Class
