@@ -115,8 +115,8 @@ Namespace ADODB
             If Not m.Success OrElse Not Wb.TryGetWorksheet(m.Groups(1).Value.Trim(), ws) Then Throw AdoError(3265, "The database engine could not find the object: " & sql)
             Dim types As List(Of Integer) = Nothing
             Me.Types.TryGetValue(ws.Name, types)
-            Dim lastCol = If(ws.LastColumnUsed() Is Nothing, 0, ws.LastColumnUsed().ColumnNumber())
-            Dim lastRow = If(ws.LastRowUsed() Is Nothing, 0, ws.LastRowUsed().RowNumber())
+            Dim lastCol = If(ws.LastColumnUsed()?.ColumnNumber(), 0)
+            Dim lastRow = If(ws.LastRowUsed()?.RowNumber(), 0)
             For c = 1 To lastCol
                 Dim t = If(types IsNot Nothing AndAlso c <= types.Count, types(c - 1), DataTypeEnum.adVarWChar)
                 rs.Fields.List.Add(New Field(rs, c - 1, If(Hdr, ws.Cell(1, c).GetString(), "F" & c), NetType(t)) With {.Type = t})
