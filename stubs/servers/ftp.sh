@@ -13,8 +13,7 @@ set -e
 here=$(cd "$(dirname "$0")" && pwd); root=$(cd "$here/../.." && pwd)
 state=/var/tmp/usgo-ftp; files=$state/root; dir=$files/www.updates.example/download/update; port=21
 exe=${2:-${USGO_EXE:-$root/src/bin/Debug/net48/USgo.exe}}
-up() { (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null; }
-alive() { [ -f "$state/pid" ] && kill -0 "$(cat "$state/pid")" 2>/dev/null; }
+. "$(dirname "$0")/pyserver.sh"
 
 PY=$(cat <<'PYEOF'
 import sys
@@ -43,15 +42,10 @@ case "${1:-start}" in
       [ -f "$dir/$f" ] || echo "placeholder for $f (the Acrobat PDF control interop, not used by the program)" > "$dir/$f"
     done
     if alive && up; then exit 0; fi
-    printf '%s\n' "$PY" > "$state/server.py"
-    setsid /usr/bin/python3 "$state/server.py" "$files" $port >"$state/log" 2>&1 < /dev/null &
-    echo $! > "$state/pid"
-    for i in $(seq 40); do up && exit 0; alive || break; sleep 0.25; done
-    cat "$state/log" >&2; exit 1
+    launch "$files" $port
     ;;
   stop)
-    if alive; then kill "$(cat "$state/pid")"; fi
-    rm -f "$state/pid"
+    halt
     ;;
   *) echo "usage: $0 start [file] | stop" >&2; exit 2 ;;
 esac

@@ -11,8 +11,7 @@
 set -e
 state=/var/tmp/usgo-smtp; mail=${USGO_MAIL_DIR:-/var/tmp/usgo-mail}; port=587
 host=smtp.office365.com; ca=/usr/local/share/ca-certificates/usgo-$host.crt
-up() { (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null; }
-alive() { [ -f "$state/pid" ] && kill -0 "$(cat "$state/pid")" 2>/dev/null; }
+. "$(dirname "$0")/pyserver.sh"
 
 PY=$(cat <<'PYEOF'
 import asyncio, email, email.policy, os, ssl, sys, time
@@ -70,16 +69,10 @@ case "${1:-start}" in
       update-ca-certificates >/dev/null 2>&1   # its mono-keystore hook syncs Mono's store
     fi
     if alive && up; then exit 0; fi
-    printf '%s\n' "$PY" > "$state/server.py"
-    setsid /usr/bin/python3 "$state/server.py" "$mail" "$state/cert.pem" "$state/key.pem" $port \
-      >"$state/log" 2>&1 < /dev/null &
-    echo $! > "$state/pid"
-    for i in $(seq 40); do up && exit 0; alive || break; sleep 0.25; done
-    cat "$state/log" >&2; exit 1
+    launch "$mail" "$state/cert.pem" "$state/key.pem" $port
     ;;
   stop)
-    if alive; then kill "$(cat "$state/pid")"; fi
-    rm -f "$state/pid"
+    halt
     ;;
   *) echo "usage: $0 start|stop" >&2; exit 2 ;;
 esac
