@@ -12,6 +12,9 @@ Module Ambiente
     End Property
 
     Sub Collega()
+        ' The tests run in the test host's domain, whose base folder is the host's: the ini is the
+        ' one beside the program, as the program finds it.
+        fileini = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(FrmMDI).Assembly.Location), "USgo.ini")
         If Db.State = 1 Then Exit Sub
         TipoDataBase = LeggiINI(fileini, "DataBase", "TipoDataBase")
         DataBaseXXX = LeggiINI(fileini, "DATABASE", "DataBase")
