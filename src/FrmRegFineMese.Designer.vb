@@ -94,12 +94,13 @@ Partial Class FrmRegFineMese
         Me.CmdStampa.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         Me.CmdStampa.Image = CType(resources.GetObject("CmdStampa.Image"), System.Drawing.Image)
         Me.CmdStampa.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        Me.CmdStampa.Location = New System.Drawing.Point(181, 489)
+        Me.CmdStampa.Location = New System.Drawing.Point(181, 12)
         Me.CmdStampa.Name = "CmdStampa"
-        Me.CmdStampa.Size = New System.Drawing.Size(101, 23)
+        Me.CmdStampa.Size = New System.Drawing.Size(101, 39)
         Me.CmdStampa.TabIndex = 48
         Me.CmdStampa.Text = "Stampa tutto"
         Me.CmdStampa.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.CmdStampa.Visible = False
         '
         'CmdCancella
         '

@@ -29,7 +29,6 @@ Partial Class Frm_Fidi
         Me.TextBox1 = New System.Windows.Forms.TextBox()
         Me.CmdRegistra = New System.Windows.Forms.Button()
         Me.CmdRinuncia = New System.Windows.Forms.Button()
-        Me.CmdCancella = New System.Windows.Forms.Button()
         Me.ListView1 = New System.Windows.Forms.ListView()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.Grd1 = New BaiqiSoft.GridControl.MstGrid()
@@ -105,16 +104,6 @@ Partial Class Frm_Fidi
         Me.CmdRinuncia.Text = "Rin&uncia"
         Me.CmdRinuncia.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
-        'CmdCancella
-        '
-        Me.CmdCancella.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.CmdCancella.Location = New System.Drawing.Point(15, 185)
-        Me.CmdCancella.Name = "CmdCancella"
-        Me.CmdCancella.Size = New System.Drawing.Size(79, 41)
-        Me.CmdCancella.TabIndex = 5
-        Me.CmdCancella.Text = "&Cancella"
-        Me.CmdCancella.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
-        '
         'ListView1
         '
         Me.ListView1.Cursor = System.Windows.Forms.Cursors.Default
@@ -137,7 +126,6 @@ Partial Class Frm_Fidi
         Me.GroupBox1.Controls.Add(Me.Label1)
         Me.GroupBox1.Controls.Add(Me.ComboBox1)
         Me.GroupBox1.Controls.Add(Me.CmdRinuncia)
-        Me.GroupBox1.Controls.Add(Me.CmdCancella)
         Me.GroupBox1.Controls.Add(Me.Label3)
         Me.GroupBox1.Controls.Add(Me.CmdRegistra)
         Me.GroupBox1.Enabled = False
@@ -244,7 +232,6 @@ Partial Class Frm_Fidi
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents CmdRegistra As System.Windows.Forms.Button
     Friend WithEvents CmdRinuncia As System.Windows.Forms.Button
-    Friend WithEvents CmdCancella As System.Windows.Forms.Button
     Public WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents CmdNuovo As System.Windows.Forms.Button

@@ -10,20 +10,6 @@ Public Class Frm_Fidi
 
     End Sub
 
-    Private Sub CmdCancella_Click(sender As Object, e As EventArgs) Handles CmdCancella.Click
-
-        If MsgBox("Si é sicuri di voler cancellare il record corrente?", _
-                  MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, " A T T E N Z I O N E !!!") _
-            = MsgBoxResult.No Then Exit Sub
-
-        ComandoSql("Delete from AA_Fidi where Azienda = ? and PdC = ? and Anno = ?", Mid(ComboBox1.Text, 1, 2), TextBox1.Text, Val(ComboBox2.Text)).Execute()
-
-        GroupBox1.Enabled = False
-        ' Reloads the year's list and clears the grid.
-        ComboBox2_TextChanged(sender, e)
-
-    End Sub
-
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ComboBox2.Items.Clear()

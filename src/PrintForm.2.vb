@@ -433,11 +433,6 @@ Partial Public Class PrintForm
                 ' document's DefaultPageSettings, and this sets the document's orientation.
                 pagesetup.PageSettings.Landscape = True
                 PrintPreviewControl1.Document.DocumentName = "Stampa Cashflow (FORECASH)"
-            Case 3
-                Dim papersz As New PaperSize("A4", 830, 1169)
-                _PDoc.DefaultPageSettings.PaperSize = papersz
-                pagesetup.PageSettings.Landscape = True
-                QuerySet()
             Case 5501
                 Dim papersz As New PaperSize("A4", 830, 1169)
                 _PDoc.DocumentName = "Stampa ordine acquisto"
@@ -508,8 +503,6 @@ Partial Public Class PrintForm
         Select Case TipoStampa
             Case 1
                 StampaFORECASH(e)
-            Case 3
-                StampaElencoAcconti(e)
             Case 5501
                 StampaApprovazioneOrdineAcquisto(e)
             Case 7001

@@ -1,7 +1,7 @@
 ' Cash-flow maintenance as the main window opens it: advances (FrmAcconti), month-end entries
 ' (FrmRegFineMese), entries to reclassify (FrmCheckScritture), the correction dialog Mago in each
-' of its modes, the account-to-group mapping (AssociaConti), the credit lines (Frm_Fidi) and the
-' list print TipoStampa 3. Each test puts back the demo rows it changes.
+' of its modes, the account-to-group mapping (AssociaConti), and the credit lines (Frm_Fidi).
+' Each test puts back the demo rows it changes.
 Public Class MaintenanceTests
 
     Public Sub New()
@@ -91,49 +91,6 @@ Public Class MaintenanceTests
         Db.Execute("Insert into XX_RegFineMese Select AA_RegFineMese.*, '2026-04-02 09:30:00' from AA_RegFineMese")
     End Sub
 
-    ' Prints the list PrintForm was opened on to a PostScript file, as its Stampa button does, and
-    ' gives back the text of the pages and the page count. The preview must have drawn first.
-    Private Shared Function StampaTesto(ByVal stampa As Action, ByRef anteprima As String, ByRef pagine As Integer) As String
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "maintenance_" & Guid.NewGuid().ToString("N") & ".ps")
-        Dim prima As String = ""
-        Dim attese As Integer
-        Dim errore As Exception = Nothing
-        ComeUtente(stampa,
-            Sub(f)
-                Dim p = TryCast(f, PrintForm)
-                If p Is Nothing Then Exit Sub
-                ' Until the preview has drawn its pages (10 s at most), the next tick comes back here.
-                attese += 1
-                If Not p.Label1.Text.StartsWith("Pagina") And attese < 40 Then Exit Sub
-                prima = p.Label1.Text
-                Try
-                    Dim nascosti = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
-                    Dim doc = CType(GetType(PrintForm).GetProperty("PDoc", nascosti).GetValue(p), Drawing.Printing.PrintDocument)
-                    GetType(PrintForm).GetMethod("QuerySet", nascosti).Invoke(p, Nothing)
-                    ' Printed to a file: no status window (it would ask where to save).
-                    doc.PrintController = New Drawing.Printing.StandardPrintController()
-                    doc.PrinterSettings.PrintToFile = True
-                    doc.PrinterSettings.PrintFileName = file
-                    doc.Print()
-                Catch ex As Exception
-                    errore = ex
-                Finally
-                    p.Button8.PerformClick()
-                End Try
-            End Sub)
-        If errore IsNot Nothing Then Throw New Exception("PrintForm", errore)
-        anteprima = prima
-        Dim ps = IO.File.ReadAllText(file)
-        pagine = CInt(System.Text.RegularExpressions.Regex.Match(ps, "%%Pages: (\d+)").Groups(1).Value)
-        Dim psi As New Diagnostics.ProcessStartInfo("ps2ascii", file) With {.RedirectStandardOutput = True, .UseShellExecute = False}
-        Using pr = Diagnostics.Process.Start(psi)
-            Dim testo = pr.StandardOutput.ReadToEnd()
-            pr.WaitForExit()
-            IO.File.Delete(file)
-            Return testo
-        End Using
-    End Function
-
 #End Region
 
 #Region "FrmAcconti"
@@ -210,35 +167,6 @@ Public Class MaintenanceTests
         End Try
     End Sub
 
-    <Fact>
-    Sub Stampa_tutto_prints_the_advances_the_form_shows_page_after_page()
-        For n = 1 To 45
-            Db.Execute("Insert into AA_Acconti (Azienda, Gruppo, Commessa, CliFor, PrevistoSaldo, RagSoCliFor, Importo, Riga, IdPartita, Note, IdAcconto) " &
-                       "Values ('PB', 'CLIENTI', 'PB-001', '10001', 202608, 'Tipografia Moderna S.r.l.', " & (1000 + n) & ".5, 4, 0, 'Prova " & n & " chiusa', " & (100 + n) & ")")
-        Next
-        Dim f = ApriAcconti("PB")
-        Try
-            Assert.Equal(45, f.ListView2.Items.Count)
-            Dim anteprima As String = "", pagine As Integer
-            Dim testo = StampaTesto(Sub() f.CmdStampa.PerformClick(), anteprima, pagine)
-            Assert.Equal("Pagina 1 di 2", anteprima)
-            Assert.Equal(2, pagine)
-            ' Each page has the title and the field names; the rows go on from one page to the next.
-            Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(testo, "ELENCO ACCONTI - AZIENDA PB").Count)
-            Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(testo, "RagSoCliFor").Count)
-            Assert.Contains("1.001,50", testo)
-            Assert.Contains("1.045,50", testo)
-            For n = 1 To 45
-                Assert.True(System.Text.RegularExpressions.Regex.Matches(testo, "Prova " & n & " chiusa").Count <= 1)
-            Next
-            Assert.Contains("Prova 1 chiusa", testo)
-            Assert.Contains("Prova 45 chiusa", testo)
-        Finally
-            If Not f.IsDisposed Then f.Close()
-            Db.Execute("Delete from AA_Acconti where IdAcconto > 1")
-        End Try
-    End Sub
-
 #End Region
 
 #Region "FrmRegFineMese"
@@ -305,24 +233,6 @@ Public Class MaintenanceTests
             Assert.Equal(0L, CLng(Valore("Select Count(*) from AA_RegFineMese where Id = 7")))
             Assert.Equal(2L, CLng(Valore("Select Count(*) from AA_RegFineMese")))
             Assert.Equal(1, f.ListView2.Items.Count)
-        Finally
-            If Not f.IsDisposed Then f.Close()
-            RipristinaRegFineMese()
-        End Try
-    End Sub
-
-    <Fact>
-    Sub Stampa_tutto_prints_the_month_end_entries_the_form_shows()
-        Dim f = ApriRegFineMese("IE")
-        Try
-            Dim anteprima As String = "", pagine As Integer
-            Dim testo = StampaTesto(Sub() f.CmdStampa.PerformClick(), anteprima, pagine)
-            Assert.Equal("Pagina 1 di 1", anteprima)
-            Assert.Equal(1, pagine)
-            Assert.Contains("ELENCO REGISTRAZIONI PREVISIONALI DI FINE MESE - AZIENDA IE", testo)
-            Assert.Contains("Energia Sud S.r.l.", testo)
-            Assert.Contains("-1.000,00", testo)
-            Assert.DoesNotContain("Saldo imposte F24", testo)
         Finally
             If Not f.IsDisposed Then f.Close()
             RipristinaRegFineMese()
@@ -567,7 +477,7 @@ Public Class MaintenanceTests
 #Region "Frm_Fidi"
 
     ' Opens Gestione fidi from the Cashflow menu and runs azione on it while it is shown.
-    Private Shared Function Fidi(ByVal azione As Action(Of Frm_Fidi), Optional ByVal si As Boolean = False) As List(Of String)
+    Private Shared Function Fidi(ByVal azione As Action(Of Frm_Fidi)) As List(Of String)
         Dim fatto As Boolean
         Dim errore As Exception = Nothing
         Dim messaggi = ComeUtente(Sub() Forms.FrmMDI.ToolStripMenuItem8.PerformClick(),
@@ -583,7 +493,7 @@ Public Class MaintenanceTests
                     End Try
                 End If
                 fi.Close()
-            End Sub, si)
+            End Sub)
         Forms.Frm_Fidi = Nothing
         If errore IsNot Nothing Then Throw New Exception("Frm_Fidi", errore)
         Return messaggi
@@ -675,27 +585,6 @@ Public Class MaintenanceTests
             Assert.Equal(241000.0, CDbl(Valore(sql)))
         Finally
             Db.Execute("Update AA_Fidi set Maggio = 20000 where Azienda = 'IE' and Anno = 2026")
-        End Try
-    End Sub
-
-    <Fact>
-    Sub Cancella_deletes_the_credit_line_opened_only_once_confirmed()
-        Dim righe As New List(Of Integer)
-        Dim sql = "Select Count(*) from AA_Fidi where Azienda = 'US' and Anno = 2025"
-        Try
-            For Each conferma In {False, True}
-                Fidi(Sub(f)
-                         f.ComboBox2.Text = "2025"
-                         Seleziona(f.ListView1, "Azienda", "US")
-                         f.grigliadclick()
-                         f.CmdCancella.PerformClick()
-                         righe.Add(f.ListView1.Items.Count)
-                         righe.Add(CInt(Valore(sql)))
-                     End Sub, conferma)
-            Next
-            Assert.Equal({2, 1, 1, 0}, righe)
-        Finally
-            If CInt(Valore(sql)) = 0 Then Db.Execute("Insert INTO AA_Fidi Values ('US', 'AC0408010002', 30000,30000,30000,30000,30000,30000,30000,30000,30000,30000,30000,30000, 2025)")
         End Try
     End Sub
 
