@@ -495,7 +495,10 @@ Partial Public Class Frm_Scadenze
         Rxx.Close()
         Stream1 = Nothing
 
-        Process.Start(Path.GetTempPath() & "Tmp_" & Format(myTimeStamp, "000") & ".pdf")
+        Dim Allegato As String = Path.GetTempPath() & "Tmp_" & Format(myTimeStamp, "000") & ".pdf"
+        ' Mono cannot shell-open a document (its ShellExecute fails with "Access denied"): on Unix
+        ' the file goes to xdg-open, which starts the desktop's viewer.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & Allegato & """") Else Process.Start(Allegato)
     End Sub
 
     Private Sub Grd1_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Grd1.GotFocus

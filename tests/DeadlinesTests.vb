@@ -36,6 +36,24 @@ Public Class DeadlinesTests
         Return False
     End Function
 
+    ' The viewer started on a file: the process, other than xdg-open, whose arguments name it
+    ' (waited for up to 10 s); Nothing if none.
+    Private Function Visore(ByVal file As String) As Process
+        Dim fine = Now.AddSeconds(10)
+        Do
+            For Each p In Process.GetProcesses()
+                Dim argomenti = "", cmdline = "/proc/" & p.Id & "/cmdline"
+                Try
+                    argomenti = System.IO.File.ReadAllText(cmdline)
+                Catch ex As IOException
+                End Try
+                If argomenti.Split(ChrW(0)).Contains(file) AndAlso Not argomenti.Contains("xdg-open") Then Return p
+            Next
+            Threading.Thread.Sleep(200)
+        Loop While Now < fine
+        Return Nothing
+    End Function
+
     ' The Ids (first field) of the rows a list shows, in order.
     Private Function Codici(ByVal lv As ListView, Optional ByVal colonna As Integer = 1) As String
         Return String.Join(",", lv.Items.Cast(Of ListViewItem)().Select(Function(r) r.SubItems(colonna).Text))
@@ -422,7 +440,8 @@ Public Class DeadlinesTests
     <Fact>
     Sub An_imported_PDF_is_kept_listed_opened_and_deleted()
         Dim pdf = Path.Combine(Path.GetTempPath(), "i8-verbale-" & Guid.NewGuid().ToString("N") & ".pdf")
-        Dim contenuto = System.Text.Encoding.ASCII.GetBytes("%PDF-1.4" & vbLf & "verbale di consegna" & vbLf & "%%EOF")
+        Dim contenuto = System.Text.Encoding.ASCII.GetBytes("%PDF-1.4" & vbLf & "1 0 obj<</Type/Catalog/Pages 2 0 R>>endobj 2 0 obj<</Type/Pages/Kids[3 0 R]/Count 1>>endobj" &
+            " 3 0 obj<</Type/Page/MediaBox[0 0 200 200]/Parent 2 0 R>>endobj trailer<</Root 1 0 R>>" & vbLf & "%%EOF")
         File.WriteAllBytes(pdf, contenuto)
         Dim f = Apri()
         Try
@@ -432,14 +451,15 @@ Public Class DeadlinesTests
             Assert.Equal("001 - Verbale di consegna", f.ListBox1.Items.Cast(Of Object)().Single())
             Assert.Equal(contenuto, CType(Campo("Select PDF from SC_ScadenzePDF where CodiceScadenze = ? and NFile = ?", 4, 1), Byte()))
 
-            ' Opening writes the file to the temp folder and hands it to the desktop, which has no
-            ' PDF viewer on this machine.
+            ' Opening writes the file to the temp folder and hands it to xdg-open, which starts the
+            ' viewer on it; the viewer is ended here.
             f.ListBox1.SelectedIndex = 0
-            Try
-                Chiama(f, "ListBox1_DoubleClick", f.ListBox1, EventArgs.Empty)
-            Catch ex As TargetInvocationException When TypeOf ex.InnerException Is ComponentModel.Win32Exception
-            End Try
-            Assert.Equal(contenuto, File.ReadAllBytes(Path.Combine(Path.GetTempPath(), "Tmp_000.pdf")))
+            Chiama(f, "ListBox1_DoubleClick", f.ListBox1, EventArgs.Empty)
+            Dim aperto = Path.Combine(Path.GetTempPath(), "Tmp_000.pdf")
+            Assert.Equal(contenuto, File.ReadAllBytes(aperto))
+            Dim programma = Visore(aperto)
+            Assert.NotNull(programma)
+            programma.Kill()
 
             Assert.Contains("Verbale di consegna", Utente(Sub() f.CmdCancellaPDF.PerformClick()).Single())
             Assert.Equal(0, f.ListBox1.Items.Count)
