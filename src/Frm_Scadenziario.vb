@@ -13,8 +13,13 @@ Public Class Frm_Scadenziario
         Label2.Text = e.End
 
 
-        CercaScadenze()
-        MonthCalendar1.Focus()
+        ' Posted, so the calendar finishes its click first: run inside its mouse-down, riempio_elenco's
+        ' DoEvents lets Mono handle the mouse-up before the calendar holds its button, and the calendar
+        ' then keeps selecting (and searching) on every mouse move.
+        BeginInvoke(New MethodInvoker(Sub()
+                                          CercaScadenze()
+                                          MonthCalendar1.Focus()
+                                      End Sub))
 
     End Sub
     Private Sub CercaScadenze()

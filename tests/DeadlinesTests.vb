@@ -139,7 +139,23 @@ Public Class DeadlinesTests
 
     ' ------------------------------------------------------------------------------- the calendar
 
-    ' Frm_Menu "Scadenziario contratti"; a contract 4 notice falls on 1/8/2027 (30/9/2027 less 60).
+    ' A day of the calendar clicked as Mono delivers it (the release queued behind the press), then
+    ' the pointer moved over the next day with no button held.
+    Private Sub Clicca(ByVal cal As MonthCalendar, ByVal giorno As Date)
+        Dim punto = Function(d As Date) Enumerable.Range(0, cal.Width * cal.Height).Select(Function(i) New Drawing.Point(i Mod cal.Width, i \ cal.Width)).
+            First(Function(p) cal.HitTest(p).HitArea = MonthCalendar.HitArea.Date AndAlso cal.HitTest(p).Time.Date = d)
+        Dim premuto = New MouseEventArgs(MouseButtons.Left, 1, punto(giorno).X, punto(giorno).Y, 0)
+        cal.BeginInvoke(New MethodInvoker(Sub() Chiama(cal, "OnMouseUp", premuto)))
+        Chiama(cal, "OnMouseDown", premuto)
+        Application.DoEvents()
+        Dim oltre = punto(giorno.AddDays(1))
+        Chiama(cal, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, oltre.X, oltre.Y, 0))
+        Application.DoEvents()
+    End Sub
+
+    ' Frm_Menu "Scadenziario contratti"; a contract 4 notice falls on 1/8/2027 (30/9/2027 less 60),
+    ' none on 2/8/2027. Days clicked one after another each list their own notices, and the calendar
+    ' does not go on selecting as the pointer moves.
     <Fact>
     Sub Calendar_lists_the_notices_of_the_picked_day_and_opens_the_contract_until_Rinuncia()
         AvviaProgramma()
@@ -147,8 +163,12 @@ Public Class DeadlinesTests
         Dim cal = Forms.Frm_Scadenziario
         Try
             Assert.Contains(New Date(2027, 8, 1), cal.MonthCalendar1.BoldedDates)
-            cal.MonthCalendar1.SetDate(New Date(2027, 8, 1))
-            Assert.Equal("4", Codici(cal.ListView1))
+            cal.MonthCalendar1.SetDate(New Date(2027, 8, 20))
+            For Each giorno In {New Date(2027, 8, 2), New Date(2027, 8, 1)}
+                Clicca(cal.MonthCalendar1, giorno)
+                Assert.Equal({giorno, giorno}, {cal.MonthCalendar1.SelectionStart, cal.MonthCalendar1.SelectionEnd})
+                Assert.Equal(If(giorno.Day = 1, "4", ""), Codici(cal.ListView1))
+            Next
 
             Dim visto As String = Nothing
             cal.ListView1.Items(0).Selected = True
