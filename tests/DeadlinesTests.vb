@@ -42,9 +42,9 @@ Public Class DeadlinesTests
         Dim fine = Now.AddSeconds(10)
         Do
             For Each p In Process.GetProcesses()
-                Dim argomenti = "", cmdline = "/proc/" & p.Id & "/cmdline"
+                Dim argomenti = ""
                 Try
-                    argomenti = System.IO.File.ReadAllText(cmdline)
+                    argomenti = System.IO.File.ReadAllText("/proc/" & p.Id & "/cmdline")
                 Catch ex As IOException
                 End Try
                 If argomenti.Split(ChrW(0)).Contains(file) AndAlso Not argomenti.Contains("xdg-open") Then Return p
@@ -142,9 +142,10 @@ Public Class DeadlinesTests
     ' A day of the calendar clicked as Mono delivers it (the release queued behind the press), then
     ' the pointer moved over the next day with no button held.
     Private Sub Clicca(ByVal cal As MonthCalendar, ByVal giorno As Date)
-        Dim punto = Function(d As Date) Enumerable.Range(0, cal.Width * cal.Height).Select(Function(i) New Drawing.Point(i Mod cal.Width, i \ cal.Width)).
-            First(Function(p) cal.HitTest(p).HitArea = MonthCalendar.HitArea.Date AndAlso cal.HitTest(p).Time.Date = d)
-        Dim premuto = New MouseEventArgs(MouseButtons.Left, 1, punto(giorno).X, punto(giorno).Y, 0)
+        Dim punto = Function(d As Date) Enumerable.Range(0, cal.Width * cal.Height).Select(Function(i) cal.HitTest(i Mod cal.Width, i \ cal.Width)).
+            First(Function(h) h.HitArea = MonthCalendar.HitArea.Date AndAlso h.Time.Date = d).Point
+        Dim giu = punto(giorno)
+        Dim premuto = New MouseEventArgs(MouseButtons.Left, 1, giu.X, giu.Y, 0)
         cal.BeginInvoke(New MethodInvoker(Sub() Chiama(cal, "OnMouseUp", premuto)))
         Chiama(cal, "OnMouseDown", premuto)
         Application.DoEvents()
@@ -164,10 +165,10 @@ Public Class DeadlinesTests
         Try
             Assert.Contains(New Date(2027, 8, 1), cal.MonthCalendar1.BoldedDates)
             cal.MonthCalendar1.SetDate(New Date(2027, 8, 20))
-            For Each giorno In {New Date(2027, 8, 2), New Date(2027, 8, 1)}
-                Clicca(cal.MonthCalendar1, giorno)
-                Assert.Equal({giorno, giorno}, {cal.MonthCalendar1.SelectionStart, cal.MonthCalendar1.SelectionEnd})
-                Assert.Equal(If(giorno.Day = 1, "4", ""), Codici(cal.ListView1))
+            For Each clic In {(Giorno:=New Date(2027, 8, 2), Elenco:=""), (Giorno:=New Date(2027, 8, 1), Elenco:="4")}
+                Clicca(cal.MonthCalendar1, clic.Giorno)
+                Assert.Equal({clic.Giorno, clic.Giorno}, {cal.MonthCalendar1.SelectionStart, cal.MonthCalendar1.SelectionEnd})
+                Assert.Equal(clic.Elenco, Codici(cal.ListView1))
             Next
 
             Dim visto As String = Nothing
