@@ -38,12 +38,16 @@ Partial Public Class FrmMDI
 
         TipoDataBase = LeggiINI(fileini, "DataBase", "TipoDataBase")
 
-        PrimoAvvio = CBool(LeggiINI(fileini, "opzioni", "primoAvvio"))
+        If LeggiINI(fileini, "opzioni", "primoAvvio") <> "nn trovato" Then
+            PrimoAvvio = CBool(LeggiINI(fileini, "opzioni", "primoAvvio"))
+        End If
 
         'Valore massimo di righe da estrarre con le query
         cerca_NRecords = 1000
 
-        cerca_NRecords = CInt(LeggiINI(fileini, "DATABASE", "maxrecord"))
+        If LeggiINI(fileini, "DATABASE", "maxrecord") <> "nn trovato" Then
+            cerca_NRecords = CInt(LeggiINI(fileini, "DATABASE", "maxrecord"))
+        End If
 
         DataBaseXXX = ""
         DataBaseXXX = LeggiINI(fileini, "DATABASE", "DataBase")
@@ -96,7 +100,9 @@ Partial Public Class FrmMDI
         'Colore campi obbligatori con colore impostato nel file .ini
         Dim SplittatissimoColore As Object = Split(LeggiINI(fileini, "OPZIONI", "coloreCampiObbligatori"), ",")
 
-        coloreCampiObbligatori = Color.FromArgb(255, SplittatissimoColore(0), SplittatissimoColore(1), SplittatissimoColore(2))
+        If UBound(SplittatissimoColore) >= 2 Then
+            coloreCampiObbligatori = Color.FromArgb(255, SplittatissimoColore(0), SplittatissimoColore(1), SplittatissimoColore(2))
+        End If
         colore = coloreCampiObbligatori
 
 

@@ -28,4 +28,26 @@ Public Class StartTests
         Assert.Equal(2, tentativi)
         Assert.Equal("ADMIN", NomeUtente)
     End Sub
+
+    ' An ini without maxrecord, primoAvvio or the colour of the required fields: the start goes
+    ' on with the defaults.
+    <Fact>
+    Sub The_start_keeps_its_defaults_when_the_ini_lacks_optional_keys()
+        AvviaProgramma()
+        Dim ini = fileini
+        Dim ridotto = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(ridotto, IO.File.ReadAllLines(ini).Where(Function(r) Not r.StartsWith("maxrecord") AndAlso Not r.StartsWith("primoAvvio") AndAlso Not r.StartsWith("colore")))
+        Dim colore = coloreCampiObbligatori
+        fileini = ridotto
+        Try
+            ComeUtente(Sub() Chiama(Forms.FrmMDI, "FrmMDI_Load", Forms.FrmMDI, EventArgs.Empty), Sub(f) Accedi(f, "admin"))
+        Finally
+            fileini = ini
+            IO.File.Delete(ridotto)
+        End Try
+        Assert.Equal(1000, cerca_NRecords)
+        Assert.Equal(colore, coloreCampiObbligatori)
+        Assert.True(Forms.FrmMDI.Enabled)
+        Assert.Equal("ADMIN", NomeUtente)
+    End Sub
 End Class
