@@ -322,6 +322,7 @@ Private Sub PROBAsetKey(ByVal aKey As String)
     Dim B(50) As Byte
 
     B = System.Text.Encoding.Unicode.GetBytes(aKey)
+    ReDim Preserve B(50)
 
     For I = 0 To 15
       sBox(I + 1) = B(I) And &HF
