@@ -245,7 +245,7 @@ lst_elenco:
         RSElenco.Close()
         If VoceElenco(0) = "" Then Exit Sub
 
-        Num = InputBox("Inserire il numero documento relativo al pagamento", "Pagamenti", 0)
+        Num = Val(InputBox("Inserire il numero documento relativo al pagamento", "Pagamenti", 0))
         If Num <> 0 Then
             If MsgBox("Si è sicuri di voler inserire il documento " & Num & " sulla scrittura selezionata?", vbQuestion + vbYesNo + vbDefaultButton2, "A T T E N Z I O N E !!!") = vbYes Then
                 ' The reference is built from the first two characters of Barcode, then "-TES-",

@@ -243,7 +243,7 @@ Public Class MainWindowTests
         Dim righe As New List(Of List(Of String))
         Dim conferme As New List(Of String)
         Dim giorni As New Queue(Of Date)({#3/1/2026#, #3/31/2026#})
-        Dim passi As Integer, esporta As Boolean
+        Dim passi As Integer, esporta As Boolean, annullato As Boolean
         Dim uscita As New IO.StringWriter
         Dim prima = Console.Out
         ' The list shown before, whose query F5 must not export.
@@ -264,14 +264,16 @@ Public Class MainWindowTests
                                   esporta = True
                                   Tasto(f, Keys.F5)
                                   esporta = False
-                              Case 2
+                              Case 2, 3
                                   Scegli("Id", "1")
                               Case Else
                                   righe.Add(Colonna("Id"))
                                   f.Close()
                           End Select
                       ElseIf InputBoxAperto(f) Then
-                          Scrivi(f, "42")
+                          ' Cancelled the first time: nothing written, the list comes back.
+                          If annullato Then Scrivi(f, "42") Else Premi(f, "Cancel")
+                          annullato = True
                       ElseIf Messaggio(f) Then
                           conferme.Add(TestoDi(f))
                           Premi(f, "Yes")
