@@ -47,7 +47,7 @@ Public Class FrmUtenti
         End If
     End Sub
     Private Sub ListViewDblClick()
-        If ListView1.Items.Count <> 0 Then
+        If ListView1.SelectedItems.Count <> 0 Then
             TxtCerca.Text = ListView1.SelectedItems(0).SubItems(2).Text
             CercaRecord()
             TextBox1.Focus()
@@ -320,7 +320,7 @@ Public Class FrmUtenti
     Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
     Handles TextBox3.KeyDown
         If e.KeyCode = Keys.F4 Then
-            RicercaVeloce(TextBox3, "Select Descrizione, Codice from AA_Tbl_TipiUtente order by Descrizione", 1)
+            RicercaVeloce(TextBox3, "Select Descrizione, Tipo from AA_Tbl_TipiUtente order by Descrizione", 1)
             If VoceElenco(0) <> "" Then
                 Label7.Text = VoceElenco(0)
             End If

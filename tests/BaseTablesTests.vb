@@ -91,8 +91,14 @@ Public Class BaseTablesTests
     <Fact>
     Sub Users_list_by_name_Enter_opens_the_first_row_a_column_click_sorts()
         Dim codici As String() = Nothing, dopo1 As String() = Nothing, dopo2 As String() = Nothing, nomi As String() = Nothing, primo = ""
+        Dim senzaScelta = False
         ApriUtenti(MsgBoxResult.Ok,
             Sub(f)
+                ' Enter with no row selected opens nothing.
+                Utenti.ListView1.Items(0).Selected = False
+                Invio(Utenti, "ListView1_KeyPress", Utenti.ListView1)
+                senzaScelta = Utenti.GroupBox1.Visible
+                Utenti.ListView1.Items(0).Selected = True
                 Invio(Utenti, "ListView1_KeyPress", Utenti.ListView1)
                 primo = Utenti.TextBox1.Text
                 Utenti.CmdRinuncia.PerformClick()
@@ -104,6 +110,7 @@ Public Class BaseTablesTests
                 dopo2 = Colonna(Utenti.ListView1, 2)
                 Utenti.CmdFine.PerformClick()
             End Sub)
+        Assert.True(senzaScelta)
         Assert.Equal("ADMIN", primo)
         Assert.Equal({"Amministratore", "Utente dimostrativo"}, nomi)
         Assert.Equal({"ADMIN", "DEMO"}, codici)
@@ -162,8 +169,8 @@ Public Class BaseTablesTests
         Assert.True(cima > 10, "top row " & cima)
     End Sub
 
-    ' The user type: F4 in its box lists AA_Tbl_TipiUtente (Descrizione, Codice), the button next to
-    ' it (Descrizione, Tipo); the row picked fills the box and the description.
+    ' The user type: F4 in its box and the button next to it list AA_Tbl_TipiUtente (Descrizione,
+    ' Tipo); the row picked fills the box and the description.
     <Fact>
     Sub Users_user_type_picked_from_the_list_with_F4_and_with_the_button()
         Dim conF4 = "", conTasto = ""
