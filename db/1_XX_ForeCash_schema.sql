@@ -28,8 +28,7 @@ CREATE TABLE AA_Aziende (
 
 CREATE TABLE AA_Tbl_TipiUtente (
   Tipo        INT NOT NULL PRIMARY KEY,
-  Descrizione VARCHAR(50) NOT NULL DEFAULT '',
-  Codice      INT NOT NULL DEFAULT 0             -- same value as Tipo (FrmUtenti selects it)
+  Descrizione VARCHAR(50) NOT NULL DEFAULT ''
 );
 
 CREATE TABLE AA_Uffici (
