@@ -406,7 +406,9 @@ Public Class Frm_CreaMovSardinia
             MyConnection.Close()
 
         Catch ex As Exception
+            If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
             MyConnection.RollbackTrans()
+            MyConnection.Close()
             CloseLoading()
             MsgBox(ErrorToString())
             Exit Sub

@@ -176,22 +176,27 @@ Public Class RalmeVioTests
         Assert.Equal("ORD-9:9.00", CStr(Valore("Select group_concat(concat(Ordine, ':', Importo)) from SeC_Scratch where `User` = '" & utente & "'")))
     End Sub
 
-    ' An empty password is asked for, a wrong one is refused by the database: nothing is posted and
-    ' the day stays staged.
+    ' An empty password is asked for, a wrong one is refused by the database, and a day of 2028, a
+    ' year MINERA_Net has no document numbers for, fails alike on each try and leaves no connection
+    ' open: nothing is posted and the days stay staged.
     <Fact>
-    Sub Registra_incassi_refuses_an_empty_or_wrong_password()
-        Dim file = Cartella("i12_incassi3", RigheIncassi({"ORD-1", 7, #12/22/2026#, "Mario Rossi", "25,00 €", "PayPal"}))
+    Sub Registra_incassi_refuses_an_empty_or_wrong_password_or_an_unnumbered_year()
+        Dim file = Cartella("i12_incassi3", RigheIncassi({"ORD-1", 7, #12/22/2026#, "Mario Rossi", "25,00 €", "PayPal"}, {"ORD-2", 7, #1/3/2028#, "Mario Rossi", "5,00 €", "PayPal"}))
         Dim frm = ApriIncassi(file, True)
         Try
             frm.ComboBox1.SelectedIndex = 0
             Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True), Function(m) m.Contains("Digitare la password"))
             frm.PasswordTextBox.Text = "sbagliata"
             Assert.Contains(ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True), Function(m) m.Contains("Impossibile Connettersi al database"))
-            Assert.Equal({"22/12/2026"}, frm.ComboBox1.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
+            frm.PasswordTextBox.Text = "utente_app"
+            Dim primo = ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True)
+            Assert.Equal(primo, ComeUtente(Sub() frm.CmdRegistra.PerformClick(), si:=True))
+            Assert.Equal(0, CInt(Valore("Select count(*) from information_schema.processlist where user = 'utente_app'")))
+            Assert.Equal({"03/01/2028", "22/12/2026"}, frm.ComboBox1.Items.Cast(Of Object).Select(Function(x) CStr(x)).ToArray())
         Finally
             frm.Close()
         End Try
-        Assert.Equal(0, CInt(Valore("Select count(*) from MINERA_Net.MA_JournalEntries where PostingDate = '2026-12-22'")))
+        Assert.Equal(0, CInt(Valore("Select count(*) from MINERA_Net.MA_JournalEntries where PostingDate in ('2026-12-22', '2028-01-03')")))
         Assert.Equal(1, CInt(Valore("Select count(*) from SeC_Scratch where Data = '2026-12-22'")))
     End Sub
 
