@@ -50,7 +50,13 @@ Public Class Frm_CreaMovSardinia
 
         objexecl = CreateObject("Excel.Application")
 
-        objexecl.Workbooks.Open(filename)
+        Try
+            objexecl.Workbooks.Open(filename)
+        Catch ex As Exception
+            objexecl.Quit()
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
         Wb = objexecl.ActiveWorkbook
         xSht = objexecl.Worksheets(1)
         Col = xSht.UsedRange

@@ -36,7 +36,13 @@ Public Class Frm_CtrlPartite
         xlsApp = CreateObject("Excel.Application")
 
         'Apre il workbook
-        xlsApp.Workbooks.Open(Wrk)
+        Try
+            xlsApp.Workbooks.Open(Wrk)
+        Catch ex As Exception
+            xlsApp.Quit()
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
         xlsBook = xlsApp.ActiveWorkbook
 
         'Inizializza le variabili

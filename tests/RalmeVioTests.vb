@@ -49,10 +49,10 @@ Public Class RalmeVioTests
         Assert.Equal({"MP0007", "150,00", "0,00"}, {elenco(0)(0), elenco(0)(3), elenco(0)(4)})
     End Sub
 
-    ' Cancelling the file, answering No, or a refund amount that is not a number leave the previous
-    ' refunds as they were and show no list.
+    ' Cancelling the file, typing the name of a missing one, answering No, or a refund amount that is
+    ' not a number leave the previous refunds as they were and show no list.
     <Fact>
-    Sub Controllo_chiusura_partite_keeps_the_previous_refunds_when_cancelled_refused_or_on_a_bad_amount()
+    Sub Controllo_chiusura_partite_keeps_the_previous_refunds_when_cancelled_missing_refused_or_on_a_bad_amount()
         Collega()
         Db.Execute("Delete from SeC_Pagamenti")
         Db.Execute("Insert into SeC_Pagamenti (Fornitore, Id, Importo) values ('prima@esempio.example', 0, 5)")
@@ -61,6 +61,7 @@ Public Class RalmeVioTests
         Dim cattivo = Cartella("i12_rimborsi4", RigheRimborsi({"logistica.golfo@esempio.example", -80}, {"corriere.rapido@esempio.example", "dieci"}))
 
         Assert.Contains(ControllaPartite(Nothing, #12/1/2026#, elenco), Function(m) m.Contains("Importazione annullata"))
+        Assert.Contains(ControllaPartite(Mancante(), #12/1/2026#, elenco), Function(m) m.Contains("Impossibile aprire"))
         ControllaPartite(buono, #12/1/2026#, elenco, sì:=False)
         Assert.Contains(ControllaPartite(cattivo, #12/1/2026#, elenco), Function(m) m.Contains("""dieci"""))
 
@@ -149,10 +150,10 @@ Public Class RalmeVioTests
         End Try
     End Sub
 
-    ' Cancelling the file, answering No, or an amount that is not a number leave the user's staged
-    ' receipts as they were (20/12/2026, 9,00).
+    ' Cancelling the file, typing the name of a missing one, answering No, or an amount that is not a
+    ' number leave the user's staged receipts as they were (20/12/2026, 9,00).
     <Fact>
-    Sub Registra_incassi_keeps_the_staged_receipts_when_cancelled_refused_or_on_a_bad_amount()
+    Sub Registra_incassi_keeps_the_staged_receipts_when_cancelled_missing_refused_or_on_a_bad_amount()
         Collega()
         Dim utente = Environment.UserName
         EseguiConParametri("Delete from SeC_Scratch where `User` = ?", utente)
@@ -164,6 +165,8 @@ Public Class RalmeVioTests
 
         ApriIncassi(Nothing, True, messaggi).Close()
         Assert.Contains(messaggi, Function(m) m.Contains("Importazione annullata"))
+        ApriIncassi(Mancante(), True, messaggi).Close()
+        Assert.Contains(messaggi, Function(m) m.Contains("Impossibile aprire"))
         ApriIncassi(file, False, messaggi).Close()
         Dim frm = ApriIncassi(file, True, messaggi)
         Try
@@ -268,6 +271,11 @@ Public Class RalmeVioTests
             End Sub, sì)
         elenco = righe
         Return messaggi
+    End Function
+
+    ' The name of a workbook that is not there, as the user may type it in the file dialog.
+    Private Shared Function Mancante() As String
+        Return IO.Path.Combine(IO.Path.GetTempPath(), "i12_manca.xlsx")
     End Function
 
     Private Shared Function LeggiElenco(lv As ListView) As List(Of String())
