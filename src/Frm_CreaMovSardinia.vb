@@ -98,7 +98,9 @@ Public Class Frm_CreaMovSardinia
                     Rs.Close()
                     Db.CommitTrans()
                 Catch ex As Exception
+                    If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
                     Db.RollbackTrans()
+                    objexecl.Quit()
                     CloseLoading()
                     MsgBox(ErrorToString())
                     Exit Sub
@@ -119,6 +121,7 @@ Public Class Frm_CreaMovSardinia
                 CloseLoading()
                 Me.Show()
         End Select
+        objexecl.Quit()
     End Sub
     ''' <summary>
     ''' This runs on a separate thread so the progress dialog stays up while the UI thread works.

@@ -53,6 +53,7 @@ Public Class Frm_CtrlPartite
         Variabile = xlsmodifrangestart.Cells(10000, 64).Value
         'Chiede conferma prima di elaborare il file
         If MsgBox("Procedo con l'elaborazione del file " & Percorso & "?", vbQuestion + vbYesNo + vbDefaultButton2, "Importazione delivery Samsung") = vbNo Then
+            xlsApp.Quit()
             Exit Sub
         End If
         Try
@@ -89,11 +90,13 @@ Public Class Frm_CtrlPartite
             Db.CommitTrans()
         Catch ex As Exception
             Db.RollbackTrans()
+            xlsApp.Quit()
             MsgBox(ErrorToString())
             Exit Sub
         End Try
 
         xlsApp.Workbooks.Close()
+        xlsApp.Quit()
         ' Label2 holds the last date picked. Until one is picked, the calendar's current selection
         ' is used.
         Dim DataSel As Date = If(IsDate(Label2.Text), DateValue(Label2.Text), MonthCalendar1.SelectionStart.Date)
