@@ -22,9 +22,9 @@ Module Mod_Stampa
                 document.Save(nomePDF)
                 Process.Start(nomePDF)
                 Exit Do
-            Catch ex2 As Exception
-                ' A failed save or launch, such as a file still held open, moves on to the next
-                ' number. The loop ends only when both succeed.
+            Catch ex2 As System.IO.IOException When Indice < 999
+                ' A file error, such as a file still held open, moves on to the next number, up to
+                ' Temp_999.pdf; any other error, a failed launch too, goes to the caller.
                 Indice = Indice + 1
             End Try
         Loop
@@ -100,8 +100,13 @@ Module Mod_Stampa
             If Testo.ToString.Length = 0 Then
                 Continue For
             End If
+            ' Each line after the first one drawn starts one line lower.
+            If Primo_Giro = False Then
+                Y = Y + misura.Height
+            End If
+            Primo_Giro = False
             misura = gfx.MeasureString(Testo, Carattere)
-            ' A line that fits is drawn at the current Y without advancing it.
+            ' A line that fits is drawn whole at the current Y.
             If misura.Width < L Then
                 gfx.DrawString(Testo, Carattere, XBrushes.Black, X, Y)
             Else
@@ -117,17 +122,12 @@ Module Mod_Stampa
                             gfx.DrawString(Ultimo, Carattere, XBrushes.Black, X, Y)
                             ' Moves down by the height of the measured string that overflowed.
                             Y = Y + misura.Height
-                            Ultimo = parole(Indice_parola) & " "
                         End If
+                        ' The word starts the next line, whole even when it is wider than the box.
+                        Ultimo = parole(Indice_parola) & " "
                     End If
                 Next
                 If Ultimo <> "" Then
-                    ' Only the tail of the first wrapped line stays on the current Y. Each later
-                    ' tail moves down one line first.
-                    If Primo_Giro = False Then
-                        Y = Y + misura.Height
-                    End If
-                    Primo_Giro = False
                     gfx.DrawString(Ultimo, Carattere, XBrushes.Black, X, Y)
                 End If
             End If
