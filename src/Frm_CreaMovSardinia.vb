@@ -50,7 +50,13 @@ Public Class Frm_CreaMovSardinia
 
         objexecl = CreateObject("Excel.Application")
 
-        objexecl.Workbooks.Open(filename)
+        Try
+            objexecl.Workbooks.Open(filename)
+        Catch ex As Exception
+            objexecl.Quit()
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
         Wb = objexecl.ActiveWorkbook
         xSht = objexecl.Worksheets(1)
         Col = xSht.UsedRange
@@ -92,7 +98,9 @@ Public Class Frm_CreaMovSardinia
                     Rs.Close()
                     Db.CommitTrans()
                 Catch ex As Exception
+                    If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
                     Db.RollbackTrans()
+                    objexecl.Quit()
                     CloseLoading()
                     MsgBox(ErrorToString())
                     Exit Sub
@@ -113,6 +121,7 @@ Public Class Frm_CreaMovSardinia
                 CloseLoading()
                 Me.Show()
         End Select
+        objexecl.Quit()
     End Sub
     ''' <summary>
     ''' This runs on a separate thread so the progress dialog stays up while the UI thread works.
@@ -406,7 +415,9 @@ Public Class Frm_CreaMovSardinia
             MyConnection.Close()
 
         Catch ex As Exception
+            If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
             MyConnection.RollbackTrans()
+            MyConnection.Close()
             CloseLoading()
             MsgBox(ErrorToString())
             Exit Sub
