@@ -62,7 +62,8 @@ Public Class FrmRegFineMese
     Private Sub RiempiLista()
         Dim Riga As Integer
         Dim Azienda As String
-        ' This needs a selected company; with none, SelectedItems(0) throws.
+        ' With no company selected, ListView2 keeps its current contents.
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
         Riga = Val(ListView1.SelectedItems(0).Index)
         ' The company code is read from the second column.
         Azienda = ListView1.Items(Riga).SubItems(1).Text
@@ -94,7 +95,8 @@ Public Class FrmRegFineMese
         Dim Azienda As String
 
 
-        ' This needs a selected row in ListView2; with none, SelectedItems(0) throws.
+        ' A company must also be selected, because the list is reloaded for it after the delete.
+        If ListView2.SelectedItems.Count = 0 Or ListView1.SelectedItems.Count = 0 Then Exit Sub
         Riga = Val(ListView2.SelectedItems(0).Index)
 
         If MsgBox("Si è sicuri di voler cancellare la riga selezionata?", MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Question + MsgBoxStyle.YesNo, "A T T E N Z I O N E !!!") = MsgBoxResult.Yes Then

@@ -239,6 +239,27 @@ Public Class MaintenanceTests
         End Try
     End Sub
 
+    <Fact>
+    Sub Cancella_without_a_row_or_a_company_selected_and_Nuovo_without_a_company_change_nothing()
+        Db.Execute("Insert into AA_RegFineMese (Azienda, Gruppo, Commessa, CliFor, PrevistoSaldo, RagSoCliFor, Importo, Riga, IdPartita, Note, Id) " &
+                   "Values ('IE', 'FORNITORI', 'IE-001', '20001', 202605, 'Cartiera Sarda S.p.A.', -300.25, 26, 0, '', 7)")
+        Dim f = ApriRegFineMese("IE")
+        Try
+            f.ListView2.SelectedItems.Clear()
+            Assert.Empty(ComeUtente(Sub() f.CmdCancella.PerformClick(), si:=True))
+            ' A click on the empty space of the company list leaves no company selected.
+            Seleziona(f.ListView2, "Id", "7")
+            f.ListView1.SelectedItems.Clear()
+            Assert.Empty(ComeUtente(Sub() f.CmdCancella.PerformClick(), si:=True))
+            Assert.Contains(ComeUtente(Sub() f.CmdNuovo.PerformClick()), Function(m) m.Contains("Selezionare prima un'azienda"))
+            Assert.Equal(3L, CLng(Valore("Select Count(*) from AA_RegFineMese")))
+            Assert.Equal(2, f.ListView2.Items.Count)
+        Finally
+            If Not f.IsDisposed Then f.Close()
+            RipristinaRegFineMese()
+        End Try
+    End Sub
+
 #End Region
 
 #Region "FrmCheckScritture and Mago 1, 2"
