@@ -145,6 +145,7 @@ Public Class Frm_Fidi
 
         Dim i As Int32, v As Int32
 
+        If ListView1.SelectedItems.Count = 0 Then Exit Function
         If ListView1.Items.Count <> 0 Then
 
             If ListView1.Columns.Count > 1 Then

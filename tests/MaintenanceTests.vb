@@ -609,6 +609,24 @@ Public Class MaintenanceTests
         End Try
     End Sub
 
+    <Fact>
+    Sub Enter_in_the_list_with_no_credit_line_selected_opens_none()
+        Dim aperto As New List(Of Boolean)
+        Fidi(Sub(f)
+                 f.ComboBox2.Text = "2026"
+                 Seleziona(f.ListView1, "Azienda", "US")
+                 f.grigliadclick()
+                 f.CmdRinuncia.PerformClick()
+                 For Each anno In {"2027", "2026"}
+                     f.ComboBox2.Text = anno
+                     f.ListView1.SelectedItems.Clear()
+                     Chiama(f, "ListView1_KeyPress", f.ListView1, New KeyPressEventArgs(ChrW(13)))
+                     aperto.Add(f.GroupBox1.Enabled)
+                 Next
+             End Sub)
+        Assert.Equal({False, False}, aperto)
+    End Sub
+
 #End Region
 
 End Class
