@@ -50,7 +50,7 @@ Public Class FrmUffici
     End Sub
 
     Private Sub ListViewDblClick()
-        If ListView1.Items.Count = 0 Then Exit Sub
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
         ' Column 1 holds the office name. The search box takes it so that CercaRecord can load
         ' that row.
         Me.TxtCerca.Text = ListView1.SelectedItems.Item(0).SubItems(1).Text
@@ -337,6 +337,7 @@ Public Class FrmUffici
 
         Catch ex As Exception
             Cursor.Current = Cursors.Default
+            If Rs.State = 1 Then Rs.Close()
             ' Any exception while the transaction is open rolls the whole save back.
             Db.RollbackTrans()
             MsgBox(ErrorToString())

@@ -523,6 +523,40 @@ Public Class BaseTablesTests
         Assert.Equal("legale@azienda.example", CStr(Valore("SELECT Mail FROM AA_Uffici WHERE Ufficio = 'LEGALE'")))
     End Sub
 
+    ' Enter with no row selected opens nothing. A save that fails, the office being deleted
+    ' meanwhile, leaves search and save working.
+    <Fact>
+    Sub Offices_Enter_without_a_row_opens_nothing_and_a_failed_save_leaves_search_and_save_working()
+        Dim aperto = True
+        Collega()
+        Db.Execute("INSERT INTO AA_Uffici (Ufficio, Mail) VALUES ('ARCHIVIO', 'archivio@azienda.example')")
+        Try
+            Dim messaggi = ApriUffici(MsgBoxResult.Ok,
+                Sub(f)
+                    Uffici.ListView1.SelectedItems.Clear()
+                    Invio(Uffici, "ListView1_KeyPress", Uffici.ListView1)
+                    aperto = Uffici.GroupBox2.Visible
+                    Uffici.TxtCerca.Text = "ARCHIVIO"
+                    Invio(Uffici, "TxtCerca_KeyPress", Uffici.TxtCerca)
+                    Db.Execute("DELETE FROM AA_Uffici WHERE Ufficio = 'ARCHIVIO'")
+                    Uffici.TextBox2.Text = "archivio2@azienda.example"
+                    Uffici.CmdRegistra.PerformClick()
+                    Uffici.CmdRinuncia.PerformClick()
+                    Uffici.TxtCerca.Text = "LEGALE"
+                    Invio(Uffici, "TxtCerca_KeyPress", Uffici.TxtCerca)
+                    Uffici.TextBox2.Text = "ufficio.legale@azienda.example"
+                    Uffici.CmdRegistra.PerformClick()
+                    Uffici.CmdFine.PerformClick()
+                End Sub)
+            Assert.False(aperto)
+            Assert.Single(messaggi)
+            Assert.Equal("ufficio.legale@azienda.example", CStr(Valore("SELECT Mail FROM AA_Uffici WHERE Ufficio = 'LEGALE'")))
+        Finally
+            Db.Execute("DELETE FROM AA_Uffici WHERE Ufficio = 'ARCHIVIO'")
+            Db.Execute("UPDATE AA_Uffici SET Mail = 'legale@azienda.example' WHERE Ufficio = 'LEGALE'")
+        End Try
+    End Sub
+
     <Fact>
     Sub Offices_delete_asks_confirmation_and_the_list_drops_the_office()
         Collega()
