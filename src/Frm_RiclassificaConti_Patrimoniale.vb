@@ -172,7 +172,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
 
         '**** valorizza la variabile esterna ndatabase con quello del database della società corrispondente
         rsTemp.Open("Select * from AA_Aziende where Codice = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "'", Db, 3, 1)
-        NDataBase = CStr(rsTemp.Fields("DatabaseName").Value)
+        If Not rsTemp.EOF Then NDataBase = CStr(rsTemp.Fields("DatabaseName").Value)
         rsTemp.Close()
     End Sub
 
