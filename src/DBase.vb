@@ -234,7 +234,7 @@ Module DBase
                             End If
                         End If
 
-                    Case ADODB.DataTypeEnum.adChar, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adLongVarChar, ADODB.DataTypeEnum.adVarWChar
+                    Case ADODB.DataTypeEnum.adChar, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adLongVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adWChar, ADODB.DataTypeEnum.adLongVarWChar
                         ' The leading apostrophe makes Excel keep the cell as text, so "00123"
                         ' keeps its zeros.
                         oExcel.cells(Riga, s + 1).Formula = "'" & Trim(rsfornitori.Fields(s).Value & "")
@@ -308,7 +308,7 @@ Module DBase
                             oExcel.cells(Riga, s + 1).Formula = RSElenco.Fields(s).Value
                         End If
 
-                    Case ADODB.DataTypeEnum.adChar, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adLongVarChar, ADODB.DataTypeEnum.adVarWChar
+                    Case ADODB.DataTypeEnum.adChar, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adLongVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adWChar, ADODB.DataTypeEnum.adLongVarWChar
                         oExcel.cells(Riga, s + 1).Formula = "'" & Trim(RSElenco.Fields(s).Value & "")
                     ' Unsigned tiny int columns are not in this list and reach the message branch.
                     Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adDecimal, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adInteger, _
@@ -360,6 +360,7 @@ Module DBase
             FileOpen(FileNum, NomeFile, OpenMode.Output)
         Catch eccezione As Exception
             MsgBox("Impossibile accedere a """ & NomeFile & """", MsgBoxStyle.Critical, "Errore")
+            RSElenco.Close()
             Exit Sub
         End Try
 
@@ -652,8 +653,10 @@ Err_Errore:
 
             Return
 xover:
-            ' Discards the row opened by AddNew when the sheet column rejects a value.
+            ' Discards the row opened by AddNew when the sheet column rejects a value, and skips the
+            ' rest of that row, whose fields would otherwise go to the row written before.
             RsExcel.CancelUpdate()
+            i = RSElenco.Fields.Count
             Resume Next
         Loop
 
@@ -764,6 +767,7 @@ xover:
             Return
 xover:
             RsExcel.CancelUpdate()
+            i = RSElenco.Fields.Count
             Resume Next
         Loop
 
@@ -888,6 +892,7 @@ xover:
             Return
 xover:
             RsExcel.CancelUpdate()
+            i = RSElenco.Fields.Count
             Resume Next
         Loop
 
