@@ -163,13 +163,13 @@ Partial Public Class PrintForm
         RsComune.Close()
         Dim j As Integer = 0
         ' SaveToFile with overwrite still throws while the file is held open. Any exception moves
-        ' on to the next name (Logo_000, Logo_001, ...). The loop exits only when a save succeeds
-        ' and has no upper limit. Past 999 the name grows to four digits.
+        ' on to the next name (Logo_000, Logo_001, ...) up to Logo_999; a save that fails there
+        ' too, as in a temp folder that cannot be written, stops the print with its error.
         Do
             Try
                 d.SaveToFile(IO.Path.GetTempPath() & "Logo_" & Format(j, "000") & ".jpg", ADODB.SaveOptionsEnum.adSaveCreateOverWrite)
                 Exit Do
-            Catch ex As Exception
+            Catch ex As Exception When j < 999
                 j = j + 1
             End Try
         Loop
