@@ -81,6 +81,8 @@ Partial Public Class PrintForm
         Catch ex As Exception
         End Try
 
+        ' As in Button11_Click: a file error moves on to the next name, up to Temp_999.pdf; any
+        ' other error, such as a missing PDF printer, stops with that error.
         Do While True
             Try
                 Dim Nome_PDF As String = "C:\windows\temp\Temp_" & Format$(idx, "000") & ".pdf"
@@ -90,7 +92,7 @@ Partial Public Class PrintForm
                 _PDoc.Print()
                 UltimoPDF = Nome_PDF
                 Exit Do
-            Catch ex As Exception
+            Catch ex As IOException When idx < 999
                 idx = idx + 1
             End Try
         Loop
