@@ -72,9 +72,11 @@ Partial Public Class PrintForm
 
         Dim NumPagina As Short
 
-        NumPagina = Val(InputBox("Pagina da visualizzare:", , PrintPreviewControl1.StartPage))
+        ' A page past the last one goes to the last one, as the preview itself would show.
+        NumPagina = Math.Min(Math.Max(Val(InputBox("Pagina da visualizzare:", , PrintPreviewControl1.StartPage)), 0), UltimaPagina)
 
-        ' Val gives 0 for a cancelled box or non-numeric text, and that leaves the page unchanged.
+        ' Val gives 0 for a cancelled box or non-numeric text, and that leaves the page unchanged,
+        ' as does a negative page.
         If Val(NumPagina) = 0 Then Exit Sub
         ' Typed page numbers are 1-based, hence the -1 for StartPage.
         PrintPreviewControl1.StartPage = NumPagina - 1

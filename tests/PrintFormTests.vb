@@ -406,6 +406,40 @@ Public Class PrintFormTests
         Assert.Equal({"Pagina 1 di 2 / 0", "Pagina 2 di 2 / 1"}, viste)
     End Sub
 
+    ' Vai a pagina: a page past the last one, however large, shows the last one; a negative page
+    ' leaves the page as it is. Each number goes in the InputBox that Button4 opens.
+    <Fact>
+    Sub Vai_a_pagina_keeps_to_the_pages_there_are()
+        CashFlow(27)
+        Dim numeri As New Queue(Of String)({"-1", "9", "1", "99999"})
+        Dim numero As String = Nothing
+        Dim viste As New List(Of String)
+        Dim messaggi = ComeUtente(
+            Sub() Forms.PrintForm.ShowDialog(),
+            Sub(f)
+                Dim p = TryCast(f, PrintForm)
+                If p Is Nothing Then
+                    Controlli(f).OfType(Of TextBox)().First().Text = numero
+                    Controlli(f).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                ElseIf numero IsNot Nothing OrElse Not p.Label1.Text.StartsWith("Pagina") Then
+                ElseIf numeri.Count = 0 Then
+                    p.Button8.PerformClick()
+                Else
+                    numero = numeri.Dequeue()
+                    Try
+                        p.Button4.PerformClick()
+                        viste.Add(p.Label1.Text & " / " & p.PrintPreviewControl1.StartPage)
+                    Catch ex As Exception
+                        viste.Add(ex.GetType().Name)
+                    End Try
+                    numero = Nothing
+                End If
+            End Sub)
+        Forms.PrintForm.Close()
+        Assert.Empty(messaggi)
+        Assert.Equal({"Pagina 1 di 2 / 0", "Pagina 2 di 2 / 1", "Pagina 1 di 2 / 0", "Pagina 2 di 2 / 1"}, viste)
+    End Sub
+
     ' ---- error path
 
     ' A PDF export whose report fails stops with the report's error (it used to retry for ever
