@@ -623,8 +623,8 @@ Partial Public Class PrintForm
 
         Y = CurrentY
 
-        ' The alignment offset uses TextMeasurement before this text is measured, so it holds the
-        ' size of the last text measured by either helper.
+        ' The alignment offset and the frame's height use the size of this text.
+        TextMeasurement = e.Graphics.MeasureString(Testo, XFont)
         If Allineamento = "D" Then
 
             CurrentX = CurrentX + (Lunghezza - TextMeasurement.Width - 5)
