@@ -136,7 +136,8 @@ InizioPagina:
         LCol(11) = 80
         Dim Tot As Integer = 0
 
-        ' The widths add up to 1510, so the row lines run from 45 to 1560.
+        ' The widths add up to 1510, so the row lines run from 45 to 1560, on a skipped page too.
+        xInt = 0
         For i = 1 To 11
             xInt = xInt + LCol(i)
         Next
