@@ -291,7 +291,8 @@ SubPrimaRigaStampa:
 
             ' Pending amounts are lines not marked "OK" for the same job and account, excluding
             ' this order. The year comes from this row's expected delivery date, not the order
-            ' date.
+            ' date. No row means 0 here too.
+            TotaleAutorizzazione = 0
             Sql = "Select Sum(TaxableAmount) as Importo from " & NDataBase & ".dbo.MA_PurchaseOrdDetails where Year(ExpectedDeliveryDate) = " & Year(RS.Fields("ExpectedDeliveryDate").Value) &
                   " and ReferenceDocNo <> 'OK' and Job = '" & CommessaSql & "' and PurchaseOrdId <> " & RS.Fields("PurchaseOrdId").Value & " Group By OffSet Having OffSet = '" & ContoSql & "'"
             NewRS.Open(Sql, Db, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
@@ -304,7 +305,8 @@ SubPrimaRigaStampa:
             Stampa(e, 7, 0, _Font, Brushes.Black, "D", Format(TotaleAutorizzazione, "#,##0"), YPos, False, Nothing, False)
 
             ' For "AB", this order counts only its lines not yet marked "OK". Other companies
-            ' count every line of the order.
+            ' count every line of the order. No row means 0, not the pending amount above.
+            TotaleAutorizzazione = 0
             If Ditta <> "AB" Then
                 YPos += 17
                 Stampa(e, 2, 0, _Font, Brushes.Black, "S", "Questa autorizzazione", YPos, False, Nothing, False)
@@ -592,10 +594,14 @@ SubPrimaRigaStampa:
         End If
 
         ' Pages before the requested start page are still laid out so that their rows are consumed
-        ' from RS. The surface is then cleared and the routine jumps back to lay out the next page
-        ' on the same PrintPageEventArgs.
+        ' from RS. The surface is then cleared and its margin shift undone, and the routine jumps
+        ' back to lay out the next page on the same PrintPageEventArgs, which starts as a page
+        ' asked for below does.
         If _currentPage < _PDoc.PrinterSettings.FromPage Then
             e.Graphics.Clear(Color.White)
+            e.Graphics.ResetTransform()
+            PrimaRigaOrdine = True
+            TotOrdine(1) = 0
             GoTo SubPrimaRigaStampa
         End If
 
