@@ -72,9 +72,11 @@ Partial Public Class PrintForm
 
         Dim NumPagina As Short
 
-        NumPagina = Val(InputBox("Pagina da visualizzare:", , PrintPreviewControl1.StartPage))
+        ' A page past the last one goes to the last one, as the preview itself would show.
+        NumPagina = Math.Min(Math.Max(Val(InputBox("Pagina da visualizzare:", , PrintPreviewControl1.StartPage)), 0), UltimaPagina)
 
-        ' Val gives 0 for a cancelled box or non-numeric text, and that leaves the page unchanged.
+        ' Val gives 0 for a cancelled box or non-numeric text, and that leaves the page unchanged,
+        ' as does a negative page.
         If Val(NumPagina) = 0 Then Exit Sub
         ' Typed page numbers are 1-based, hence the -1 for StartPage.
         PrintPreviewControl1.StartPage = NumPagina - 1
@@ -621,8 +623,8 @@ Partial Public Class PrintForm
 
         Y = CurrentY
 
-        ' The alignment offset uses TextMeasurement before this text is measured, so it holds the
-        ' size of the last text measured by either helper.
+        ' The alignment offset and the frame's height use the size of this text.
+        TextMeasurement = e.Graphics.MeasureString(Testo, XFont)
         If Allineamento = "D" Then
 
             CurrentX = CurrentX + (Lunghezza - TextMeasurement.Width - 5)
