@@ -30,146 +30,156 @@ Module Mod_IEgo
 
         frm.ProgressBar1.Maximum = 16
         db.BeginTrans()
+        Try
 
-        ' The FixDate of the extraction being archived (not the newest in the archive, which is
-        ' another one after an older extraction has been restored).
-        RSElenco.Open("Select Max(FixDate) as FixDate FROM XX_SaldiBancaMese", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-        Dim StrData = "CONVERT(DATETIME, '" & Format(RSElenco.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
-        RSElenco.Close()
+            ' The FixDate of the extraction being archived (not the newest in the archive, which is
+            ' another one after an older extraction has been restored).
+            RSElenco.Open("Select Max(FixDate) as FixDate FROM XX_SaldiBancaMese", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Dim StrData = "CONVERT(DATETIME, '" & Format(RSElenco.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
+            RSElenco.Close()
 
-        frm.Label1.Text = "Archiviazione tabella XX_Actual"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_Actual Select * from XX_Actual")
-        db.Execute("Truncate Table XX_Actual")
-        frm.ProgressBar1.Value = 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Actual"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_Actual Select * from XX_Actual")
+            db.Execute("Truncate Table XX_Actual")
+            frm.ProgressBar1.Value = 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_Actual_Fittizie"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_Actual_Fittizie Select * from XX_Actual_Fittizie")
-        db.Execute("Truncate Table XX_Actual_Fittizie")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Actual_Fittizie"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_Actual_Fittizie Select * from XX_Actual_Fittizie")
+            db.Execute("Truncate Table XX_Actual_Fittizie")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_BCORettificato_New"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_BCORettificato_New Select * from XX_BCORettificato_New")
-        db.Execute("Truncate Table XX_BCORettificato_New")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-
-        frm.Label1.Text = "Archiviazione tabella XX_BilanciPerCommesse"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_BilanciPerCommesse Select * from XX_BilanciPerCommesse")
-        db.Execute("Truncate Table XX_BilanciPerCommesse")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_BCORettificato_New"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_BCORettificato_New Select * from XX_BCORettificato_New")
+            db.Execute("Truncate Table XX_BCORettificato_New")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
 
-        frm.Label1.Text = "Archiviazione tabella XX_Fidi"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_Fidi Select * from XX_Fidi")
-        db.Execute("Truncate Table XX_Fidi")
-        frm.ProgressBar1.Value += 1
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_BilanciPerCommesse"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_BilanciPerCommesse Select * from XX_BilanciPerCommesse")
+            db.Execute("Truncate Table XX_BilanciPerCommesse")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
 
-        frm.Label1.Text = "Archiviazione tabella XX_IVA"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_IVA Select * from XX_IVA")
-        db.Execute("Truncate Table XX_IVA")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_Partite"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_Partite Select * from XX_Partite")
-        db.Execute("Truncate Table XX_Partite")
-        frm.ProgressBar1.Value += 1
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Fidi"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_Fidi Select * from XX_Fidi")
+            db.Execute("Truncate Table XX_Fidi")
+            frm.ProgressBar1.Value += 1
+            Application.DoEvents()
 
 
-        frm.Label1.Text = "Archiviazione tabella XX_PartiteAcconti"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_PartiteAcconti Select * from XX_PartiteAcconti")
-        db.Execute("Truncate Table XX_PartiteAcconti")
-        frm.ProgressBar1.Value += 1
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_IVA"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_IVA Select * from XX_IVA")
+            db.Execute("Truncate Table XX_IVA")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_PrevisionaliExtra"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_PrevisionaliExtra Select * from XX_PrevisionaliExtra")
-        db.Execute("Truncate Table XX_PrevisionaliExtra")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_RegFineMese"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_RegFineMese Select * from XX_RegFineMese")
-        db.Execute("Truncate Table XX_RegFineMese")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_SaldiBanca"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_SaldiBanca Select * from XX_SaldiBanca")
-        db.Execute("Truncate Table XX_SaldiBanca")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_SaldiBancaMese Select * from XX_SaldiBancaMese")
-        db.Execute("Truncate Table XX_SaldiBancaMese")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese_Fittizie"
-        Application.DoEvents()
-        db.Execute("INSERT INTO ZZ_SaldiBancaMese_Fittizie Select * from XX_SaldiBancaMese_Fittizie")
-        db.Execute("Truncate Table XX_SaldiBancaMese_Fittizie")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Partite"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_Partite Select * from XX_Partite")
+            db.Execute("Truncate Table XX_Partite")
+            frm.ProgressBar1.Value += 1
+            Application.DoEvents()
 
 
-        Dim RsParametri As New Recordset
-        Dim EsercizioOld As Integer
-        Dim EsercizioNew As Integer
-        Dim MeseApertura As Integer
-        Dim Righe As Integer
-        RsParametri.Open("Select Id, Valore FROM AA_Parametri", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            frm.Label1.Text = "Archiviazione tabella XX_PartiteAcconti"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_PartiteAcconti Select * from XX_PartiteAcconti")
+            db.Execute("Truncate Table XX_PartiteAcconti")
+            frm.ProgressBar1.Value += 1
+            Application.DoEvents()
 
-        While Not RsParametri.EOF
-            Select Case RsParametri.Fields("Id").Value
+            frm.Label1.Text = "Archiviazione tabella XX_PrevisionaliExtra"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_PrevisionaliExtra Select * from XX_PrevisionaliExtra")
+            db.Execute("Truncate Table XX_PrevisionaliExtra")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-                Case 1
-                    EsercizioOld = RsParametri.Fields("Valore").Value
-                Case 2
+            frm.Label1.Text = "Archiviazione tabella XX_RegFineMese"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_RegFineMese Select * from XX_RegFineMese")
+            db.Execute("Truncate Table XX_RegFineMese")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-                    EsercizioNew = RsParametri.Fields("Valore").Value
+            frm.Label1.Text = "Archiviazione tabella XX_SaldiBanca"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_SaldiBanca Select * from XX_SaldiBanca")
+            db.Execute("Truncate Table XX_SaldiBanca")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-                Case 3
-                    MeseApertura = RsParametri.Fields("Valore").Value
+            frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_SaldiBancaMese Select * from XX_SaldiBancaMese")
+            db.Execute("Truncate Table XX_SaldiBancaMese")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-            End Select
-            RsParametri.MoveNext()
-        End While
+            frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese_Fittizie"
+            Application.DoEvents()
+            db.Execute("INSERT INTO ZZ_SaldiBancaMese_Fittizie Select * from XX_SaldiBancaMese_Fittizie")
+            db.Execute("Truncate Table XX_SaldiBancaMese_Fittizie")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        RsParametri.Close()
 
-        db.Execute("Insert INTO ZZ_Periodi Values(" & StrData & ", " & MeseApertura & ", " & EsercizioNew & ", " & EsercizioOld & ", '" & Replace(Descr, "'", "''") & "', 0)", Righe)
-        db.CommitTrans()
+            Dim RsParametri As New Recordset
+            Dim EsercizioOld As Integer
+            Dim EsercizioNew As Integer
+            Dim MeseApertura As Integer
+            Dim Righe As Integer
+            RsParametri.Open("Select Id, Valore FROM AA_Parametri", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+
+            While Not RsParametri.EOF
+                Select Case RsParametri.Fields("Id").Value
+
+                    Case 1
+                        EsercizioOld = RsParametri.Fields("Valore").Value
+                    Case 2
+
+                        EsercizioNew = RsParametri.Fields("Valore").Value
+
+                    Case 3
+                        MeseApertura = RsParametri.Fields("Valore").Value
+
+                End Select
+                RsParametri.MoveNext()
+            End While
+
+            RsParametri.Close()
+
+            db.Execute("Insert INTO ZZ_Periodi Values(" & StrData & ", " & MeseApertura & ", " & EsercizioNew & ", " & EsercizioOld & ", '" & Replace(Descr, "'", "''") & "', 0)", Righe)
+            db.CommitTrans()
+
+        Catch ex As Exception
+            db.RollbackTrans()
+            If RSElenco.State = 1 Then RSElenco.Close()
+            frm.Label1.Visible = False
+            frm.ProgressBar1.Visible = False
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
 
         MsgBox("Archiviazione terminata", MsgBoxStyle.Information, "A T T E N Z I O N E !!!")
 
@@ -185,120 +195,129 @@ Module Mod_IEgo
         db.BeginTrans()
         Dim frm As FrmMDI
         frm = FrmMDI
-        frm.Label1.Visible = True
-        frm.ProgressBar1.Visible = True
+        Try
+            frm.Label1.Visible = True
+            frm.ProgressBar1.Visible = True
 
-        frm.ProgressBar1.Maximum = 13
-        frm.ProgressBar1.Value = 0
-        frm.Label1.Text = "Archiviazione tabella XX_Actual"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_Actual")
-        db.Execute("INSERT INTO SZ_Actual Select * from XX_Actual")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.ProgressBar1.Maximum = 13
+            frm.ProgressBar1.Value = 0
+            frm.Label1.Text = "Archiviazione tabella XX_Actual"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_Actual")
+            db.Execute("INSERT INTO SZ_Actual Select * from XX_Actual")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_Actual_Fittizie"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_Actual_Fittizie")
-        db.Execute("INSERT INTO SZ_Actual_Fittizie Select * from XX_Actual_Fittizie")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Actual_Fittizie"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_Actual_Fittizie")
+            db.Execute("INSERT INTO SZ_Actual_Fittizie Select * from XX_Actual_Fittizie")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_BCORettificato_New"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_BCORettificato_New")
-        db.Execute("INSERT INTO SZ_BCORettificato_New Select * from XX_BCORettificato_New")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-
-        frm.Label1.Text = "Archiviazione tabella XX_BilanciPerCommesse"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_BilanciPerCommesse")
-        db.Execute("INSERT INTO SZ_BilanciPerCommesse Select * from XX_BilanciPerCommesse")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_BCORettificato_New"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_BCORettificato_New")
+            db.Execute("INSERT INTO SZ_BCORettificato_New Select * from XX_BCORettificato_New")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
 
-        frm.Label1.Text = "Archiviazione tabella XX_Fidi"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_Fidi")
-        db.Execute("INSERT INTO SZ_Fidi Select * from XX_Fidi")
-        frm.ProgressBar1.Value += 1
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_IVA"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_IVA")
-        db.Execute("INSERT INTO SZ_IVA Select * from XX_IVA")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_Partite"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_Partite")
-        db.Execute("INSERT INTO SZ_Partite Select * from XX_Partite")
-        frm.ProgressBar1.Value += 1
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_BilanciPerCommesse"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_BilanciPerCommesse")
+            db.Execute("INSERT INTO SZ_BilanciPerCommesse Select * from XX_BilanciPerCommesse")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
 
-        frm.Label1.Text = "Archiviazione tabella XX_PartiteAcconti"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_PartiteAcconti")
-        db.Execute("INSERT INTO SZ_PartiteAcconti Select * from XX_PartiteAcconti")
-        frm.ProgressBar1.Value += 1
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Fidi"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_Fidi")
+            db.Execute("INSERT INTO SZ_Fidi Select * from XX_Fidi")
+            frm.ProgressBar1.Value += 1
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_PrevisionaliExtra"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_PrevisionaliExtra")
-        db.Execute("INSERT INTO SZ_PrevisionaliExtra Select * from XX_PrevisionaliExtra")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_IVA"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_IVA")
+            db.Execute("INSERT INTO SZ_IVA Select * from XX_IVA")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
 
-        frm.Label1.Text = "Archiviazione tabella XX_RegFineMese"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_RegFineMese")
-        db.Execute("INSERT INTO SZ_RegFineMese Select * from XX_RegFineMese")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_SaldiBanca"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_SaldiBanca")
-        db.Execute("INSERT INTO SZ_SaldiBanca Select * from XX_SaldiBanca")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_SaldiBancaMese")
-        db.Execute("INSERT INTO SZ_SaldiBancaMese Select * from XX_SaldiBancaMese")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
-
-        frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese_Fittizie"
-        Application.DoEvents()
-        db.Execute("Truncate Table SZ_SaldiBancaMese_Fittizie")
-        db.Execute("INSERT INTO SZ_SaldiBancaMese_Fittizie Select * from XX_SaldiBancaMese_Fittizie")
-        frm.ProgressBar1.Value += 1
-        frm.ProgressBar1.Update()
-        Application.DoEvents()
+            frm.Label1.Text = "Archiviazione tabella XX_Partite"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_Partite")
+            db.Execute("INSERT INTO SZ_Partite Select * from XX_Partite")
+            frm.ProgressBar1.Value += 1
+            Application.DoEvents()
 
 
-        db.Execute("Update AA_Parametri Set Valore = (Select Valore From AA_Parametri where Id = 2) where Id = 13")
-        db.Execute("Update AA_Parametri Set Valore = (Select Valore From AA_Parametri where Id = 3) where Id = 14")
+            frm.Label1.Text = "Archiviazione tabella XX_PartiteAcconti"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_PartiteAcconti")
+            db.Execute("INSERT INTO SZ_PartiteAcconti Select * from XX_PartiteAcconti")
+            frm.ProgressBar1.Value += 1
+            Application.DoEvents()
 
-        db.CommitTrans()
+            frm.Label1.Text = "Archiviazione tabella XX_PrevisionaliExtra"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_PrevisionaliExtra")
+            db.Execute("INSERT INTO SZ_PrevisionaliExtra Select * from XX_PrevisionaliExtra")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
+
+            frm.Label1.Text = "Archiviazione tabella XX_RegFineMese"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_RegFineMese")
+            db.Execute("INSERT INTO SZ_RegFineMese Select * from XX_RegFineMese")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
+
+            frm.Label1.Text = "Archiviazione tabella XX_SaldiBanca"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_SaldiBanca")
+            db.Execute("INSERT INTO SZ_SaldiBanca Select * from XX_SaldiBanca")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
+
+            frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_SaldiBancaMese")
+            db.Execute("INSERT INTO SZ_SaldiBancaMese Select * from XX_SaldiBancaMese")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
+
+            frm.Label1.Text = "Archiviazione tabella XX_SaldiBancaMese_Fittizie"
+            Application.DoEvents()
+            db.Execute("Truncate Table SZ_SaldiBancaMese_Fittizie")
+            db.Execute("INSERT INTO SZ_SaldiBancaMese_Fittizie Select * from XX_SaldiBancaMese_Fittizie")
+            frm.ProgressBar1.Value += 1
+            frm.ProgressBar1.Update()
+            Application.DoEvents()
+
+
+            db.Execute("Update AA_Parametri Set Valore = (Select Valore From AA_Parametri where Id = 2) where Id = 13")
+            db.Execute("Update AA_Parametri Set Valore = (Select Valore From AA_Parametri where Id = 3) where Id = 14")
+
+            db.CommitTrans()
+
+        Catch ex As Exception
+            db.RollbackTrans()
+            frm.Label1.Visible = False
+            frm.ProgressBar1.Visible = False
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
 
         MsgBox("Archiviazione terminata", MsgBoxStyle.Information, "A T T E N Z I O N E !!!")
 

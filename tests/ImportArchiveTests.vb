@@ -236,6 +236,20 @@ Public Class ImportArchiveTests
         Assert.True(Righe("XX_Actual") > 0)
     End Sub
 
+    ' Archived twice: the second time finds the work tables empty and fails, and is rolled back.
+    <Fact>
+    Sub Archiviazione_that_fails_is_rolled_back_and_hides_the_progress()
+        Utente(Sub() Archivia("Chiusura marzo 2026"))
+        Dim messaggi = Utente(Sub() Forms.FrmMDI.ArchiviazioneStoricaDeiDatiCASHFLOWECreazioneFileExcelConIDettagliToolStripMenuItem.PerformClick(),
+                              Sub(f) Rispondi(f, IO.Path.Combine(Cartella, "vuoto.xlsx"), "Ancora"))
+        Assert.DoesNotContain(messaggi, Function(m) m.Contains("Archiviazione terminata"))
+        Assert.Equal(2, Righe("ZZ_Periodi"))
+        Assert.False(Forms.FrmMDI.ProgressBar1.Visible)
+        Assert.Equal(0, RSElenco.State)
+        Db.BeginTrans()   ' none left open
+        Db.RollbackTrans()
+    End Sub
+
     ' ------------------------------------------------------------------ 4. delete or resume an extraction
 
     Private Function Scegli(ByVal azione As Action, ByVal voce As String, Optional ByVal si As Boolean = True) As List(Of String)
