@@ -1060,67 +1060,76 @@ Module Mod_IEgo
         Dim Rs1 As New Recordset
         Dim Rs2 As New Recordset
         Dim Rs3 As New Recordset
+        Try
 
-        Rs1.Open("Select * from " & DataBase & ".dbo.MA_JournalEntries where AccTpl = 'PREVIRS' and RefNo LIKE '" & Hex(PNId) & "-" & PNLine & "%'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Rs1.Open("Select * from " & DataBase & ".dbo.MA_JournalEntries where AccTpl = 'PREVIRS' and RefNo LIKE '" & Hex(PNId) & "-" & PNLine & "%' and SUBSTRING(RefNo, " & Len(Hex(PNId) & "-" & PNLine) + 1 & ", 1) NOT BETWEEN '0' AND '9'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
 
-        Dim Behaviour As Integer
-        Dim ImportoDare As Double
-        Dim ImportoAvere As Double
-        Dim Righe As Integer
+            Dim Behaviour As Integer
+            Dim ImportoDare As Double
+            Dim ImportoAvere As Double
+            Dim Righe As Integer
 
-        If Rs1.EOF Then
-            Rs1.Close()
-            db.RollbackTrans()
-            MsgBox("Attenzione!  Problemi con la cancellazione........", MsgBoxStyle.Information, "A T T E N Z I O N E !!!")
-            Exit Sub
-        End If
-
-        Do While Not Rs1.EOF
-            Rs2.Open("Select * from " & DataBase & ".dbo.MA_CostAccEntries where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-            If Not Rs2.EOF Then
-                Rs3.Open("Select * from " & DataBase & ".dbo.MA_CostAccEntriesDetail where EntryId = " & Rs2.Fields("EntryId").Value, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-                Do While Not Rs3.EOF
-                    If Rs3.Fields("DebitCreditSign").Value Then
-                        If Rs3.Fields("DebitCreditSign").Value = 4980736 Then
-                            Behaviour = 0
-                        Else
-                            Behaviour = 1
-                        End If
-                    End If
-                    AggiornaSaldiContabili(DataBase, Rs3.Fields("Account").Value, Rs3.Fields("Job").Value, Rs3.Fields("CostCenter").Value, Rs3.Fields("Amount").Value, Month(Rs3.Fields("AccrualDate").Value), Year(Rs3.Fields("AccrualDate").Value), Behaviour, True)
-                    Rs3.MoveNext()
-                Loop
-                Rs3.Close()
-
-                db.Execute("Delete from " & DataBase & ".dbo.MA_CostAccEntriesDetail where EntryId = " & Rs2.Fields("EntryId").Value, Righe)
+            If Rs1.EOF Then
+                Rs1.Close()
+                db.RollbackTrans()
+                MsgBox("Attenzione!  Problemi con la cancellazione........", MsgBoxStyle.Information, "A T T E N Z I O N E !!!")
+                Exit Sub
             End If
-            Rs2.Close()
 
-            Rs2.Open("Select * from " & DataBase & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-            Do While Not Rs2.EOF
+            Do While Not Rs1.EOF
+                Rs2.Open("Select * from " & DataBase & ".dbo.MA_CostAccEntries where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+                If Not Rs2.EOF Then
+                    Rs3.Open("Select * from " & DataBase & ".dbo.MA_CostAccEntriesDetail where EntryId = " & Rs2.Fields("EntryId").Value, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+                    Do While Not Rs3.EOF
+                        If Rs3.Fields("DebitCreditSign").Value Then
+                            If Rs3.Fields("DebitCreditSign").Value = 4980736 Then
+                                Behaviour = 0
+                            Else
+                                Behaviour = 1
+                            End If
+                        End If
+                        AggiornaSaldiContabili(DataBase, Rs3.Fields("Account").Value, Rs3.Fields("Job").Value, Rs3.Fields("CostCenter").Value, Rs3.Fields("Amount").Value, Month(Rs3.Fields("AccrualDate").Value), Year(Rs3.Fields("AccrualDate").Value), Behaviour, True)
+                        Rs3.MoveNext()
+                    Loop
+                    Rs3.Close()
 
-                If Rs2.Fields("DebitCreditSign").Value = 4980736 Then
-                    ImportoDare = -Rs2.Fields("Amount").Value
-                Else
-                    ImportoAvere = -Rs2.Fields("Amount").Value
+                    db.Execute("Delete from " & DataBase & ".dbo.MA_CostAccEntriesDetail where EntryId = " & Rs2.Fields("EntryId").Value, Righe)
                 End If
+                Rs2.Close()
+
+                Rs2.Open("Select * from " & DataBase & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+                Do While Not Rs2.EOF
+
+                    If Rs2.Fields("DebitCreditSign").Value = 4980736 Then
+                        ImportoDare = -Rs2.Fields("Amount").Value
+                    Else
+                        ImportoAvere = -Rs2.Fields("Amount").Value
+                    End If
 
 
-                Rs2.MoveNext()
+                    Rs2.MoveNext()
+                Loop
+                Rs2.Close()
+
+                db.Execute("Delete from " & DataBase & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
+                db.Execute("Delete from " & DataBase & ".dbo.MA_JournalEntriesForecast where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
+                db.Execute("Delete from " & DataBase & ".dbo.MA_JournalEntries where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
+                db.Execute("Delete from " & DataBase & ".dbo.MA_CostAccEntries where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
+                Rs1.MoveNext()
             Loop
-            Rs2.Close()
+            Rs1.Close()
 
-            db.Execute("Delete from " & DataBase & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
-            db.Execute("Delete from " & DataBase & ".dbo.MA_JournalEntriesForecast where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
-            db.Execute("Delete from " & DataBase & ".dbo.MA_JournalEntries where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
-            db.Execute("Delete from " & DataBase & ".dbo.MA_CostAccEntries where JournalEntryId = " & Rs1.Fields("JournalEntryId").Value, Righe)
-            Rs1.MoveNext()
-        Loop
-        Rs1.Close()
+            db.Execute("Delete from BCO_PNotaRGenRisc where Azienda = '" & Replace(Azienda, "'", "''") & "' and IdPNota = " & PNId & " and Riga = " & PNLine, Righe)
 
-        db.Execute("Delete from BCO_PNotaRGenRisc where Azienda = '" & Replace(Azienda, "'", "''") & "' and IdPNota = " & PNId & " and Riga = " & PNLine, Righe)
+            db.CommitTrans()
 
-        db.CommitTrans()
+        Catch ex As Exception
+            db.RollbackTrans()
+            If Rs1.State = 1 Then Rs1.Close()
+            If Rs2.State = 1 Then Rs2.Close()
+            If Rs3.State = 1 Then Rs3.Close()
+            MsgBox(ErrorToString())
+        End Try
 
     End Sub
 
@@ -1131,36 +1140,43 @@ Module Mod_IEgo
         Importo = Replace(Importo, ".", "")
         Importo = Replace(Importo, ",", ".")
         db.BeginTrans()
+        Try
 
-        Dim CmdSel As New Command
-        CmdSel.ActiveConnection = db
-        CmdSel.CommandText = "Select * from " & DataBase & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = ? and SubId = " & PNLine
-        CmdSel.Parameters.Append(CmdSel.CreateParameter("JournalEntryId", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(PNId), 1), PNId))
-        Rs.Open(CmdSel, Type.Missing, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Dim CmdSel As New Command
+            CmdSel.ActiveConnection = db
+            CmdSel.CommandText = "Select * from " & DataBase & ".dbo.MA_JournalEntriesGLDetail where JournalEntryId = ? and SubId = " & PNLine
+            CmdSel.Parameters.Append(CmdSel.CreateParameter("JournalEntryId", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(PNId), 1), PNId))
+            Rs.Open(CmdSel, Type.Missing, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
 
-        Dim Righe As Integer
-        Dim ImportoDare As Double
-        Dim ImportoAvere As Double
+            Dim Righe As Integer
+            Dim ImportoDare As Double
+            Dim ImportoAvere As Double
 
-        If Rs.Fields("DebitCreditSign").Value = 4980736 Then
-            ImportoDare = -Rs.Fields("Amount").Value
-        Else
-            ImportoAvere = -Rs.Fields("Amount").Value
-        End If
+            If Rs.Fields("DebitCreditSign").Value = 4980736 Then
+                ImportoDare = -Rs.Fields("Amount").Value
+            Else
+                ImportoAvere = -Rs.Fields("Amount").Value
+            End If
 
-        Rs.Close()
+            Rs.Close()
 
-        Dim StrSql As String
-        StrSql = "Update " & DataBase & ".dbo.MA_JournalEntriesGLDetail set StartingOfUseDate = CONVERT(DATETIME, '" & Replace(DataDa, "'", "''") & " 00:00', 102) "
-        StrSql += ", EndingOfUseDate = CONVERT(DATETIME, '" & Replace(DataA, "'", "''") & " 00:00', 102), AccrualDeferralTot = ? where JournalEntryId = ? and SubId = " & PNLine
+            Dim StrSql As String
+            StrSql = "Update " & DataBase & ".dbo.MA_JournalEntriesGLDetail set StartingOfUseDate = CONVERT(DATETIME, '" & Replace(DataDa, "'", "''") & " 00:00', 102) "
+            StrSql += ", EndingOfUseDate = CONVERT(DATETIME, '" & Replace(DataA, "'", "''") & " 00:00', 102), AccrualDeferralTot = ? where JournalEntryId = ? and SubId = " & PNLine
 
-        Dim CmdUpd As New Command
-        CmdUpd.ActiveConnection = db
-        CmdUpd.CommandText = StrSql
-        CmdUpd.Parameters.Append(CmdUpd.CreateParameter("AccrualDeferralTot", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(Importo), 1), Importo))
-        CmdUpd.Parameters.Append(CmdUpd.CreateParameter("JournalEntryId", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(PNId), 1), PNId))
-        CmdUpd.Execute(Righe)
-        db.CommitTrans()
+            Dim CmdUpd As New Command
+            CmdUpd.ActiveConnection = db
+            CmdUpd.CommandText = StrSql
+            CmdUpd.Parameters.Append(CmdUpd.CreateParameter("AccrualDeferralTot", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(Importo), 1), Importo))
+            CmdUpd.Parameters.Append(CmdUpd.CreateParameter("JournalEntryId", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(PNId), 1), PNId))
+            CmdUpd.Execute(Righe)
+            db.CommitTrans()
+
+        Catch ex As Exception
+            db.RollbackTrans()
+            If Rs.State = 1 Then Rs.Close()
+            MsgBox(ErrorToString())
+        End Try
 
     End Sub
 
