@@ -632,14 +632,14 @@ Module Mod_IEgo
 
             ' Calcolo Risconti
             Dim Giorni As Integer = DateDiff("d", DataDa, DataA) + 1
-            DataBase2 = CDate(Format(GiorniMese(Month(DataDa)), "00") & "/" & Mid(Format(DataDa, "dd/MM/yyyy"), 4))
+            DataBase2 = CDate(Format(Date.DaysInMonth(Year(DataDa), Month(DataDa)), "00") & "/" & Mid(Format(DataDa, "dd/MM/yyyy"), 4))
             Dim GiorniInizio As Integer = DateDiff("d", DataDa, DataBase2) + 1
 
             DiffMese = Importo / Giorni
 
             Ind = 1
             Dim Ann = Year(DataDa)
-            If Ann = 2020 Or Ann = 2024 Or Ann = 2028 Or Ann = 2032 Or Ann = 2036 Then GiorniMese(2) = 29
+            If Date.IsLeapYear(Ann) Then GiorniMese(2) = 29
             Dim DataMese As Integer = Month(DataDa)
             Dim DataBase3 As Long = (Year(DataDa) * 100) + Month(DataDa)
             Dim DataBase4 As Long = (Year(DataA) * 100) + Month(DataA)
@@ -654,7 +654,11 @@ Module Mod_IEgo
                 Do While True
                     Ind += 1
                     DataMese += 1
-                    If DataMese = 13 Then Exit Do
+                    If DataMese = 13 Then
+                        DataMese = 1
+                        Ann += 1
+                        GiorniMese(2) = If(Date.IsLeapYear(Ann), 29, 28)
+                    End If
                     DataBase5 = Ann * 100 + DataMese
                     If DataBase5 > DataBase4 Then Exit Do
                     If DataBase5 <> DataBase4 Then
@@ -687,7 +691,7 @@ Module Mod_IEgo
                     Rs2.Fields(Ind1).Value = Rs1.Fields(Ind1).Value
                 Next
                 Dim CH = Format(MesiPN(i), "000000").Substring(4, 2)
-                Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
 
                 Select Case CH
                     Case "01"
@@ -763,7 +767,7 @@ Module Mod_IEgo
                 Rs2.Fields("SubId").Value = 1
 
                 Dim CH = Format(MesiPN(i), "000000").Substring(4, 2)
-                Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                 Rs2.Fields("AccrualDate").Value = Rs2.Fields("PostingDate").Value
                 If Rs1.Fields("DebitCreditSign").Value = 4980736 Then
                     Rs2.Fields("DebitCreditSign").Value = 4980737
@@ -796,7 +800,7 @@ Module Mod_IEgo
                 Rs2.Fields("SubId").Value = 2
 
                 Dim CH = Format(MesiPN(i), "000000").Substring(4, 2)
-                Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                 Rs2.Fields("AccrualDate").Value = Rs2.Fields("PostingDate").Value
                 If Rs1.Fields("DebitCreditSign").Value = 4980736 Then
                     Rs2.Fields("DebitCreditSign").Value = 4980737
@@ -863,7 +867,7 @@ Module Mod_IEgo
                     Rs2.Fields("CodeType").Value = 7995394
                     If Len(Hex(PNId) & "-" & PNSubId & SuffCA) > 10 Then SuffCA = SuffCA.Substring(1)
                     Rs2.Fields("RefNo").Value = Hex(PNId) & "-" & PNSubId & SuffCA
-                    Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                    Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                     Rs2.Fields("AccrualDate").Value = Rs2.Fields("PostingDate").Value
                     Rs2.Fields("DocumentDate").Value = Rs2.Fields("PostingDate").Value
                     Rs2.Fields("DocNo").Value = "PREV-RS"
@@ -891,7 +895,7 @@ Module Mod_IEgo
                         RS6.Fields("Line").Value = IndRiga
 
                         Dim CH1 = Format(MesiPN(i), "000000").Substring(4, 2)
-                        RS6.Fields("PostingDate").Value = Format(GiorniMese(Val(CH1)), "00") & "/" & CH1 & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                        RS6.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH1)), "00") & "/" & CH1 & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                         RS6.Fields("AccrualDate").Value = RS6.Fields("PostingDate").Value
 
                         If RS5.Fields("DebitCreditSign").Value = 4980736 Then
@@ -903,7 +907,7 @@ Module Mod_IEgo
                         End If
                         RS6.Fields("Amount").Value = System.Math.Round(RiscontiMese(i) * ContaMesi(RS5.Fields("Line").Value), 2)
 
-                        AggiornaSaldiContabili(DataBase, RS5.Fields("Account").Value, RS5.Fields("Job").Value, RS5.Fields("CostCenter").Value, RS6.Fields("Amount").Value, Month(RS6.Fields("AccrualDate").Value), Year(RS5.Fields("AccrualDate").Value), Ind1, False)
+                        AggiornaSaldiContabili(DataBase, RS5.Fields("Account").Value, RS5.Fields("Job").Value, RS5.Fields("CostCenter").Value, RS6.Fields("Amount").Value, Month(RS6.Fields("AccrualDate").Value), Year(RS6.Fields("AccrualDate").Value), Ind1, False)
                         RS6.Update()
                         RS5.MoveNext()
                     Loop
