@@ -1213,11 +1213,9 @@ Module Mod_IEgo
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'")
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
-
-                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_SuppQuotasDetail Set ReferenceDocNo = 'OK' where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
                 RsElencoDoc.Open("Select * from CC_Archivio_Autorizzazioni where Azienda = ''", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
                 Dim Strsql As String = "Select * from " & NDataBase & ".dbo.MA_SuppQuotasDetail where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value
@@ -1248,6 +1246,7 @@ Module Mod_IEgo
                 Rs4.Close()
                 RsElencoDoc.Close()
 
+                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_SuppQuotasDetail Set ReferenceDocNo = 'OK' where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
                 RsConnection.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
 
@@ -1260,7 +1259,7 @@ Module Mod_IEgo
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'")
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
@@ -1277,7 +1276,7 @@ Module Mod_IEgo
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'")
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
@@ -1293,7 +1292,11 @@ Module Mod_IEgo
 
 
         Catch ex As Exception
-
+            If RsConnection.State = 1 Then
+                RsConnection.RollbackTrans()
+                RsConnection.Close()
+            End If
+            MsgBox(ErrorToString())
         End Try
 
 
