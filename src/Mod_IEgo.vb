@@ -5,10 +5,10 @@ Module Mod_IEgo
         Dim rsContatore As New Recordset
         Dim NFascicolo As String
 
-        rsContatore.Open("Select Max(Fascicolo) as Fascicolo from DW_Documenti where Left(BarCode,2) = '" & Replace(Azienda, "'", "''") & "'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+        rsContatore.Open("Select Top 1 Fascicolo from DW_Documenti where Left(BarCode,2) = '" & Replace(Azienda, "'", "''") & "' order by Len(Fascicolo) desc, Fascicolo desc", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Dim numerofasc As Long
 
-        If IsDBNull(rsContatore.Fields("Fascicolo").Value) Then
+        If rsContatore.EOF Then
             numerofasc = 0
         Else
             numerofasc = Val(rsContatore.Fields("Fascicolo").Value)
