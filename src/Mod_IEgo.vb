@@ -5,10 +5,10 @@ Module Mod_IEgo
         Dim rsContatore As New Recordset
         Dim NFascicolo As String
 
-        rsContatore.Open("Select Max(Fascicolo) as Fascicolo from DW_Documenti where Left(BarCode,2) = '" & Replace(Azienda, "'", "''") & "'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+        rsContatore.Open("Select Top 1 Fascicolo from DW_Documenti where Left(BarCode,2) = '" & Replace(Azienda, "'", "''") & "' order by Len(Fascicolo) desc, Fascicolo desc", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Dim numerofasc As Long
 
-        If IsDBNull(rsContatore.Fields("Fascicolo").Value) Then
+        If rsContatore.EOF Then
             numerofasc = 0
         Else
             numerofasc = Val(rsContatore.Fields("Fascicolo").Value)
@@ -30,6 +30,7 @@ Module Mod_IEgo
 
         frm.ProgressBar1.Maximum = 16
         db.BeginTrans()
+        Try
 
         ' The FixDate of the extraction being archived (not the newest in the archive, which is
         ' another one after an older extraction has been restored).
@@ -171,6 +172,15 @@ Module Mod_IEgo
         db.Execute("Insert INTO ZZ_Periodi Values(" & StrData & ", " & MeseApertura & ", " & EsercizioNew & ", " & EsercizioOld & ", '" & Replace(Descr, "'", "''") & "', 0)", Righe)
         db.CommitTrans()
 
+        Catch ex As Exception
+            db.RollbackTrans()
+            If RSElenco.State = 1 Then RSElenco.Close()
+            frm.Label1.Visible = False
+            frm.ProgressBar1.Visible = False
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
+
         MsgBox("Archiviazione terminata", MsgBoxStyle.Information, "A T T E N Z I O N E !!!")
 
         frm.Label1.Visible = False
@@ -185,6 +195,7 @@ Module Mod_IEgo
         db.BeginTrans()
         Dim frm As FrmMDI
         frm = FrmMDI
+        Try
         frm.Label1.Visible = True
         frm.ProgressBar1.Visible = True
 
@@ -299,6 +310,14 @@ Module Mod_IEgo
         db.Execute("Update AA_Parametri Set Valore = (Select Valore From AA_Parametri where Id = 3) where Id = 14")
 
         db.CommitTrans()
+
+        Catch ex As Exception
+            db.RollbackTrans()
+            frm.Label1.Visible = False
+            frm.ProgressBar1.Visible = False
+            MsgBox(ErrorToString())
+            Exit Sub
+        End Try
 
         MsgBox("Archiviazione terminata", MsgBoxStyle.Information, "A T T E N Z I O N E !!!")
 
@@ -613,14 +632,14 @@ Module Mod_IEgo
 
             ' Calcolo Risconti
             Dim Giorni As Integer = DateDiff("d", DataDa, DataA) + 1
-            DataBase2 = CDate(Format(GiorniMese(Month(DataDa)), "00") & "/" & Mid(Format(DataDa, "dd/MM/yyyy"), 4))
+            DataBase2 = CDate(Format(Date.DaysInMonth(Year(DataDa), Month(DataDa)), "00") & "/" & Mid(Format(DataDa, "dd/MM/yyyy"), 4))
             Dim GiorniInizio As Integer = DateDiff("d", DataDa, DataBase2) + 1
 
             DiffMese = Importo / Giorni
 
             Ind = 1
             Dim Ann = Year(DataDa)
-            If Ann = 2020 Or Ann = 2024 Or Ann = 2028 Or Ann = 2032 Or Ann = 2036 Then GiorniMese(2) = 29
+            If Date.IsLeapYear(Ann) Then GiorniMese(2) = 29
             Dim DataMese As Integer = Month(DataDa)
             Dim DataBase3 As Long = (Year(DataDa) * 100) + Month(DataDa)
             Dim DataBase4 As Long = (Year(DataA) * 100) + Month(DataA)
@@ -635,7 +654,11 @@ Module Mod_IEgo
                 Do While True
                     Ind += 1
                     DataMese += 1
-                    If DataMese = 13 Then Exit Do
+                    If DataMese = 13 Then
+                        DataMese = 1
+                        Ann += 1
+                        GiorniMese(2) = If(Date.IsLeapYear(Ann), 29, 28)
+                    End If
                     DataBase5 = Ann * 100 + DataMese
                     If DataBase5 > DataBase4 Then Exit Do
                     If DataBase5 <> DataBase4 Then
@@ -668,7 +691,7 @@ Module Mod_IEgo
                     Rs2.Fields(Ind1).Value = Rs1.Fields(Ind1).Value
                 Next
                 Dim CH = Format(MesiPN(i), "000000").Substring(4, 2)
-                Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
 
                 Select Case CH
                     Case "01"
@@ -744,7 +767,7 @@ Module Mod_IEgo
                 Rs2.Fields("SubId").Value = 1
 
                 Dim CH = Format(MesiPN(i), "000000").Substring(4, 2)
-                Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                 Rs2.Fields("AccrualDate").Value = Rs2.Fields("PostingDate").Value
                 If Rs1.Fields("DebitCreditSign").Value = 4980736 Then
                     Rs2.Fields("DebitCreditSign").Value = 4980737
@@ -777,7 +800,7 @@ Module Mod_IEgo
                 Rs2.Fields("SubId").Value = 2
 
                 Dim CH = Format(MesiPN(i), "000000").Substring(4, 2)
-                Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                 Rs2.Fields("AccrualDate").Value = Rs2.Fields("PostingDate").Value
                 If Rs1.Fields("DebitCreditSign").Value = 4980736 Then
                     Rs2.Fields("DebitCreditSign").Value = 4980737
@@ -844,7 +867,7 @@ Module Mod_IEgo
                     Rs2.Fields("CodeType").Value = 7995394
                     If Len(Hex(PNId) & "-" & PNSubId & SuffCA) > 10 Then SuffCA = SuffCA.Substring(1)
                     Rs2.Fields("RefNo").Value = Hex(PNId) & "-" & PNSubId & SuffCA
-                    Rs2.Fields("PostingDate").Value = Format(GiorniMese(Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                    Rs2.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH)), "00") & "/" & CH & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                     Rs2.Fields("AccrualDate").Value = Rs2.Fields("PostingDate").Value
                     Rs2.Fields("DocumentDate").Value = Rs2.Fields("PostingDate").Value
                     Rs2.Fields("DocNo").Value = "PREV-RS"
@@ -872,7 +895,7 @@ Module Mod_IEgo
                         RS6.Fields("Line").Value = IndRiga
 
                         Dim CH1 = Format(MesiPN(i), "000000").Substring(4, 2)
-                        RS6.Fields("PostingDate").Value = Format(GiorniMese(Val(CH1)), "00") & "/" & CH1 & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
+                        RS6.Fields("PostingDate").Value = Format(Date.DaysInMonth(MesiPN(i) \ 100, Val(CH1)), "00") & "/" & CH1 & "/" & Format(MesiPN(i), "000000").Substring(0, 4)
                         RS6.Fields("AccrualDate").Value = RS6.Fields("PostingDate").Value
 
                         If RS5.Fields("DebitCreditSign").Value = 4980736 Then
@@ -884,7 +907,7 @@ Module Mod_IEgo
                         End If
                         RS6.Fields("Amount").Value = System.Math.Round(RiscontiMese(i) * ContaMesi(RS5.Fields("Line").Value), 2)
 
-                        AggiornaSaldiContabili(DataBase, RS5.Fields("Account").Value, RS5.Fields("Job").Value, RS5.Fields("CostCenter").Value, RS6.Fields("Amount").Value, Month(RS6.Fields("AccrualDate").Value), Year(RS5.Fields("AccrualDate").Value), Ind1, False)
+                        AggiornaSaldiContabili(DataBase, RS5.Fields("Account").Value, RS5.Fields("Job").Value, RS5.Fields("CostCenter").Value, RS6.Fields("Amount").Value, Month(RS6.Fields("AccrualDate").Value), Year(RS6.Fields("AccrualDate").Value), Ind1, False)
                         RS6.Update()
                         RS5.MoveNext()
                     Loop
@@ -1041,8 +1064,9 @@ Module Mod_IEgo
         Dim Rs1 As New Recordset
         Dim Rs2 As New Recordset
         Dim Rs3 As New Recordset
+        Try
 
-        Rs1.Open("Select * from " & DataBase & ".dbo.MA_JournalEntries where AccTpl = 'PREVIRS' and RefNo LIKE '" & Hex(PNId) & "-" & PNLine & "%'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+        Rs1.Open("Select * from " & DataBase & ".dbo.MA_JournalEntries where AccTpl = 'PREVIRS' and RefNo LIKE '" & Hex(PNId) & "-" & PNLine & "%' and SUBSTRING(RefNo, " & Len(Hex(PNId) & "-" & PNLine) + 1 & ", 1) NOT BETWEEN '0' AND '9'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
 
         Dim Behaviour As Integer
         Dim ImportoDare As Double
@@ -1103,6 +1127,14 @@ Module Mod_IEgo
 
         db.CommitTrans()
 
+        Catch ex As Exception
+            db.RollbackTrans()
+            If Rs1.State = 1 Then Rs1.Close()
+            If Rs2.State = 1 Then Rs2.Close()
+            If Rs3.State = 1 Then Rs3.Close()
+            MsgBox(ErrorToString())
+        End Try
+
     End Sub
 
     Sub ModificaRisconto(DataBase As String, PNId As String, PNLine As Integer, DataDa As String, DataA As String, Importo As String)
@@ -1112,6 +1144,7 @@ Module Mod_IEgo
         Importo = Replace(Importo, ".", "")
         Importo = Replace(Importo, ",", ".")
         db.BeginTrans()
+        Try
 
         Dim CmdSel As New Command
         CmdSel.ActiveConnection = db
@@ -1142,6 +1175,12 @@ Module Mod_IEgo
         CmdUpd.Parameters.Append(CmdUpd.CreateParameter("JournalEntryId", DataTypeEnum.adVarChar, ParameterDirectionEnum.adParamInput, Math.Max(Len(PNId), 1), PNId))
         CmdUpd.Execute(Righe)
         db.CommitTrans()
+
+        Catch ex As Exception
+            db.RollbackTrans()
+            If Rs.State = 1 Then Rs.Close()
+            MsgBox(ErrorToString())
+        End Try
 
     End Sub
 
@@ -1174,11 +1213,9 @@ Module Mod_IEgo
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'")
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
-
-                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_SuppQuotasDetail Set ReferenceDocNo = 'OK' where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
                 RsElencoDoc.Open("Select * from CC_Archivio_Autorizzazioni where Azienda = ''", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
                 Dim Strsql As String = "Select * from " & NDataBase & ".dbo.MA_SuppQuotasDetail where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value
@@ -1209,6 +1246,7 @@ Module Mod_IEgo
                 Rs4.Close()
                 RsElencoDoc.Close()
 
+                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_SuppQuotasDetail Set ReferenceDocNo = 'OK' where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
                 RsConnection.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
 
@@ -1221,7 +1259,7 @@ Module Mod_IEgo
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'")
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
@@ -1238,7 +1276,7 @@ Module Mod_IEgo
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'")
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
@@ -1254,7 +1292,11 @@ Module Mod_IEgo
 
 
         Catch ex As Exception
-
+            If RsConnection.State = 1 Then
+                RsConnection.RollbackTrans()
+                RsConnection.Close()
+            End If
+            MsgBox(ErrorToString())
         End Try
 
 
