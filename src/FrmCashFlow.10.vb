@@ -219,12 +219,14 @@ Partial Public Class FrmCashFlow
             DtoX = "CONVERT(DATETIME, '" & Replace(Mid(Label4.Text, 7, 4) & "-" & Mid(Label4.Text, 4, 2) & "-" & Mid(Label4.Text, 1, 2) & " " & Mid(Label4.Text, 12, 8), "'", "''") & "', 102)"
         End With
 
-        ' A ZZ_Periodi row must exist for the chosen FixDate, because its fields are read without
-        ' an EOF check.
+        ' A snapshot listed without a ZZ_Periodi row (the left join lists it too) keeps the year
+        ' and months in use.
         RecS.Open("Select * from ZZ_Periodi where FixDate = " & DtoX, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
-        UltimoMeseAct = RecS.Fields("UltimoMeseChiuso").Value
-        MeseCorrente = RecS.Fields("MeseCorrente").Value
-        AnnoCorrente = RecS.Fields("AnnoCorrente").Value
+        If Not RecS.EOF Then
+            UltimoMeseAct = RecS.Fields("UltimoMeseChiuso").Value
+            MeseCorrente = RecS.Fields("MeseCorrente").Value
+            AnnoCorrente = RecS.Fields("AnnoCorrente").Value
+        End If
         RecS.Close()
 
         For Riga = 1 To UltimoMeseAct

@@ -255,6 +255,21 @@ Public Class CashFlowTests
         Assert.Equal("178.450", f.Grd1.Cell(42, 3).Text)
     End Sub
 
+    <Fact>
+    Sub An_archived_extraction_with_no_period_keeps_the_periods_in_use()
+        Db.Execute("Insert INTO ZZ_Actual (Azienda, Riga, AnnoFin, MeseFin, Importo, FixDate) Values ('IE', 2, 2026, 1, 100, '2026-02-02 09:30:00')")
+        Try
+            f.RadioButton4.PerformClick()
+            f.ComboBox6.SelectedIndex = 0
+            Assert.Equal("02/02/2026 09:30:00 - ", f.Label4.Text)
+            Assert.Equal("ZZ_", PFile)
+            Assert.Equal(3, UltimoMeseAct)
+        Finally
+            Db.Execute("Delete FROM ZZ_Actual where FixDate = '2026-02-02 09:30:00'")
+            f.RadioButton3.PerformClick()
+        End Try
+    End Sub
+
     ' ------------------------------------------------------------------ drill-down
 
     <Fact>
