@@ -94,7 +94,9 @@ Partial Public Class FrmCashFlow
         If Not CheckBox2.Checked Then '...se sto editando importi attuali...quindi non extra
 
             ' PrevExtra must be updated before the save below, because all 8 rows are rewritten
-            ' from it, not from the grid.
+            ' from it, not from the grid. A cleared amount is taken as 0, as CalcolaTotali does,
+            ' because CDbl of an empty string raises an error.
+            If I < 25 And Grd2.Cell(e.Row, e.Col).Text = "" Then Grd2.Cell(e.Row, e.Col).Text = 0
             PrevExtra(e.Row, I) = CStr(Grd2.Cell(e.Row, e.Col).Text)
 
             CalcolaTotali()

@@ -419,6 +419,10 @@ Public Class CashFlowTests
             f.Grd2.Cell(9, 4).Text = "999,00"
             Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(9, 4))
             Assert.Equal("1.200", f.Grd2.Cell(9, 4).Text)
+            ' A cleared amount is saved as 0.
+            f.Grd2.Cell(3, 4).Text = ""
+            Assert.Empty(ComeUtente(Sub() Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(3, 4))))
+            Assert.Equal(0, CDbl(Valore("Select Mese04 from XX_PrevisionaliExtra where Id = 3")))
         Finally
             f.Grd2.Cell(3, 4).Text = "0"
             Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(3, 4))
