@@ -97,7 +97,9 @@ Partial Public Class FrmCashFlow
 					Cursor.Current = Cursors.Default
 					Db.RollbackTrans()
 					MsgBox(ErrorToString())
-					' Leaving here skips restoring the toolbar and clearing the active flag.
+					' The form stays open with its extras, so the toolbar stays hidden and the active flag
+					' set.
+					e.Cancel = True
 					Exit Sub
 				End Try
 			End If

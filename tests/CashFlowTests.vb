@@ -565,4 +565,18 @@ Public Class CashFlowTests
         Assert.True(Forms.FrmCashFlow.Visible)
         Assert.Equal("2.000", Forms.FrmCashFlow.Grd2.Cell(9, 13).Text)
     End Sub
+
+    <Fact>
+    Sub Fine_keeps_the_window_open_when_the_extras_cannot_be_saved()
+        Rielabora()
+        Db.Execute("Rename Table XX_PrevisionaliExtra To XX_PrevisionaliExtra_Ferma")
+        Try
+            Assert.Single(ComeUtente(Sub() f.CmdFine.PerformClick()))
+            Assert.True(f.Visible)
+            Assert.True(frm_CashFlow_attivo)
+        Finally
+            Db.Execute("Rename Table XX_PrevisionaliExtra_Ferma To XX_PrevisionaliExtra")
+        End Try
+        Assert.Equal("5.000", f.Grd2.Cell(1, 5).Text)
+    End Sub
 End Class
