@@ -511,7 +511,7 @@ Partial Public Class FrmCashFlow
         ' yet. PrevistoSaldo is year*100+month, e.g. 2024*100+3 = 202403. The company code is the
         ' first two characters of ComboBox1, not the Azienda argument.
         If MeseCorrente <> UltimoMeseAct Then
-            SqlStr = "Select Sum(Importo) As Importo From XX_RegFineMese where (PrevistoSaldo = " & (AnnoCorrente * 100 + MeseCorrente)
+            SqlStr = "Select Sum(Importo) As Importo From " & PFile & "RegFineMese where FixDate = " & DataDB & " and (PrevistoSaldo = " & (AnnoCorrente * 100 + MeseCorrente)
             If ComboBox1.Text <> "" Then
                 SqlStr = SqlStr & " and Azienda = '" & Replace(Mid(ComboBox1.Text, 1, 2), "'", "''") & "') "
             Else

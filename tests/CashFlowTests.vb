@@ -270,6 +270,23 @@ Public Class CashFlowTests
         End Try
     End Sub
 
+    <Fact>
+    Sub An_archived_January_extraction_adds_its_own_month_end_entries_to_the_bank_balance()
+        Db.Execute("Insert INTO ZZ_RegFineMese (Azienda, PrevistoSaldo, Importo, Riga, FixDate) Values ('IE', 202601, -700, 26, '2026-03-03 09:30:00')")
+        Try
+            f.RadioButton4.PerformClick()
+            f.ComboBox6.SelectedIndex = 0
+            UltimoMeseAct = 0 : MeseCorrente = 1
+            Rielabora()
+            ' January's balance and the -700 expected by the month end.
+            Assert.Equal("139.300", f.Grd1.Cell(42, 1).Text)
+        Finally
+            Db.Execute("Delete FROM ZZ_RegFineMese where PrevistoSaldo = 202601")
+            f.RadioButton3.PerformClick()
+            Rielabora()
+        End Try
+    End Sub
+
     ' ------------------------------------------------------------------ drill-down
 
     <Fact>
