@@ -366,7 +366,7 @@ Partial Public Class FrmCashFlow
             '--------------------------------------------------------------------------------------------------------------------------------
         ElseIf Colonna < 26 Then  'Anno successivo
             'Uso il raggruppamento dato da Sum(NuovoImporto) per avere un record per pdc al mese
-            Sql = "Select * from (SELECT Azienda, Commessa, dbo." & PFile & "BCORettificato_New.Pdc, DescrizioneConto, '' as Descri, 0 as PercIVA, Sum(NuovoImporto) as Importo, Sum(NuovoImporto) as ImportoTot, 0 as NMov, '' as CliFor, '' as RagSoCliFor, " &
+            Sql = "Select * from (SELECT Azienda, Commessa, dbo." & PFile & "BCORettificato_New.Pdc, DescrizioneConto, '' as Descri, 0 as PercIVA, Sum(NuovoImporto) as Importo, Sum(NuovoImporto * (1 + PercIVA / 100)) as ImportoTot, 0 as NMov, '' as CliFor, '' as RagSoCliFor, " &
                        "NULL as Scadenza, " &
                        "NULL as DtaDocumento, " &
                        "'BCO Anno successivo' as Tipo "

@@ -394,7 +394,7 @@ Partial Public Class FrmCashFlow
             SqlStr = SqlStr & "SUM(CASE AnnoFin*100+MeseFin WHEN " & AnnoC1 & "12 THEN Importo ELSE 0 END) AS " & "DIC_" & AnnoC1 & " "
 
             SqlStr = SqlStr & "FROM ("
-            SqlStr = SqlStr & "Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(NuovoImporto) as Importo FROM dbo." & PFile & "BCORettificato_New where AnnoFin = " & AnnoC1 & " and FixDate = " & DataDB
+            SqlStr = SqlStr & "Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(NuovoImporto * (1 + PercIVA / 100)) as Importo FROM dbo." & PFile & "BCORettificato_New where AnnoFin = " & AnnoC1 & " and FixDate = " & DataDB
             If Azienda <> "" Then
                 SqlStr = SqlStr & " and Azienda = '" & Azienda & "' "
             Else

@@ -216,7 +216,15 @@ Public Class CashFlowTests
             DoppioClic(f.Grd1, 43, 13)
             Assert.Equal(50000, Somma(4))
             f.CmdRinuncia.PerformClick()
+            ' A 2027 budget line with VAT is grossed up as this year's are, in its list too.
+            Db.Execute("Update XX_BCORettificato_New Set PercIVA = 22 where Azienda = 'IE' and NProg = 7")
+            Rielabora()
+            Assert.Equal("12.200", f.Grd1.Cell(2, 13).Text)
+            DoppioClic(f.Grd1, 2, 13)
+            Assert.Equal(12200, Somma(8))
+            f.CmdRinuncia.PerformClick()
         Finally
+            Db.Execute("Update XX_BCORettificato_New Set PercIVA = 0 where Azienda = 'IE' and NProg = 7")
             f.RadioButton1.Checked = True
             Gestore("RadioButton1_Click", f.RadioButton1, EventArgs.Empty)
             Rielabora()
