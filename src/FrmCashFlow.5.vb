@@ -152,10 +152,11 @@ Partial Public Class FrmCashFlow
 
 
         ' Row 28 + RigheGrd1 is a running total across columns. For example, grand totals of 100,
-        ' -40 and 0 give 100, 60 and 60.
+        ' -40 and 0 give 100, 60 and 60. The last column holds the total of the others, so there
+        ' the running total only carries on.
         Grd1.Cell(28 + RigheGrd1, 1).Text = Formatta(Grd1, CDbl(Grd1.Cell(26 + RigheGrd1, 1).Text), 28 + RigheGrd1, 1)
         For Colonna = 2 To ModVariabili.ColonneCF
-            If Grd1.Cell(26 + RigheGrd1, Colonna).Text <> "" Then
+            If Grd1.Cell(26 + RigheGrd1, Colonna).Text <> "" And Colonna <> ModVariabili.ColonneCF Then
                 Grd1.Cell(28 + RigheGrd1, Colonna).Text = Formatta(Grd1, CDbl(Grd1.Cell(28 + RigheGrd1, Colonna - 1).Text) + CDbl(Grd1.Cell(26 + RigheGrd1, Colonna).Text), 28 + RigheGrd1, Colonna)
             Else
                 Grd1.Cell(28 + RigheGrd1, Colonna).Text = Formatta(Grd1, CDbl(Grd1.Cell(28 + RigheGrd1, Colonna - 1).Text), 28 + RigheGrd1, Colonna)

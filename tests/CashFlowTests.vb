@@ -209,6 +209,8 @@ Public Class CashFlowTests
             Assert.Equal("199.900|50.000|249.900", Riga(2, 25, 27))
             Assert.Equal("50.000", f.Grd1.Cell(43, 24).Text)
             Assert.Equal("2.000", f.Grd2.Cell(9, 25).Text)
+            ' The progressive flow: "A finire" adds its flow, Tot.Gen. carries it on.
+            Assert.Equal("112.100|142.100|142.100", Riga(38, 25, 27))
             DoppioClic(f.Grd1, 2, 13)
             Assert.Equal(10000, Somma(8))
             f.CmdRinuncia.PerformClick()
