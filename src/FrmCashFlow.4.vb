@@ -231,13 +231,16 @@ Partial Public Class FrmCashFlow
         If SalvaExcel = 0 Then
             ExcApp.Visible = True
         Else
-            ExcSheet.SaveAs("C:\vbexcel.xlsx")
+            ' The user's documents folder, where any user may write (the drive root needs an
+            ' administrator).
+            Dim FileExcel As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "vbexcel.xlsx")
+            ExcSheet.SaveAs(FileExcel)
             ExcBook.Close()
             ExcApp.Quit()
             ReleaseObject(ExcApp)
             ReleaseObject(ExcBook)
             ReleaseObject(ExcSheet)
-            MsgBox("Excel file created , you can find the file c:\vbexcel.xlsx")
+            MsgBox("Excel file created , you can find the file " & FileExcel)
         End If
         ExcApp = Nothing
     End Sub
