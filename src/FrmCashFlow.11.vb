@@ -22,9 +22,9 @@ Partial Public Class FrmCashFlow
         ' expression.
         Dim FixDate_Key As String = "CONVERT(DATETIME, '" + Mid(FixDate, 7, 4) + "-" + Mid(FixDate, 4, 2) + "-" + Mid(FixDate, 1, 2) + " " + Mid(FixDate, 12, 8) + "', 102)"
 
-        ' Months 1-2 take actual postings and month-end adjustments, while months 3-12 take
-        ' revised budget, advances, open invoices and later adjustments. SET is bracketed because
-        ' it is a reserved word in SQL.
+        ' Months up to UltimoMeseAct take actual postings and month-end adjustments, while the later
+        ' ones take revised budget, advances, open invoices and later adjustments, all of the year
+        ' and extraction shown. SET is bracketed because it is a reserved word in SQL.
         Dim strQuery As String = "Select Commessa, 
 Sum(GEN) as GEN,
 Sum(FEB) as FEB,
@@ -58,28 +58,28 @@ From (
 
 Select Commessa, MeseFin, Sum(Importo) as Importo from (
 
-SELECT Commessa, Importo, MeseFin FROM XX_Actual Left Join AA_PdC on XX_Actual.PdC = AA_PdC.PdC Where Riga = 2 and AnnoFin = 2023 and MeseFin <= 2 and FixDate = CONVERT(DATETIME, '2023-03-21 18:10:00', 102) and XX_Actual.Azienda = '" + gstrAzienda + "' 
+SELECT Commessa, Importo, MeseFin FROM XX_Actual Left Join AA_PdC on XX_Actual.PdC = AA_PdC.PdC Where Riga = 2 and AnnoFin = " + AnnoCorrente + " and MeseFin <= " + CStr(UltimoMeseAct) + " and FixDate = " + FixDate_Key + " and XX_Actual.Azienda = '" + gstrAzienda + "' 
 
 UNION ALL 
 
-Select Commessa, Importo, Right(PrevistoSaldo,2) FROM XX_RegFineMese Where Riga = 2 and Left(PrevistoSaldo,4) = 2023 and Right(PrevistoSaldo,2) <= 2 and FixDate = CONVERT(DATETIME, '2023-03-21 18:10:00', 102) and Azienda = '" + gstrAzienda + "' 
+Select Commessa, Importo, Right(PrevistoSaldo,2) FROM XX_RegFineMese Where Riga = 2 and Left(PrevistoSaldo,4) = " + AnnoCorrente + " and Right(PrevistoSaldo,2) <= " + CStr(UltimoMeseAct) + " and FixDate = " + FixDate_Key + " and Azienda = '" + gstrAzienda + "' 
 
 Union all
 
 Select Commessa, Importo, MeseFin from (
-SELECT XX_BCORettificato_New.Commessa, NuovoImporto as Importo, MeseFin, Azienda FROM XX_BCORettificato_New LEFT JOIN AA_PdC on XX_BCORettificato_New.PdC = AA_PdC.PdC  WHERE NuovoImporto <> 0 and AnnoFin = 2023 AND MeseFin > 2 and Riga = 2 and FixDate = CONVERT(DATETIME, '2023-03-21 18:10:00', 102) and XX_BCORettificato_New.Azienda = '" + gstrAzienda + "'
+SELECT XX_BCORettificato_New.Commessa, NuovoImporto as Importo, MeseFin, Azienda FROM XX_BCORettificato_New LEFT JOIN AA_PdC on XX_BCORettificato_New.PdC = AA_PdC.PdC  WHERE NuovoImporto <> 0 and AnnoFin = " + AnnoCorrente + " AND MeseFin > " + CStr(UltimoMeseAct) + " and Riga = 2 and FixDate = " + FixDate_Key + " and XX_BCORettificato_New.Azienda = '" + gstrAzienda + "'
 
 UNION ALL 
 
-Select Commessa, Importo, Right(Cast(PrevistoSaldo as varchar),2), Azienda FROM AA_Acconti where Left(Cast(PrevistoSaldo as varchar),4) = 2023 AND  Right(Cast(PrevistoSaldo as varchar),2) > 2 AND Riga = 2 and dbo. AA_Acconti.Azienda = '" + gstrAzienda + "'  
+Select Commessa, Importo, Right(Cast(PrevistoSaldo as varchar),2), Azienda FROM AA_Acconti where Left(Cast(PrevistoSaldo as varchar),4) = " + AnnoCorrente + " AND  Right(Cast(PrevistoSaldo as varchar),2) > " + CStr(UltimoMeseAct) + " AND Riga = 2 and dbo. AA_Acconti.Azienda = '" + gstrAzienda + "'  
 
 UNION ALL 
 
-SELECT Commessa, Importo, Month(Scadenza), Azienda FROM XX_Partite WHERE Year(Scadenza) = 2023 AND Month(Scadenza) > 2  and Bloccata <> 1 and Riga = 2 and FixDate = CONVERT(DATETIME, '2023-03-21 18:10:00', 102) and Azienda = '" + gstrAzienda + "'
+SELECT Commessa, Importo, Month(Scadenza), Azienda FROM XX_Partite WHERE Year(Scadenza) = " + AnnoCorrente + " AND Month(Scadenza) > " + CStr(UltimoMeseAct) + "  and Bloccata <> 1 and Riga = 2 and FixDate = " + FixDate_Key + " and Azienda = '" + gstrAzienda + "'
 
 UNION ALL 
 
-SELECT Commessa, Importo, Right(PrevistoSaldo,2), Azienda FROM XX_RegFineMese WHERE Left(PrevistoSaldo,4) = 2023 and Right(PrevistoSaldo,2) > 2 and Riga = 2 and FixDate = CONVERT(DATETIME, '2023-03-21 18:10:00', 102)) as Tbl Where Importo <> 0  and Tbl.Azienda = '" + gstrAzienda + "') as Tbl 
+SELECT Commessa, Importo, Right(PrevistoSaldo,2), Azienda FROM XX_RegFineMese WHERE Left(PrevistoSaldo,4) = " + AnnoCorrente + " and Right(PrevistoSaldo,2) > " + CStr(UltimoMeseAct) + " and Riga = 2 and FixDate = " + FixDate_Key + ") as Tbl Where Importo <> 0  and Tbl.Azienda = '" + gstrAzienda + "') as Tbl 
 
 Group By Commessa, MeseFin) as Tbl2
 Group By Commessa, Importo, MeseFin) AS Tbl3
