@@ -166,7 +166,8 @@ Partial Public Class FrmCashFlow
 
         RSElenco.Open("Select Top 1 Fixdate FROM XX_SaldiBancaMese", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
 
-        Label4.Text = RSElenco.Fields(0).Value
+        ' If the table is empty (no extraction yet), Label4 keeps its previous text.
+        If Not RSElenco.EOF Then Label4.Text = RSElenco.Fields(0).Value
 
         RSElenco.Close()
 

@@ -281,6 +281,19 @@ Public Class CashFlowTests
     End Sub
 
     <Fact>
+    Sub The_current_extraction_chosen_when_there_is_none_yet()
+        Db.BeginTrans()
+        Try
+            Db.Execute("Delete FROM XX_SaldiBancaMese")
+            f.RadioButton3.PerformClick()
+            Assert.Equal("02/04/2026 09:30:00", f.Label4.Text)
+            Assert.Equal("XX_", PFile)
+        Finally
+            Db.RollbackTrans()
+        End Try
+    End Sub
+
+    <Fact>
     Sub An_archived_January_extraction_adds_its_own_month_end_entries_to_the_bank_balance()
         Db.Execute("Insert INTO ZZ_RegFineMese (Azienda, PrevistoSaldo, Importo, Riga, FixDate) Values ('IE', 202601, -700, 26, '2026-03-03 09:30:00')")
         Try
