@@ -394,7 +394,7 @@ Partial Public Class FrmCashFlow
             SqlStr = SqlStr & "SUM(CASE AnnoFin*100+MeseFin WHEN " & AnnoC1 & "12 THEN Importo ELSE 0 END) AS " & "DIC_" & AnnoC1 & " "
 
             SqlStr = SqlStr & "FROM ("
-            SqlStr = SqlStr & "Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(NuovoImporto) as Importo FROM dbo." & PFile & "BCORettificato_New where AnnoFin = " & AnnoC1 & " and FixDate = " & DataDB
+            SqlStr = SqlStr & "Select Riga, '' as Gruppo, AnnoFin, MeseFin, Sum(NuovoImporto * (1 + PercIVA / 100)) as Importo FROM dbo." & PFile & "BCORettificato_New where AnnoFin = " & AnnoC1 & " and FixDate = " & DataDB
             If Azienda <> "" Then
                 SqlStr = SqlStr & " and Azienda = '" & Azienda & "' "
             Else
@@ -511,7 +511,7 @@ Partial Public Class FrmCashFlow
         ' yet. PrevistoSaldo is year*100+month, e.g. 2024*100+3 = 202403. The company code is the
         ' first two characters of ComboBox1, not the Azienda argument.
         If MeseCorrente <> UltimoMeseAct Then
-            SqlStr = "Select Sum(Importo) As Importo From XX_RegFineMese where (PrevistoSaldo = " & (AnnoCorrente * 100 + MeseCorrente)
+            SqlStr = "Select Sum(Importo) As Importo From " & PFile & "RegFineMese where FixDate = " & DataDB & " and (PrevistoSaldo = " & (AnnoCorrente * 100 + MeseCorrente)
             If ComboBox1.Text <> "" Then
                 SqlStr = SqlStr & " and Azienda = '" & Replace(Mid(ComboBox1.Text, 1, 2), "'", "''") & "') "
             Else

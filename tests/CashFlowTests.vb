@@ -209,6 +209,8 @@ Public Class CashFlowTests
             Assert.Equal("199.900|50.000|249.900", Riga(2, 25, 27))
             Assert.Equal("50.000", f.Grd1.Cell(43, 24).Text)
             Assert.Equal("2.000", f.Grd2.Cell(9, 25).Text)
+            ' The progressive flow: "A finire" adds its flow, Tot.Gen. carries it on.
+            Assert.Equal("112.100|142.100|142.100", Riga(38, 25, 27))
             DoppioClic(f.Grd1, 2, 13)
             Assert.Equal(10000, Somma(8))
             f.CmdRinuncia.PerformClick()
@@ -216,7 +218,15 @@ Public Class CashFlowTests
             DoppioClic(f.Grd1, 43, 13)
             Assert.Equal(50000, Somma(4))
             f.CmdRinuncia.PerformClick()
+            ' A 2027 budget line with VAT is grossed up as this year's are, in its list too.
+            Db.Execute("Update XX_BCORettificato_New Set PercIVA = 22 where Azienda = 'IE' and NProg = 7")
+            Rielabora()
+            Assert.Equal("12.200", f.Grd1.Cell(2, 13).Text)
+            DoppioClic(f.Grd1, 2, 13)
+            Assert.Equal(12200, Somma(8))
+            f.CmdRinuncia.PerformClick()
         Finally
+            Db.Execute("Update XX_BCORettificato_New Set PercIVA = 0 where Azienda = 'IE' and NProg = 7")
             f.RadioButton1.Checked = True
             Gestore("RadioButton1_Click", f.RadioButton1, EventArgs.Empty)
             Rielabora()
@@ -253,6 +263,51 @@ Public Class CashFlowTests
         Assert.Equal(3, UltimoMeseAct)
         Rielabora()
         Assert.Equal("178.450", f.Grd1.Cell(42, 3).Text)
+    End Sub
+
+    <Fact>
+    Sub An_archived_extraction_with_no_period_keeps_the_periods_in_use()
+        Db.Execute("Insert INTO ZZ_Actual (Azienda, Riga, AnnoFin, MeseFin, Importo, FixDate) Values ('IE', 2, 2026, 1, 100, '2026-02-02 09:30:00')")
+        Try
+            f.RadioButton4.PerformClick()
+            f.ComboBox6.SelectedIndex = 0
+            Assert.Equal("02/02/2026 09:30:00 - ", f.Label4.Text)
+            Assert.Equal("ZZ_", PFile)
+            Assert.Equal(3, UltimoMeseAct)
+        Finally
+            Db.Execute("Delete FROM ZZ_Actual where FixDate = '2026-02-02 09:30:00'")
+            f.RadioButton3.PerformClick()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub The_current_extraction_chosen_when_there_is_none_yet()
+        Db.BeginTrans()
+        Try
+            Db.Execute("Delete FROM XX_SaldiBancaMese")
+            f.RadioButton3.PerformClick()
+            Assert.Equal("02/04/2026 09:30:00", f.Label4.Text)
+            Assert.Equal("XX_", PFile)
+        Finally
+            Db.RollbackTrans()
+        End Try
+    End Sub
+
+    <Fact>
+    Sub An_archived_January_extraction_adds_its_own_month_end_entries_to_the_bank_balance()
+        Db.Execute("Insert INTO ZZ_RegFineMese (Azienda, PrevistoSaldo, Importo, Riga, FixDate) Values ('IE', 202601, -700, 26, '2026-03-03 09:30:00')")
+        Try
+            f.RadioButton4.PerformClick()
+            f.ComboBox6.SelectedIndex = 0
+            UltimoMeseAct = 0 : MeseCorrente = 1
+            Rielabora()
+            ' January's balance and the -700 expected by the month end.
+            Assert.Equal("139.300", f.Grd1.Cell(42, 1).Text)
+        Finally
+            Db.Execute("Delete FROM ZZ_RegFineMese where PrevistoSaldo = 202601")
+            f.RadioButton3.PerformClick()
+            Rielabora()
+        End Try
     End Sub
 
     ' ------------------------------------------------------------------ drill-down
@@ -404,6 +459,10 @@ Public Class CashFlowTests
             f.Grd2.Cell(9, 4).Text = "999,00"
             Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(9, 4))
             Assert.Equal("1.200", f.Grd2.Cell(9, 4).Text)
+            ' A cleared amount is saved as 0.
+            f.Grd2.Cell(3, 4).Text = ""
+            Assert.Empty(ComeUtente(Sub() Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(3, 4))))
+            Assert.Equal(0, CDbl(Valore("Select Mese04 from XX_PrevisionaliExtra where Id = 3")))
         Finally
             f.Grd2.Cell(3, 4).Text = "0"
             Gestore("Grd2_AfterEdit", f.Grd2, New CellEventArgs(3, 4))
@@ -545,5 +604,19 @@ Public Class CashFlowTests
         Forms.FrmMDI.ToolStripMenuItem4.PerformClick()
         Assert.True(Forms.FrmCashFlow.Visible)
         Assert.Equal("2.000", Forms.FrmCashFlow.Grd2.Cell(9, 13).Text)
+    End Sub
+
+    <Fact>
+    Sub Fine_keeps_the_window_open_when_the_extras_cannot_be_saved()
+        Rielabora()
+        Db.Execute("Rename Table XX_PrevisionaliExtra To XX_PrevisionaliExtra_Ferma")
+        Try
+            Assert.Single(ComeUtente(Sub() f.CmdFine.PerformClick()))
+            Assert.True(f.Visible)
+            Assert.True(frm_CashFlow_attivo)
+        Finally
+            Db.Execute("Rename Table XX_PrevisionaliExtra_Ferma To XX_PrevisionaliExtra")
+        End Try
+        Assert.Equal("5.000", f.Grd2.Cell(1, 5).Text)
     End Sub
 End Class
