@@ -23,6 +23,8 @@ Public Class Frm_ControlloScadenze
         ' Every update from here to CommitTrans, including the run date, belongs to one
         ' transaction.
         Db.BeginTrans()
+        ' A failure in the run undoes it (Errore, below).
+        On Error GoTo Errore
 
         ' Clears all notice flags when the deadline has moved more than 60 days past the notice
         ' date, so the notices can start again. Example: Scadenza 100 days ahead and GG_Preavviso
@@ -174,38 +176,42 @@ Public Class Frm_ControlloScadenze
                 ' GuestaPass stops a send before the first row has been added.
                 If Rs.Fields("MailTo").Value <> Mail_TO And Not GuestaPass Then
                     Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, 3, 1)
+                    ' An office with no SC_Uffici row has no one to mail: it is skipped, and the
+                    ' other offices are still mailed.
+                    If Not Rs1.EOF Then
 
-                    Dim Msg2 As New System.Net.Mail.MailMessage
-                    Msg2.From = New System.Net.Mail.MailAddress("noreply@azienda.example")
-                    ' A new message for each office, so recipients from the previous office are
-                    ' not carried over.
-                    Msg = Msg2
-                    System.Net.ServicePointManager.Expect100Continue = True
-                    System.Net.ServicePointManager.DefaultConnectionLimit = 9999
-                    System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
+                        Dim Msg2 As New System.Net.Mail.MailMessage
+                        Msg2.From = New System.Net.Mail.MailAddress("noreply@azienda.example")
+                        ' A new message for each office, so recipients from the previous office are
+                        ' not carried over.
+                        Msg = Msg2
+                        System.Net.ServicePointManager.Expect100Continue = True
+                        System.Net.ServicePointManager.DefaultConnectionLimit = 9999
+                        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
-                    Msg.From = New System.Net.Mail.MailAddress("noreply@azienda.example")
-                    ' Mail_TO and Mail_CC hold addresses separated by semicolons, one recipient
-                    ' per item.
-                    Dim arrStr() As String = Split(Rs1.Fields("Mail_TO").Value, ";")
-                    Dim I_Str As Integer
-                    For I_Str = 0 To UBound(arrStr)
-                        Msg.To.Add(arrStr(I_Str))
-                    Next
+                        Msg.From = New System.Net.Mail.MailAddress("noreply@azienda.example")
+                        ' Mail_TO and Mail_CC hold addresses separated by semicolons, one recipient
+                        ' per item; an empty item (an empty list, or a trailing semicolon) is skipped.
+                        Dim arrStr() As String = Split(Rs1.Fields("Mail_TO").Value, ";")
+                        Dim I_Str As Integer
+                        For I_Str = 0 To UBound(arrStr)
+                            If Trim(arrStr(I_Str)) <> "" Then Msg.To.Add(arrStr(I_Str))
+                        Next
 
-                    arrStr = Split(Rs1.Fields("Mail_CC").Value, ";")
-                    For I_Str = 0 To UBound(arrStr)
-                        Msg.CC.Add(arrStr(I_Str))
-                    Next
+                        arrStr = Split(Rs1.Fields("Mail_CC").Value, ";")
+                        For I_Str = 0 To UBound(arrStr)
+                            If Trim(arrStr(I_Str)) <> "" Then Msg.CC.Add(arrStr(I_Str))
+                        Next
 
-                    Msg.Subject = "Avviso contratti scaduti o in scadenza (" & Mail_TO & ")."
-                    Msg.Body = StrUtf
+                        Msg.Subject = "Avviso contratti scaduti o in scadenza (" & Mail_TO & ")."
+                        Msg.Body = StrUtf
 
-                    MyMail.Port = 587
-                    MyMail.Credentials = New System.Net.NetworkCredential("noreply@azienda.example", "PASSWORD_PLACEHOLDER")
-                    MyMail.EnableSsl = True
-                    MyMail.Send(Msg)
+                        MyMail.Port = 587
+                        MyMail.Credentials = New System.Net.NetworkCredential("noreply@azienda.example", "PASSWORD_PLACEHOLDER")
+                        MyMail.EnableSsl = True
+                        MyMail.Send(Msg)
 
+                    End If
                     Rs1.Close()
                     StrUtf = ""
                 End If
@@ -245,33 +251,35 @@ Public Class Frm_ControlloScadenze
             'L'ultimo che non entra nel loop
             If Mail_TO <> "" Then
                 Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, 3, 1)
+                If Not Rs1.EOF Then
 
-                System.Net.ServicePointManager.Expect100Continue = True
-                System.Net.ServicePointManager.DefaultConnectionLimit = 9999
-                System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
+                    System.Net.ServicePointManager.Expect100Continue = True
+                    System.Net.ServicePointManager.DefaultConnectionLimit = 9999
+                    System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
-                Msg = New System.Net.Mail.MailMessage
-                Msg.From = New System.Net.Mail.MailAddress("noreply@azienda.example")
-                Dim arrStr() As String = Split(Rs1.Fields("Mail_TO").Value, ";")
-                Dim I_Str As Integer
-                For I_Str = 0 To UBound(arrStr)
-                    Msg.To.Add(arrStr(I_Str))
-                Next
+                    Msg = New System.Net.Mail.MailMessage
+                    Msg.From = New System.Net.Mail.MailAddress("noreply@azienda.example")
+                    Dim arrStr() As String = Split(Rs1.Fields("Mail_TO").Value, ";")
+                    Dim I_Str As Integer
+                    For I_Str = 0 To UBound(arrStr)
+                        If Trim(arrStr(I_Str)) <> "" Then Msg.To.Add(arrStr(I_Str))
+                    Next
 
-                arrStr = Split(Rs1.Fields("Mail_CC").Value, ";")
-                For I_Str = 0 To UBound(arrStr)
-                    Msg.CC.Add(arrStr(I_Str))
-                Next
+                    arrStr = Split(Rs1.Fields("Mail_CC").Value, ";")
+                    For I_Str = 0 To UBound(arrStr)
+                        If Trim(arrStr(I_Str)) <> "" Then Msg.CC.Add(arrStr(I_Str))
+                    Next
 
-                Msg.Subject = "Avviso contratti scaduti o in scadenza (" & Mail_TO & ")."
-                Msg.Body = StrUtf
+                    Msg.Subject = "Avviso contratti scaduti o in scadenza (" & Mail_TO & ")."
+                    Msg.Body = StrUtf
 
-                MyMail.Port = 587
-                MyMail.Credentials = New System.Net.NetworkCredential("noreply@azienda.example", "PASSWORD_PLACEHOLDER")
-                MyMail.EnableSsl = True
-                MyMail.Send(Msg)
+                    MyMail.Port = 587
+                    MyMail.Credentials = New System.Net.NetworkCredential("noreply@azienda.example", "PASSWORD_PLACEHOLDER")
+                    MyMail.EnableSsl = True
+                    MyMail.Send(Msg)
 
 
+                End If
                 Rs1.Close()
             End If
 
@@ -285,15 +293,35 @@ Public Class Frm_ControlloScadenze
                 Thread.Sleep(10)
             Loop
             LoadingForm.Invoke(New MethodInvoker(AddressOf LoadingForm.Close))
+            ' From here a failure only undoes the run: the waiting form is closed.
+            On Error GoTo Annulla
 
         End If
 
         Db.Execute("Update SC_UltimoControlloScadenze Set UltimaEsecuzione = CONVERT(DATETIME, '" & Format(Now, "yyyy-MM-dd 00:00:00") & "', 102) where Id = 1")
 
         Db.CommitTrans()
+Fine:
         Me.Close()
         Frm_ElaborazioneInCorso.Close()
+        Exit Sub
 
+        ' A mail not sent or a query failed: the waiting form, if still open, is closed as above,
+        ' the recordsets are closed and the run is undone, so the next start runs it again; the
+        ' error is shown and the start goes on.
+Errore:
+        If LoadingThread IsNot Nothing AndAlso LoadingThread.IsAlive Then
+            Do While LoadingForm Is Nothing OrElse Not LoadingForm.IsHandleCreated
+                Thread.Sleep(10)
+            Loop
+            LoadingForm.Invoke(New MethodInvoker(AddressOf LoadingForm.Close))
+        End If
+Annulla:
+        If Rs.State = 1 Then Rs.Close()
+        If Rs1.State = 1 Then Rs1.Close()
+        Db.RollbackTrans()
+        MsgBox(ErrorToString(), MsgBoxStyle.Exclamation, "Controllo scadenze")
+        Resume Fine
 
     End Sub
 

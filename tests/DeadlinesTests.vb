@@ -805,4 +805,51 @@ Public Class DeadlinesTests
         End Try
     End Sub
 
+    Private Sub Indirizzi(ByVal a As String, ByVal cc As String)
+        EseguiConParametri("Update SC_Uffici set Mail_TO = ?, Mail_CC = ? where Ufficio = 'AMM_PASSIVI_PB'", a, cc)
+    End Sub
+
+    ' An address list may end with ";" and Mail_CC be empty; an office with no SC_Uffici row (AA
+    ' within the run, ZZ last) gets no mail and the others still get theirs.
+    <Fact>
+    Sub The_check_skips_empty_addresses_and_offices_without_a_row()
+        Contratto(906, "AA", "F", 45)
+        Contratto(907, "PB", "F", 45)
+        Contratto(908, "ZZ", "F", 45)
+        Indirizzi("passivi.pb@azienda.example;", "")
+        Dim dopo = Now.AddSeconds(-2)
+        Try
+            Assert.Empty(Utente(Sub() Controllo(Today.AddDays(-1))))
+            Dim pb = Posta(dopo).Single(Function(m) m.Contains("(AMM_PASSIVI_PB).") And m.Contains("Prova avvisi 907"))
+            Assert.Contains("To: passivi.pb@azienda.example" & vbLf, pb)
+            Assert.Equal("1000-", Avvisi(908))
+            Assert.Equal(Today, CDate(Valore("Select UltimaEsecuzione from SC_UltimoControlloScadenze where Id = 1")))
+        Finally
+            Indirizzi("passivi.pb@azienda.example", "tesoreria@azienda.example")
+            TogliContratti()
+        End Try
+    End Sub
+
+    ' A mail that cannot go (an address without @) undoes the run, which the next start repeats;
+    ' the error is shown and the waiting window closes.
+    <Fact>
+    Sub A_check_whose_mail_fails_is_undone_and_the_start_goes_on()
+        Contratto(909, "PB", "F", 45)
+        Indirizzi("passivi.pb", "")
+        Try
+            Assert.Single(Utente(Sub() Controllo(Today.AddDays(-1))))
+            Assert.Equal("0000-", Avvisi(909))
+            Assert.Equal(Today.AddDays(-1), CDate(Valore("Select UltimaEsecuzione from SC_UltimoControlloScadenze where Id = 1")))
+            Assert.Equal(0, CInt(Valore("Select InCorso from SC_LockControlloScadenze where Id = 1")))
+            Dim fine = Now.AddSeconds(5)
+            Do While Application.OpenForms.OfType(Of Frm_ElaborazioneInCorso)().Any() And Now < fine
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.Empty(Application.OpenForms.OfType(Of Frm_ElaborazioneInCorso)())
+        Finally
+            Indirizzi("passivi.pb@azienda.example", "tesoreria@azienda.example")
+            TogliContratti()
+        End Try
+    End Sub
+
 End Class
