@@ -472,6 +472,8 @@ Partial Public Class Frm_Scadenze
         Stream1.Open()
 
         Rxx.Open("Select * from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text) & " and NFile = " & Val(ListBox1.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+        ' No attachment picked, or it is stored no more: there is nothing to open.
+        If Rxx.EOF Then Rxx.Close() : Exit Sub
 
         Stream1.Write(Rxx.Fields("PDF").Value)
 
@@ -482,12 +484,18 @@ Partial Public Class Frm_Scadenze
         End Try
 
 
+        ' A file left from an earlier open (still open in a viewer) takes the next number; any
+        ' other failure, such as a temp folder missing or not writable, is shown.
         Do
             Try
                 Stream1.SaveToFile(Path.GetTempPath() & "Tmp_" & Format(myTimeStamp, "000") & ".pdf", SaveOptionsEnum.adSaveCreateOverWrite)
-            Catch ex As Exception
+            Catch ex As Exception When File.Exists(Path.GetTempPath() & "Tmp_" & Format(myTimeStamp, "000") & ".pdf")
                 myTimeStamp = myTimeStamp + 1
                 Continue Do
+            Catch ex As Exception
+                Rxx.Close()
+                MsgBox(ErrorToString())
+                Exit Sub
             End Try
             Exit Do
         Loop

@@ -285,6 +285,8 @@ Partial Public Class Frm_Scadenze
         SaveExtract.Filter = "All files (*.pdf;*.p7m)|*.pdf;*.p7m|All files (*.*)|*.*"
         SaveExtract.FilterIndex = 1
 
+        ' With no attachment picked there is nothing to export.
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
         If SaveExtract.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim Des As String
             Des = InputBox("Descrizione dell'allegato", "Caricamento PDF", SaveExtract.FileName)

@@ -499,6 +499,11 @@ Public Class DeadlinesTests
         Try
             ApriContratto(f, 2)
             Assert.Equal("001 - Polizza RC firmata", f.ListBox1.Items(0))
+            ' With no attachment picked, opening and exporting do nothing.
+            f.ListBox1.SelectedIndex = -1
+            Chiama(f, "ListBox1_DoubleClick", f.ListBox1, EventArgs.Empty)
+            Assert.Empty(Utente(Sub() f.Button9.PerformClick(), Sub(w) Dialogo(w, uscita, "")))
+            Assert.False(File.Exists(uscita))
             f.ListBox1.SelectedIndex = 0
             Dim messaggi = Utente(Sub() f.Button9.PerformClick(), Sub(w) Dialogo(w, uscita, ""))
             Assert.Contains("Esportazione terminata", messaggi.Single())
