@@ -50,8 +50,9 @@ Partial Public Class Frm_Scadenze
 
         Dim Db1 As String = ""
 
-        ' The company code is the first two characters of the combo text. Substring throws if the
-        ' text is shorter than two characters.
+        ' The company code is the first two characters of the combo text. With no company chosen
+        ' (as right after Duplica) there is nothing to print.
+        If ComboBoxAziende.Text = "" Then Exit Sub
         Dim CODAZIE As String = ComboBoxAziende.Text.ToString.Substring(0, 2)
         Rx.Open("Select RagSociale, DataBaseName from AA_Aziende where Codice = '" & Replace(CODAZIE, "'", "''") & "'", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         If Rx.EOF = False Then
@@ -80,10 +81,10 @@ Partial Public Class Frm_Scadenze
 
     Private Sub TextBoxOggetto_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles GG_Preavviso.Leave, TextBoxOggetto.Leave, TextBoxDataContratto.Leave, TextBoxImporto.Leave
         LostF(sender, Val(sender.Tag))
-        ' CDbl throws on empty or non-numeric text. Otherwise the amount is reformatted with
-        ' thousands grouping and two decimals, for example 1234.5 becomes 1,234.50 with the
-        ' current culture's separators.
-        If sender.Name = "TextBoxImporto" Then TextBoxImporto.Text = Format(CDbl(TextBoxImporto.Text), "#,##0.00")
+        ' Empty or non-numeric text stays as it is, as LostF leaves it. Otherwise the amount is
+        ' reformatted with thousands grouping and two decimals, for example 1234.5 becomes
+        ' 1,234.50 with the current culture's separators.
+        If sender.Name = "TextBoxImporto" AndAlso IsNumeric(TextBoxImporto.Text) Then TextBoxImporto.Text = Format(CDbl(TextBoxImporto.Text), "#,##0.00")
     End Sub
 
     Private Sub GroupBox2_Enter(ByVal sender As Object, ByVal e As EventArgs)

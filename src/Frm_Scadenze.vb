@@ -438,7 +438,8 @@ Partial Public Class Frm_Scadenze
 
             Sql = "Select descrizione, '' as valore from SC_TipoContrattoDettagli where codiceContratto = " & Val(TextBoxTipoContratto.Text)
             Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-            If Not Rxx.EOF Then
+            ' A type given without template rows leaves the grid empty too.
+            If Not Rxx.EOF Or TextBoxTipoContratto.Text <> "0" Then
                 Call SvuotaGrigliaInNuovo()
                 Call riempiGriglia()
 
@@ -475,7 +476,7 @@ Partial Public Class Frm_Scadenze
     Private Sub SvuotaGriglia()
 
         For N As Integer = 1 To Grd1.RowCount - 1
-            If Not Grd1.Cell(N, 1).Text = "" Then
+            If Not Grd1.Cell(N, 1).Text = "" Or Not Grd1.Cell(N, 0).Text = "" Then
                 Grd1.Cell(N, 0).Text = ""
                 Grd1.Cell(N, 1).Text = ""
             End If

@@ -274,12 +274,16 @@ Public Class DeadlinesTests
     ' A Briririo customer whose fiscal code is not its VAT number (stubs/erp, 10003).
     <Fact>
     Sub A_new_contract_is_filled_through_the_look_ups_and_saved_with_its_details()
+        EseguiConParametri("Insert into SC_TipoContratto (CodiceTipoContratto, Descrizione) values (?, ?)", 9, "Consulenza")
         Dim f = Apri()
         Try
             f.CmdNuovo.PerformClick()
             f.ComboBoxAziende.SelectedItem = "IE - Briririo S.r.l."
             Utente(Sub() f.Button1.PerformClick(), Sub(w) If TypeOf w Is Frmelenco Then Scegli(w, 2, "Locazione"))
             Assert.Equal("Immobile|Canone annuo", f.Grd1.Cell(1, 0).Text & "|" & f.Grd1.Cell(2, 0).Text)
+            ' A type without template rows keeps none of the previous type's.
+            Utente(Sub() f.Button1.PerformClick(), Sub(w) If TypeOf w Is Frmelenco Then Scegli(w, 2, "Consulenza"))
+            Assert.Equal("|", f.Grd1.Cell(1, 0).Text & "|" & f.Grd1.Cell(2, 0).Text)
             ' Another type replaces the whole template.
             Utente(Sub() f.Button1.PerformClick(), Sub(w) If TypeOf w Is Frmelenco Then Scegli(w, 2, "Manutenzione impianti"))
             Assert.Equal("3", f.TextBoxTipoContratto.Text)
@@ -295,6 +299,10 @@ Public Class DeadlinesTests
 
             f.TextBoxOggetto.Text = "Manutenzione ascensore"
             f.TextBoxDataContratto.Text = "01/03/2026"
+            ' An amount left empty stays empty.
+            f.TextBoxImporto.Text = ""
+            Chiama(f, "TextBoxOggetto_Leave", f.TextBoxImporto, EventArgs.Empty)
+            Assert.Equal("", f.TextBoxImporto.Text)
             f.TextBoxImporto.Text = "1.234,50"
             f.Scadenza.Value = New Date(2027, 3, 1)
             f.GG_Preavviso.Text = "30"
@@ -322,6 +330,7 @@ Public Class DeadlinesTests
             f.Close()
             EseguiConParametri("Delete from SC_ScadenzeDettagli where CodiceScadenze in (Select Codice from SC_Scadenze where Oggetto = ?)", "Manutenzione ascensore")
             EseguiConParametri("Delete from SC_Scadenze where Oggetto = ?", "Manutenzione ascensore")
+            Db.Execute("Delete from SC_TipoContratto where CodiceTipoContratto = 9")
         End Try
     End Sub
 
@@ -412,6 +421,10 @@ Public Class DeadlinesTests
             Assert.Equal("", f.TextBoxFornitore.Text)
             Assert.Equal("", f.ComboBoxAziende.Text)
             Assert.Equal("-1", f.TxtCerca.Text)
+            ' With no company yet the card print saves nothing and prints nothing.
+            TipoStampa = 0
+            Assert.Contains("Selezionare un'azienda", Anteprima(Sub() f.CmdStampa.PerformClick()).Last())
+            Assert.Equal(0, TipoStampa)
 
             f.ComboBoxAziende.SelectedItem = "US - Minera S.p.A."
             f.TextBoxFornitore.Text = "10001"
