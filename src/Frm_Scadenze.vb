@@ -43,7 +43,9 @@ Partial Public Class Frm_Scadenze
     End Sub
 
     Private Sub ListViewDblClick()
-        If ListView1.Items.Count = 0 Then Exit Sub
+        ' From the list a row must be picked (Enter may come with none); from the calendar the
+        ' code is already in TxtCerca.
+        If ListView1.Items.Count = 0 Or (ListView1.SelectedItems.Count = 0 And Not ScadenzeDaCalendario) Then Exit Sub
         Filtri(0) = ComboBox1.Text
         Filtri(1) = ComboBox2.Text
         Filtri(2) = ComboBox3.Text

@@ -51,7 +51,8 @@ Public Class Frm_TipoContratto
 
     Private Sub ListViewDblClick()
 
-        If ListView1.Items.Count <> 0 Then
+        ' Enter may come with no row picked: then nothing is opened.
+        If ListView1.SelectedItems.Count <> 0 Then
             TxtCerca.Text = ListView1.SelectedItems.Item(0).SubItems(1).Text
             NuovoRecord = False
             CercaRecord()

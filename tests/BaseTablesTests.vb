@@ -580,13 +580,17 @@ Public Class BaseTablesTests
 
     <Fact>
     Sub Contract_types_list_Enter_opens_the_first_row_sorts_codes_as_numbers_and_descriptions()
-        Dim titolo = "", prima As String() = Nothing, dopo1 As String() = Nothing, dopo2 As String() = Nothing, descr As String() = Nothing, primo = ""
+        Dim titolo = "", prima As String() = Nothing, dopo1 As String() = Nothing, dopo2 As String() = Nothing, descr As String() = Nothing, primo = "", nessuno = False
         ApriTipi(MsgBoxResult.Ok,
             Sub(f)
                 titolo = Tipi.Text
                 Invio(Tipi, "ListView1_KeyPress", Tipi.ListView1)
                 primo = Tipi.TextBoxDescrizione.Text
                 Tipi.CmdRinuncia.PerformClick()
+                ' Enter with no row picked opens nothing.
+                Tipi.ListView1.SelectedItems.Clear()
+                Invio(Tipi, "ListView1_KeyPress", Tipi.ListView1)
+                nessuno = Tipi.GroupBox1.Visible
                 prima = Colonna(Tipi.ListView1, 1)
                 Chiama(Tipi, "ListView1_ColumnClick", Tipi.ListView1, New ColumnClickEventArgs(1))
                 dopo1 = Colonna(Tipi.ListView1, 1)
@@ -598,6 +602,7 @@ Public Class BaseTablesTests
             End Sub)
         Assert.Equal("Gestione tipo contratto", titolo)
         Assert.Equal("Locazione", primo)
+        Assert.True(nessuno)
         Assert.Equal({"1", "2", "3", "4"}, prima)
         Assert.Equal(prima, dopo1)
         Assert.Equal({"4", "3", "2", "1"}, dopo2)

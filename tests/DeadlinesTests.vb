@@ -210,6 +210,10 @@ Public Class DeadlinesTests
     Sub The_list_follows_each_filter_and_sorts_by_the_clicked_column()
         Dim f = Apri()
         Try
+            ' Enter in the list with no row picked opens nothing.
+            f.ListView1.SelectedItems.Clear()
+            Chiama(f, "ListView1_KeyPress", f.ListView1, New KeyPressEventArgs(ChrW(13)))
+            Assert.True(f.GroupBox1.Visible)
             f.ComboBox1.Text = "IE - Briririo" : f.Button4.PerformClick()
             Assert.Equal("4,1", Codici(f.ListView1))
             f.ComboBox1.Text = "" : f.ComboBox2.Text = "Locazione" : f.Button4.PerformClick()
