@@ -43,7 +43,9 @@ Partial Public Class Frm_Scadenze
     End Sub
 
     Private Sub ListViewDblClick()
-        If ListView1.Items.Count = 0 Then Exit Sub
+        ' From the list a row must be picked (Enter may come with none); from the calendar the
+        ' code is already in TxtCerca.
+        If ListView1.Items.Count = 0 Or (ListView1.SelectedItems.Count = 0 And Not ScadenzeDaCalendario) Then Exit Sub
         Filtri(0) = ComboBox1.Text
         Filtri(1) = ComboBox2.Text
         Filtri(2) = ComboBox3.Text
@@ -438,7 +440,8 @@ Partial Public Class Frm_Scadenze
 
             Sql = "Select descrizione, '' as valore from SC_TipoContrattoDettagli where codiceContratto = " & Val(TextBoxTipoContratto.Text)
             Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
-            If Not Rxx.EOF Then
+            ' A type given without template rows leaves the grid empty too.
+            If Not Rxx.EOF Or TextBoxTipoContratto.Text <> "0" Then
                 Call SvuotaGrigliaInNuovo()
                 Call riempiGriglia()
 
@@ -475,7 +478,7 @@ Partial Public Class Frm_Scadenze
     Private Sub SvuotaGriglia()
 
         For N As Integer = 1 To Grd1.RowCount - 1
-            If Not Grd1.Cell(N, 1).Text = "" Then
+            If Not Grd1.Cell(N, 1).Text = "" Or Not Grd1.Cell(N, 0).Text = "" Then
                 Grd1.Cell(N, 0).Text = ""
                 Grd1.Cell(N, 1).Text = ""
             End If

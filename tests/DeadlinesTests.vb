@@ -210,6 +210,10 @@ Public Class DeadlinesTests
     Sub The_list_follows_each_filter_and_sorts_by_the_clicked_column()
         Dim f = Apri()
         Try
+            ' Enter in the list with no row picked opens nothing.
+            f.ListView1.SelectedItems.Clear()
+            Chiama(f, "ListView1_KeyPress", f.ListView1, New KeyPressEventArgs(ChrW(13)))
+            Assert.True(f.GroupBox1.Visible)
             f.ComboBox1.Text = "IE - Briririo" : f.Button4.PerformClick()
             Assert.Equal("4,1", Codici(f.ListView1))
             f.ComboBox1.Text = "" : f.ComboBox2.Text = "Locazione" : f.Button4.PerformClick()
@@ -274,12 +278,16 @@ Public Class DeadlinesTests
     ' A Briririo customer whose fiscal code is not its VAT number (stubs/erp, 10003).
     <Fact>
     Sub A_new_contract_is_filled_through_the_look_ups_and_saved_with_its_details()
+        EseguiConParametri("Insert into SC_TipoContratto (CodiceTipoContratto, Descrizione) values (?, ?)", 9, "Consulenza")
         Dim f = Apri()
         Try
             f.CmdNuovo.PerformClick()
             f.ComboBoxAziende.SelectedItem = "IE - Briririo S.r.l."
             Utente(Sub() f.Button1.PerformClick(), Sub(w) If TypeOf w Is Frmelenco Then Scegli(w, 2, "Locazione"))
             Assert.Equal("Immobile|Canone annuo", f.Grd1.Cell(1, 0).Text & "|" & f.Grd1.Cell(2, 0).Text)
+            ' A type without template rows keeps none of the previous type's.
+            Utente(Sub() f.Button1.PerformClick(), Sub(w) If TypeOf w Is Frmelenco Then Scegli(w, 2, "Consulenza"))
+            Assert.Equal("|", f.Grd1.Cell(1, 0).Text & "|" & f.Grd1.Cell(2, 0).Text)
             ' Another type replaces the whole template.
             Utente(Sub() f.Button1.PerformClick(), Sub(w) If TypeOf w Is Frmelenco Then Scegli(w, 2, "Manutenzione impianti"))
             Assert.Equal("3", f.TextBoxTipoContratto.Text)
@@ -295,6 +303,10 @@ Public Class DeadlinesTests
 
             f.TextBoxOggetto.Text = "Manutenzione ascensore"
             f.TextBoxDataContratto.Text = "01/03/2026"
+            ' An amount left empty stays empty.
+            f.TextBoxImporto.Text = ""
+            Chiama(f, "TextBoxOggetto_Leave", f.TextBoxImporto, EventArgs.Empty)
+            Assert.Equal("", f.TextBoxImporto.Text)
             f.TextBoxImporto.Text = "1.234,50"
             f.Scadenza.Value = New Date(2027, 3, 1)
             f.GG_Preavviso.Text = "30"
@@ -322,6 +334,7 @@ Public Class DeadlinesTests
             f.Close()
             EseguiConParametri("Delete from SC_ScadenzeDettagli where CodiceScadenze in (Select Codice from SC_Scadenze where Oggetto = ?)", "Manutenzione ascensore")
             EseguiConParametri("Delete from SC_Scadenze where Oggetto = ?", "Manutenzione ascensore")
+            Db.Execute("Delete from SC_TipoContratto where CodiceTipoContratto = 9")
         End Try
     End Sub
 
@@ -412,6 +425,10 @@ Public Class DeadlinesTests
             Assert.Equal("", f.TextBoxFornitore.Text)
             Assert.Equal("", f.ComboBoxAziende.Text)
             Assert.Equal("-1", f.TxtCerca.Text)
+            ' With no company yet the card print saves nothing and prints nothing.
+            TipoStampa = 0
+            Assert.Contains("Selezionare un'azienda", Anteprima(Sub() f.CmdStampa.PerformClick()).Last())
+            Assert.Equal(0, TipoStampa)
 
             f.ComboBoxAziende.SelectedItem = "US - Minera S.p.A."
             f.TextBoxFornitore.Text = "10001"
@@ -499,6 +516,11 @@ Public Class DeadlinesTests
         Try
             ApriContratto(f, 2)
             Assert.Equal("001 - Polizza RC firmata", f.ListBox1.Items(0))
+            ' With no attachment picked, opening and exporting do nothing.
+            f.ListBox1.SelectedIndex = -1
+            Chiama(f, "ListBox1_DoubleClick", f.ListBox1, EventArgs.Empty)
+            Assert.Empty(Utente(Sub() f.Button9.PerformClick(), Sub(w) Dialogo(w, uscita, "")))
+            Assert.False(File.Exists(uscita))
             f.ListBox1.SelectedIndex = 0
             Dim messaggi = Utente(Sub() f.Button9.PerformClick(), Sub(w) Dialogo(w, uscita, ""))
             Assert.Contains("Esportazione terminata", messaggi.Single())
@@ -801,6 +823,53 @@ Public Class DeadlinesTests
             Assert.DoesNotContain(Posta(dopo), Function(m) m.Contains("Prova avvisi 905"))
             Assert.Equal(0, CInt(Valore("Select InCorso from SC_LockControlloScadenze where Id = 1")))
         Finally
+            TogliContratti()
+        End Try
+    End Sub
+
+    Private Sub Indirizzi(ByVal a As String, ByVal cc As String)
+        EseguiConParametri("Update SC_Uffici set Mail_TO = ?, Mail_CC = ? where Ufficio = 'AMM_PASSIVI_PB'", a, cc)
+    End Sub
+
+    ' An address list may end with ";" and Mail_CC be empty; an office with no SC_Uffici row (AA
+    ' within the run, ZZ last) gets no mail and the others still get theirs.
+    <Fact>
+    Sub The_check_skips_empty_addresses_and_offices_without_a_row()
+        Contratto(906, "AA", "F", 45)
+        Contratto(907, "PB", "F", 45)
+        Contratto(908, "ZZ", "F", 45)
+        Indirizzi("passivi.pb@azienda.example;", "")
+        Dim dopo = Now.AddSeconds(-2)
+        Try
+            Assert.Empty(Utente(Sub() Controllo(Today.AddDays(-1))))
+            Dim pb = Posta(dopo).Single(Function(m) m.Contains("(AMM_PASSIVI_PB).") And m.Contains("Prova avvisi 907"))
+            Assert.Contains("To: passivi.pb@azienda.example" & vbLf, pb)
+            Assert.Equal("1000-", Avvisi(908))
+            Assert.Equal(Today, CDate(Valore("Select UltimaEsecuzione from SC_UltimoControlloScadenze where Id = 1")))
+        Finally
+            Indirizzi("passivi.pb@azienda.example", "tesoreria@azienda.example")
+            TogliContratti()
+        End Try
+    End Sub
+
+    ' A mail that cannot go (an address without @) undoes the run, which the next start repeats;
+    ' the error is shown and the waiting window closes.
+    <Fact>
+    Sub A_check_whose_mail_fails_is_undone_and_the_start_goes_on()
+        Contratto(909, "PB", "F", 45)
+        Indirizzi("passivi.pb", "")
+        Try
+            Assert.Single(Utente(Sub() Controllo(Today.AddDays(-1))))
+            Assert.Equal("0000-", Avvisi(909))
+            Assert.Equal(Today.AddDays(-1), CDate(Valore("Select UltimaEsecuzione from SC_UltimoControlloScadenze where Id = 1")))
+            Assert.Equal(0, CInt(Valore("Select InCorso from SC_LockControlloScadenze where Id = 1")))
+            Dim fine = Now.AddSeconds(5)
+            Do While Application.OpenForms.OfType(Of Frm_ElaborazioneInCorso)().Any() And Now < fine
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.Empty(Application.OpenForms.OfType(Of Frm_ElaborazioneInCorso)())
+        Finally
+            Indirizzi("passivi.pb@azienda.example", "tesoreria@azienda.example")
             TogliContratti()
         End Try
     End Sub
