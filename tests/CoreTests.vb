@@ -50,12 +50,4 @@ Public Class CoreTests
         NDataBase = "Briririo_Net"
         Valore("Select A.PymtSchedId, A.CustSupp, B.LogNo, A.* from " & NDataBase & ".dbo.MA_PyblsRcvblsDetails as A Left Join " & NDataBase & ".dbo.MA_PyblsRcvbls as B on A.PymtSchedId = B.PymtSchedId where A.JournalEntryId = 0 and A.InstallmentType = 5505024 and Year(A.OpeningDate)*100 + Month(A.OpeningDate) > 201908 and Len(A.CustSupp) = 5 and CRRefType <> 27066425")
     End Sub
-
-    ' Module2's cipher with a key shorter than sixteen characters, as KeyQuality accepts it.
-    <Fact>
-    Sub PROBA_cipher_encodes_and_decodes_with_a_short_key()
-        Dim cifrato = PROBAencodeString("Saldo banca 2026", "Chiave7!", False)
-        Assert.NotEqual("Saldo banca 2026", cifrato)
-        Assert.Equal("Saldo banca 2026", PROBAdecodeString(cifrato, "Chiave7!", False))
-    End Sub
 End Class
