@@ -287,14 +287,7 @@ Public Class Frm_ControlloScadenze
             Rs.Fields(1).Value = 0
             Rs.Update()
             Rs.Close()
-            ' The waiting form is closed on its own thread: under Mono an aborted thread leaves its
-            ' window on screen and its modal loop unended, and this dialog then never closes.
-            Do While LoadingForm Is Nothing OrElse Not LoadingForm.IsHandleCreated
-                Thread.Sleep(10)
-            Loop
-            LoadingForm.Invoke(New MethodInvoker(AddressOf LoadingForm.Close))
-            ' From here a failure only undoes the run: the waiting form is closed.
-            On Error GoTo Annulla
+            CloseLoading()
 
         End If
 
@@ -306,23 +299,29 @@ Fine:
         Frm_ElaborazioneInCorso.Close()
         Exit Sub
 
-        ' A mail not sent or a query failed: the waiting form, if still open, is closed as above,
-        ' the recordsets are closed and the run is undone, so the next start runs it again; the
-        ' error is shown and the start goes on.
+        ' A mail not sent or a query failed: the waiting form, if still open, is closed, the
+        ' recordsets are closed and the run is undone, so the next start runs it again; the error
+        ' is shown and the start goes on.
 Errore:
-        If LoadingThread IsNot Nothing AndAlso LoadingThread.IsAlive Then
-            Do While LoadingForm Is Nothing OrElse Not LoadingForm.IsHandleCreated
-                Thread.Sleep(10)
-            Loop
-            LoadingForm.Invoke(New MethodInvoker(AddressOf LoadingForm.Close))
-        End If
-Annulla:
+        CloseLoading()
         If Rs.State = 1 Then Rs.Close()
         If Rs1.State = 1 Then Rs1.Close()
         Db.RollbackTrans()
         MsgBox(ErrorToString(), MsgBoxStyle.Exclamation, "Controllo scadenze")
         Resume Fine
 
+    End Sub
+
+    ''' <summary>
+    ''' Closes the waiting form on its own thread and waits for that thread to end; with none
+    ''' shown, or one already closed, it does nothing. Under Mono an aborted thread leaves its
+    ''' window on screen and its modal loop unended, and this dialog then never closes.
+    ''' </summary>
+    Private Sub CloseLoading()
+        If LoadingThread Is Nothing Then Exit Sub
+        Do Until LoadingThread.Join(50)
+            If LoadingForm IsNot Nothing AndAlso LoadingForm.IsHandleCreated Then LoadingForm.BeginInvoke(New MethodInvoker(AddressOf LoadingForm.Close))
+        Loop
     End Sub
 
     ''' <summary>
