@@ -121,7 +121,7 @@ CREATE TABLE AA_RegFineMese (          -- ordinals fixed: 0 Azienda, 1 Gruppo, 2
   Id            INT NOT NULL AUTO_INCREMENT PRIMARY KEY
 );
 
-CREATE TABLE AA_BudgetAFinire (        -- ordinal 0 must be Azienda (FrmCashFlow.9 SubItems(1))
+CREATE TABLE AA_BudgetAFinire (        -- ordinal 0 must be Azienda (FrmCashFlow.ImpostaGriglia SubItems(1))
   Azienda  VARCHAR(2) NOT NULL,
   Commessa VARCHAR(10) NOT NULL DEFAULT '',
   PdC      VARCHAR(20) NOT NULL DEFAULT '',

@@ -1,7 +1,7 @@
 Imports ADODB
 
 ''' <summary>
-''' "Associazione conto/Gruppo" (Cashflow menu, FrmMDI.4.vb ToolStripMenuItem7_Click, MDI child).
+''' "Associazione conto/Gruppo" (Cashflow menu, FrmMDI.Elenchi.vb ToolStripMenuItem7_Click, MDI child).
 ''' Lists the accounts of the program's chart of accounts (AA_PdC, refreshed from the ERP charts by
 ''' FrmImporta) with the group and cash-flow row each one maps to (AA_AssociaConti), and lets the
 ''' user change them. FrmImporta reads the mapping: an account's Gruppo/Riga go to the XX_Actual

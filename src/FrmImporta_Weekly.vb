@@ -2,7 +2,7 @@ Imports ADODB
 Imports System.Globalization
 
 ''' <summary>
-''' "Riepilogo movimenti settimanali di entrate/uscite" (Import/Export menu, FrmMDI.4.vb
+''' "Riepilogo movimenti settimanali di entrate/uscite" (Import/Export menu, FrmMDI.Elenchi.vb
 ''' ToolStripMenuItem1_Click, modal). The receipts and payments of the current extraction summed
 ''' by week (Monday to Sunday): the journal movements of XX_Actual by registration date, or the
 ''' open items of XX_Partite (not blocked) by due date. A positive amount is a receipt, a

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Purchase-order authorisation form. PrintForm (report 5501, PrintForm.2.vb and PrintForm.8.vb)
+''' Purchase-order authorisation form. PrintForm (report 5501, PrintForm.Anteprima.vb and PrintForm.ApprovazioneOrdineAcquisto.vb)
 ''' reads ComboBox1 (its text starts with the two-character company code) and CheckGiaStampati
 ''' (prints the "RISTAMPA" watermark). Nothing in the program opens it.
 ''' </summary>

@@ -1,8 +1,9 @@
 ' Designer of Frm_Scadenze ("Gestione Scadenze"). The original designer file was missing from the first commit;
-' this one was written from the controls that Frm_Scadenze.vb, .2.vb and .3.vb use. The fields ComboBoxAziende,
-' Scadenza, TextBoxFornitore, Rinnovato, ContrattoChiuso, GG_Preavviso, Button2, ListBox1, ComboBox1-4,
-' RadioButton4-5, NumericUpDown1, CheckBox2-3, TextBoxImporto, StatusBar1, ListView1 and TxtCerca are declared in
-' Frm_Scadenze.3.vb and are only created here. No .resx: no images, no ApplyResources.
+' this one was written from the controls that Frm_Scadenze.vb, Frm_Scadenze.Operazioni.vb and
+' Frm_Scadenze.Comandi.vb use. The fields ComboBoxAziende, Scadenza, TextBoxFornitore, Rinnovato,
+' ContrattoChiuso, GG_Preavviso, Button2, ListBox1, ComboBox1-4, RadioButton4-5, NumericUpDown1, CheckBox2-3,
+' TextBoxImporto, StatusBar1, ListView1 and TxtCerca are declared in Frm_Scadenze.Comandi.vb and are only
+' created here. No .resx: no images, no ApplyResources.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Frm_Scadenze
     Inherits System.Windows.Forms.Form

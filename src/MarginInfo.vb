@@ -1,5 +1,5 @@
-' Stands in for MarginInfo, a helper class missing from the first commit that PrintForm (.3, .5, .6, .7, .8)
-' creates from a device context, New MarginInfo(hdc.ToInt32()), to read the printer's hard margins.
+' Stands in for MarginInfo, a helper class missing from the first commit that PrintForm's report pages
+' create from a device context, New MarginInfo(hdc.ToInt32()), to read the printer's hard margins.
 ' Left and Top are the physical offsets of the printable area, in hundredths of an inch, the unit the
 ' callers work in after setting PageUnit = Inch and PageScale = 0.01.
 Public Class MarginInfo

@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' Variabili globali del programma: file ini, connessione, utente, liste e opzioni.
-''' Le variabili lette dal file ini vengono valorizzate da FrmMDI_Load (FrmMDI.2.vb).
+''' Le variabili lette dal file ini vengono valorizzate da FrmMDI_Load (FrmMDI.Avvio.vb).
 ''' </summary>
 Public Module ModVariabili
 

@@ -340,7 +340,7 @@ Public Class MaintenanceTests
 
     <Fact>
     Sub Mago_2_corrects_the_primanota_row_chosen_in_the_cash_flow_detail_and_the_detail_shows_it()
-        ' The detail list of a cash-flow cell (FrmCashFlow.7): row 26 of March for IE.
+        ' The detail list of a cash-flow cell (FrmCashFlow.Analitica): row 26 of March for IE.
         Dim cf = Forms.FrmCashFlow
         Dim visto As New List(Of String)
         Try

@@ -12,7 +12,7 @@ Public Class PrintFormTests
     ' The CUPS printer PDF (cups-pdf) writes each job to the printing user's ~/PDF.
     Private Shared ReadOnly CartellaStampante As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
 
-    ' Frm_Scadenze's notice list for 2026 (Frm_Scadenze.3.vb PreparaDatiPerStampa, year only):
+    ' Frm_Scadenze's notice list for 2026 (Frm_Scadenze.Comandi.vb PreparaDatiPerStampa, year only):
     ' contracts 3 (PBM, Tipografia Moderna, 30/11/2026) and 2 (Minera, Assicurazioni Mediterranea,
     ' 31/12/2026); 5 is closed.
     Private Const ElencoScadenze2026 As String = "Select sc.Codice as Id, tipocontratto.Descrizione as TipoContratto, aziende.Descrizione as Società, CliFor, RagSocSoggetto as Soggetto, DataContratto, Scadenza, DateAdd(day, -GG_Preavviso, Scadenza) as LimitePreavviso, Rinnovato, ContrattoChiuso, Oggetto, GG_Preavviso, UfficioCompetente, NoteTesoreria, NoteTesoreriaTipologia, NoteTesoreriaRamo " &
@@ -30,7 +30,7 @@ Public Class PrintFormTests
         Forms.Frm_Scadenze.Dispose()
     End Sub
 
-    ' FrmCashFlow as CmdStampa leaves it (FrmCashFlow.3.vb): Sede CAGLIARI (FrmMDI.2.vb), the
+    ' FrmCashFlow as CmdStampa leaves it (FrmCashFlow.QuadroGenerale.vb): Sede CAGLIARI (FrmMDI.Avvio.vb), the
     ' whole group, the last closed month 3, and Grd1 with "Riga r" labels and r * 100 + c in
     ' column c, so each figure tells its row and month.
     Private Shared Sub CashFlow(ByVal colonne As Integer)

@@ -1,5 +1,5 @@
 ' Stand-in for Chilkat's Email object (the commercial Chilkat .NET mail component): only the
-' members FrmMDI.4.vb sets (Subject, Body, From, AddTo), handed to MailMan.SendEmail.
+' members FrmMDI.Elenchi.vb sets (Subject, Body, From, AddTo), handed to MailMan.SendEmail.
 Imports System.Collections.Generic
 Imports System.Net.Mail
 

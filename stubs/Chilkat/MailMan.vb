@@ -1,5 +1,5 @@
 ' Stand-in for Chilkat's MailMan (the commercial Chilkat .NET mail component): only the members
-' FrmMDI.4.vb (TestMailToolStripMenuItem_Click) calls. UnlockComponent is the library's licence
+' FrmMDI.Elenchi.vb (TestMailToolStripMenuItem_Click) calls. UnlockComponent is the library's licence
 ' check and always refuses here; SendEmail sends for real through System.Net.Mail.SmtpClient.
 Imports System.Net
 Imports System.Net.Mail

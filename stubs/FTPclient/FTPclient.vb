@@ -1,5 +1,5 @@
 ' Stand-in for the FTP helper class Utilities.FTP.FTPclient the program's updater uses
-' (FrmMDI.2.vb, "AggiornaProgramma"): only New(host, user, password) and Download, over FtpWebRequest.
+' (FrmMDI.Avvio.vb, "AggiornaProgramma"): only New(host, user, password) and Download, over FtpWebRequest.
 Imports System.IO
 Imports System.Net
 

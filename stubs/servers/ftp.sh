@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Stand-in for the program's update site (ftp.updates.example, FrmMDI.2.vb "AggiornaProgramma"):
+# Stand-in for the program's update site (ftp.updates.example, FrmMDI.Avvio.vb "AggiornaProgramma"):
 # a local pyftpdlib FTP server on 127.0.0.1:21 (passive ports 30000-30009) that accepts only the
 # login the code uses ("<FTP_USER>" / "<FTP_PASSWORD>", read-only) and holds, under the path the
 # client asks for (www.updates.example/download/update/):
