@@ -7,7 +7,7 @@ Partial Public Class FrmCashFlow
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmCashFlow_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Grd2 is editable only for users with Abil_InputExtraCF.
         Grd2.Editable = False
         If Abil_InputExtraCF Then

@@ -53,7 +53,7 @@ Partial Public Class FrmCashFlow
     Friend WithEvents CmdStampaAppalti As System.Windows.Forms.Button
     Friend WithEvents Button3 As System.Windows.Forms.Button
 
-	Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+	Private Sub FrmCashFlow_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 		Dim Indice As Integer, Indice1 As Integer
 		Dim SQLStr As String
 		Dim ValoreStr As String
