@@ -47,11 +47,11 @@ Partial Public Class FrmCashFlow
 
 #Region "MenuWindow"
 
-    Private Sub GG_Preavviso_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxImporto.Click, TextBoxDescrizione.Click
+    Private Sub MixedControls_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxImporto.Click, TextBoxDescrizione.Click
         GotF(sender, Nothing)
     End Sub
 
-    Private Sub GG_Preavviso_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxImporto.GotFocus, TextBoxDescrizione.GotFocus
+    Private Sub MixedControls_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxImporto.GotFocus, TextBoxDescrizione.GotFocus
         GotF(sender, Nothing)
     End Sub
 
@@ -59,11 +59,11 @@ Partial Public Class FrmCashFlow
 
 #Region "KeyBoard"
 
-    Private Sub GG_Preavviso_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxImporto.KeyPress, TextBoxDescrizione.KeyPress
+    Private Sub MixedControls_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxImporto.KeyPress, TextBoxDescrizione.KeyPress
         KeyP(sender, e)
     End Sub
 
-    Private Sub GG_Preavviso_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxImporto.KeyUp, TextBoxDescrizione.KeyUp
+    Private Sub MixedControls_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxImporto.KeyUp, TextBoxDescrizione.KeyUp
         KeyU(sender, e, Nothing)
     End Sub
 #End Region
