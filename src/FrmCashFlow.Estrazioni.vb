@@ -256,7 +256,7 @@ Partial Public Class FrmCashFlow
     End Sub
 
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles CmdNuovaRiga.Click
+    Private Sub CmdNuovaRiga_Click(sender As Object, e As EventArgs) Handles CmdNuovaRiga.Click
         GroupBox4.Visible = True 'Inserimento Nuova Partita
     End Sub
 

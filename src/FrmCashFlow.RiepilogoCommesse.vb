@@ -10,7 +10,7 @@ Partial Public Class FrmCashFlow
     ''' Single quotes in the company code are doubled so the value stays inside one SQL string
     ''' literal.
     ''' </summary>
-    Private Sub Button3_Click_2(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         'Genera query per tutte le commesse selezionate
 
         Dim gstrAzienda As String = Replace(ComboBox1.Text.Substring(0, 2), "'", "''")
