@@ -60,7 +60,6 @@ Partial Public Class FrmCashFlow
 
 
         ColonneCF = 13
-        Dim TotRiga12 As Double
         Dim TotRiga25 As Double
         Dim TotRiga28 As Double
         Dim TotRiga29 As Double
