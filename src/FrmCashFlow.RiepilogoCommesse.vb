@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports MstGrid.MstGrid
 Imports System.Drawing.Printing
 Imports System.Text.RegularExpressions
 
