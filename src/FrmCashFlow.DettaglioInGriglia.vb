@@ -66,9 +66,8 @@ Partial Public Class FrmCashFlow
         DataDB = "CONVERT(DATETIME, '" & Replace(Mid(d, 7, 4) & "-" & Mid(d, 4, 2) & "-" & Mid(d, 1, 2) & " " & Mid(d, 12, 8), "'", "''") & "', 102)"
 
         SqlStr = "Select Top 1 AnnoFin from " & PFile & "Actual where FixDate = " & DataDB
-        ' In ADODB, 3 and 1 are adOpenStatic and adLockReadOnly. RecNV must be closed before it is
-        ' reopened.
-        RecNV.Open(SqlStr, Db, 3, 1)
+        ' RecNV must be closed before it is reopened.
+        RecNV.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         If Not RecNV.EOF Then
             AnnoFin = RecNV.Fields("AnnoFin").Value
         Else
@@ -89,7 +88,7 @@ Partial Public Class FrmCashFlow
 
         ' The row with Id 7 must exist, otherwise reading Fields on an empty recordset raises an
         ' error.
-        RecNV.Open("Select * from AA_Queries where Id = 7", Db, 3, 1)
+        RecNV.Open("Select * from AA_Queries where Id = 7", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         SqlStr = RecNV.Fields("Query").Value
         RecNV.Close()
 
@@ -132,7 +131,7 @@ Partial Public Class FrmCashFlow
 
         ' The stored query must return Riga first and then January onwards in order, because
         ' Fields(Colonna) is read as month Colonna.
-        RecS.Open(SqlStr, Db, 3, 1)
+        RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         While (Not RecS.EOF)
             Riga = RecS.Fields("Riga").Value
             If Riga <> 0 Then
@@ -266,7 +265,7 @@ Partial Public Class FrmCashFlow
             SqlStr = SqlStr & "GROUP BY TblBudget.Riga "
         End If
 
-        RecS.Open(SqlStr, Db, 3, 1)
+        RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         While (Not RecS.EOF)
             Riga = RecS.Fields("Riga").Value
             If Riga <> 0 Then
@@ -357,7 +356,7 @@ Partial Public Class FrmCashFlow
         SqlStr = SqlStr & " Group By Riga, Gruppo, PrevistoSaldo) as TblBudget "
         SqlStr = SqlStr & "GROUP BY TblBudget.Riga "
 
-        RecS.Open(SqlStr, Db, 3, 1)
+        RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         While (Not RecS.EOF)
             Riga = RecS.Fields("Riga").Value
             If Riga <> 0 Then
@@ -440,7 +439,7 @@ Partial Public Class FrmCashFlow
             SqlStr = SqlStr & " GROUP BY Riga, Left(PrevistoSaldo,4), Right(PrevistoSaldo,2) "
             SqlStr = SqlStr & ") as TblBudget Where TblBudget.Riga <> 0 "
             SqlStr = SqlStr & "GROUP BY TblBudget.Riga"
-            RecS.Open(SqlStr, Db, 3, 1)
+            RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             While (Not RecS.EOF)
                 Riga = RecS.Fields("Riga").Value
                 For Colonna = 13 To 24
@@ -501,7 +500,7 @@ Partial Public Class FrmCashFlow
         SqlStr = SqlStr & ") as Tbl GROUP BY Mese"
         SqlStr = SqlStr & ") as TblTemp"
 
-        RecS.Open(SqlStr, Db, 3, 1)
+        RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
 
         CalcImp = 0
 
@@ -517,7 +516,7 @@ Partial Public Class FrmCashFlow
             Else
                 SqlStr = SqlStr & " and Azienda not in (" & EscludiAziende & ")) "
             End If
-            RecNV.Open(SqlStr, Db, 3, 1)
+            RecNV.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             If IsDBNull(RecNV.Fields("Importo").Value) = False Then
                 CalcImp = RecNV.Fields("Importo").Value
             End If
@@ -565,7 +564,7 @@ Partial Public Class FrmCashFlow
             SqlStr = SqlStr & " and (Commessa = '" & Commessa1 & "' or Commessa = '" & Commessa2 & "' or Commessa = '" & Commessa3 & "')"
         End If
         SqlStr = SqlStr & "Group By Riga"
-        RecS.Open(SqlStr, Db, 3, 1)
+        RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         While (Not RecS.EOF)
             Riga = RecS.Fields("Riga").Value
             If Riga <> 0 Then
@@ -591,7 +590,7 @@ Partial Public Class FrmCashFlow
         End If
         SqlStr = SqlStr & " and FixDate = " & DataDB
 
-        RecS.Open(SqlStr, Db, 3, 1)
+        RecS.Open(SqlStr, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
 
         For Colonna = 1 To 12
             ArrayColonneVertically(Colonna) = 0
@@ -719,7 +718,7 @@ Partial Public Class FrmCashFlow
                     Sql = Sql & " and Azienda not in (" & EscludiAziende & ")  "
                 End If
             End If
-            RSElenco.Open(Sql, Db, 3, 1)
+            RSElenco.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             If IsDBNull(RSElenco.Fields("Saldo").Value) = False Then
                 Saldo = RSElenco.Fields("Saldo").Value
                 If CheckBox2.Checked Then
