@@ -25,11 +25,11 @@ Partial Public Class FrmCashFlow
         ListView1.Visible = False
 
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 16, 17, 131 'CLvwSorter.colType.cNumber
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt, DataTypeEnum.adNumeric 'CLvwSorter.colType.cNumber
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cNumber, ListView1.Sorting)
-            Case 11, 200, 202, 203 'CLvwSorter.colType.cString
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar 'CLvwSorter.colType.cString
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cString, ListView1.Sorting)
-            Case 7, 133, 135 'CLvwSorter.colType.cDate
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp 'CLvwSorter.colType.cDate
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cDate, ListView1.Sorting)
         End Select
 
