@@ -114,8 +114,8 @@ Partial Public Class FrmCashFlow
 	End Sub
 
 	Private Sub FrmCashFlow_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-		' 27 is Escape. It returns from the detail panel to the selection panel.
-		If Asc(e.KeyChar) = 27 And GroupBox2.Visible Then
+		' Escape returns from the detail panel to the selection panel.
+		If Asc(e.KeyChar) = Keys.Escape And GroupBox2.Visible Then
 			GroupBox2.Visible = False
 			GroupBox1.Visible = True
 		End If
