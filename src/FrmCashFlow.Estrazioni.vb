@@ -14,17 +14,17 @@ Partial Public Class FrmCashFlow
         ComboBox2.Items.Add("")
         ComboBox4.Items.Add("")
         ComboBox5.Items.Add("")
-        Dim LL As String
+        Dim FiltroCons As String
 
-        ' An empty LL also lists deactivated projects.
-        If CheckBox3.Checked Then LL = "" Else LL = " and Disattivata = 0 "
+        ' An empty FiltroCons also lists deactivated projects.
+        If CheckBox3.Checked Then FiltroCons = "" Else FiltroCons = " and Disattivata = 0 "
 
         ' The company code is the first two characters of the ComboBox1 text. With no company
         ' chosen, every row with a non-empty Azienda is used.
         If ComboBox1.Text <> "" Then
-            RecS.Open("Select Commessa from AA_Commesse where Azienda = '" & Replace(Mid(ComboBox1.Text, 1, 2), "'", "''") & "' " & LL & " Group By Commessa", db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+            RecS.Open("Select Commessa from AA_Commesse where Azienda = '" & Replace(Mid(ComboBox1.Text, 1, 2), "'", "''") & "' " & FiltroCons & " Group By Commessa", db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Else
-            RecS.Open("Select Commessa from AA_Commesse where Azienda <> '' " & LL & " Group By Commessa", db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+            RecS.Open("Select Commessa from AA_Commesse where Azienda <> '' " & FiltroCons & " Group By Commessa", db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         End If
         Do While Not RecS.EOF
             ComboBox2.Items.Add(RecS.Fields("Commessa").Value)
