@@ -117,16 +117,16 @@ Partial Public Class FrmCashFlow
         ' For Milano, row 37 of Grd1 is row 35 plus a running total of Grd2 row 9. For example, if
         ' row 9 holds 10 then 5, and row 35 of column 2 is 100, then row 37 of column 2 is 115.
         If Sede.ToUpper = "MILANO" Then
-            Dim Tot0, TotaleRiga As Double
-            Tot0 = 0
+            Dim TotExtra, TotaleRiga As Double
+            TotExtra = 0
             For Colonna = 1 To ColonneCF - 1
-                Tot0 = Tot0 + CDbl(Grd2.Cell(9, Colonna).Text)
+                TotExtra = TotExtra + CDbl(Grd2.Cell(9, Colonna).Text)
                 If Grd1.Cell(35, Colonna).Text <> "" Then
                     TotaleRiga = Grd1.Cell(35, Colonna).Text
                 Else
                     TotaleRiga = 0
                 End If
-                Grd1.Cell(37, Colonna).Text = Formatta(Grd1, TotaleRiga + Tot0, 37, Colonna)
+                Grd1.Cell(37, Colonna).Text = Formatta(Grd1, TotaleRiga + TotExtra, 37, Colonna)
             Next
         End If
         For Riga = 1 To 8
