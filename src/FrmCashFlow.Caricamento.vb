@@ -60,20 +60,20 @@ Partial Public Class FrmCashFlow
         End If
 
 
-        Dim TabStoricoCommessa As New DataTable
-        TabStoricoCommessa.Columns.Add("Codice", GetType(String))
-        TabStoricoCommessa.Columns.Add("Nome", GetType(String))
+        Dim TabAziende As New DataTable
+        TabAziende.Columns.Add("Codice", GetType(String))
+        TabAziende.Columns.Add("Nome", GetType(String))
 
         ' The blank first row lets the combo start with no company selected.
-        TabStoricoCommessa.Rows.Add("", "")
+        TabAziende.Rows.Add("", "")
         RecS.Open("Select Codice, Descrizione from AA_Aziende", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Do While Not RecS.EOF
-            TabStoricoCommessa.Rows.Add(RecS.Fields("Codice").Value, RecS.Fields("Descrizione").Value)
+            TabAziende.Rows.Add(RecS.Fields("Codice").Value, RecS.Fields("Descrizione").Value)
             RecS.MoveNext()
         Loop
         RecS.Close()
 
-        ComboBox1.DataSource = TabStoricoCommessa
+        ComboBox1.DataSource = TabAziende
         ComboBox1.DisplayMember = "Codice"
         ComboBox1.ValueMember = "Codice"
         ComboBox1.DrawMode = DrawMode.OwnerDrawFixed
