@@ -390,7 +390,7 @@ Partial Public Class PrintForm
         PDoc = New System.Drawing.Printing.PrintDocument
         ' PrintDocument reports this name when Windows has no default printer. Load still
         ' continues after the warning.
-        If _PDoc.PrinterSettings.PrinterName = "<no default printer>" Then
+        If PDoc.PrinterSettings.PrinterName = "<no default printer>" Then
             MsgBox("Per continuare é necessario che sia installata almeno una stampante!!!!!", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "A T T E N Z I O N E !!!")
         End If
 
@@ -398,7 +398,7 @@ Partial Public Class PrintForm
 
         Dim PgViewDlg As New System.Windows.Forms.PrintPreviewDialog
         Dim pagesetup As New PageSetupDialog()
-        pagesetup.Document = _PDoc
+        pagesetup.Document = PDoc
         PopulateInstalledPrintersCombo()
         ' The preview control is built here rather than in InitializeComponent, so it is Nothing
         ' until Load reaches this line. The Resize handler depends on its Try for that window.
@@ -409,7 +409,7 @@ Partial Public Class PrintForm
         PrintPreviewControl1.Top = 55
         PrintPreviewControl1.Width = Me.Width - 10
         PrintPreviewControl1.Height = Me.Height - 10 - 55
-        PrintPreviewControl1.Document = _PDoc
+        PrintPreviewControl1.Document = PDoc
         PrintPreviewControl1.Zoom = 1.0
         PrintPreviewControl1.UseAntiAlias = True
 
@@ -420,23 +420,23 @@ Partial Public Class PrintForm
         PrintPreviewControl1.Height = Me.Height - 10 - 50
         Me.Text = "Anteprima di stampa"
 
-        ' A code handled here also needs a matching case in _PDoc_PrintPage, or the preview draws
+        ' A code handled here also needs a matching case in PDoc_PrintPage, or the preview draws
         ' nothing.
         Select Case TipoStampa
             Case 1
                 ' PaperSize is in hundredths of an inch, so 830 x 1169 is 8.30 x 11.69 in (A4) and
                 ' 1169 x 1654 is 11.69 x 16.54 in (A3).
                 Dim papersz As New PaperSize("A4", 830, 1169) ' per carta A4 alta qualità 830 x 1169
-                _PDoc.DocumentName = "FORECASH"
-                _PDoc.DefaultPageSettings.PaperSize = papersz
-                ' Because pagesetup.Document was set to _PDoc earlier, PageSettings is the
+                PDoc.DocumentName = "FORECASH"
+                PDoc.DefaultPageSettings.PaperSize = papersz
+                ' Because pagesetup.Document was set to PDoc earlier, PageSettings is the
                 ' document's DefaultPageSettings, and this sets the document's orientation.
                 pagesetup.PageSettings.Landscape = True
                 PrintPreviewControl1.Document.DocumentName = "Stampa Cashflow (FORECASH)"
             Case 5501
                 Dim papersz As New PaperSize("A4", 830, 1169)
-                _PDoc.DocumentName = "Stampa ordine acquisto"
-                _PDoc.DefaultPageSettings.PaperSize = papersz
+                PDoc.DocumentName = "Stampa ordine acquisto"
+                PDoc.DefaultPageSettings.PaperSize = papersz
                 pagesetup.PageSettings.Landscape = False
                 PrimaRigaOrdine = True
 
@@ -465,16 +465,16 @@ Partial Public Class PrintForm
                 QuerySet()
             Case 7002, 7003, 7004
                 Dim papersz As New PaperSize("A4", 830, 1169) ' per carta A4 alta qualità 830 x 1169
-                _PDoc.DocumentName = "Stampa elenco scadenze"
-                _PDoc.DefaultPageSettings.PaperSize = papersz
+                PDoc.DocumentName = "Stampa elenco scadenze"
+                PDoc.DefaultPageSettings.PaperSize = papersz
                 pagesetup.PageSettings.Landscape = True
                 PrimaRigaOrdine = True
                 PrintPreviewControl1.Document.DocumentName = "Stampa elenco scadenze"
                 QuerySet()
             Case 7013
                 Dim papersz As New PaperSize("A3", 1169, 1654)
-                _PDoc.DocumentName = "Stampa elenco polizze"
-                _PDoc.DefaultPageSettings.PaperSize = papersz
+                PDoc.DocumentName = "Stampa elenco polizze"
+                PDoc.DefaultPageSettings.PaperSize = papersz
                 pagesetup.PageSettings.Landscape = True
                 PrimaRigaOrdine = True
                 ' UltimoR is set to 0 only for this report, before its query runs.
@@ -484,7 +484,7 @@ Partial Public Class PrintForm
         End Select
         ' Mono's preview draws every page PaperSize wide and high, ignoring Landscape: a landscape
         ' sheet is given as a turned paper size, which prints the same.
-        With _PDoc.DefaultPageSettings
+        With PDoc.DefaultPageSettings
             If .Landscape Then .PaperSize = New PaperSize(.PaperSize.PaperName, .PaperSize.Height, .PaperSize.Width) : .Landscape = False
         End With
 
@@ -499,7 +499,7 @@ Partial Public Class PrintForm
     ''' TipoStampa picks the page routine. An unlisted code leaves HasMorePages False, giving one
     ''' empty page.
     ''' </summary>
-    Private Sub _PDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PDoc.PrintPage
+    Private Sub PDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PDoc.PrintPage
         Select Case TipoStampa
             Case 1
                 StampaFORECASH(e)
@@ -518,14 +518,14 @@ Partial Public Class PrintForm
     ''' This runs at the start of every print or preview pass, so the fonts exist only until
     ''' EndPrint disposes them.
     ''' </summary>
-    Private Sub _PDoc_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PDoc.BeginPrint
+    Private Sub PDoc_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PDoc.BeginPrint
         _currentPage = 0
         ' initializing a couple of fonts for output
         _headerFont = New Font("Arial", 24, FontStyle.Underline, GraphicsUnit.World)
         _bodyFont = New Font("Arial", 12, GraphicsUnit.World)
     End Sub
 
-    Private Sub _PDoc_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PDoc.EndPrint
+    Private Sub PDoc_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PDoc.EndPrint
         ' disposing of the fonts so the GC can clean up resources
         _headerFont.Dispose()
         _bodyFont.Dispose()

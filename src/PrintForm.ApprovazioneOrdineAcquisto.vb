@@ -582,7 +582,7 @@ SubPrimaRigaStampa:
 
         ' With no page range set, the page count so far is stored on every page. After the last
         ' page it holds the total.
-        If _PDoc.PrinterSettings.ToPage = 0 Then
+        If PDoc.PrinterSettings.ToPage = 0 Then
             UltimaPagina = _currentPage
             Label1.Text = "Pagina 1 di " & UltimaPagina
             PaginaCorrente = 1
@@ -597,7 +597,7 @@ SubPrimaRigaStampa:
         ' from RS. The surface is then cleared and its margin shift undone, and the routine jumps
         ' back to lay out the next page on the same PrintPageEventArgs, which starts as a page
         ' asked for below does.
-        If _currentPage < _PDoc.PrinterSettings.FromPage Then
+        If _currentPage < PDoc.PrinterSettings.FromPage Then
             e.Graphics.Clear(Color.White)
             e.Graphics.ResetTransform()
             PrimaRigaOrdine = True
@@ -607,7 +607,7 @@ SubPrimaRigaStampa:
 
         ' Stopping at ToPage ends the job and closes RS. Any other page asks for more and resets
         ' the summary flag and the running order total for the next page.
-        If _currentPage = _PDoc.PrinterSettings.ToPage Then
+        If _currentPage = PDoc.PrinterSettings.ToPage Then
             e.HasMorePages = False
             RS.Close()
             PaginaCorrente = 1

@@ -228,7 +228,7 @@ InizioPagina:
 
         UltimaPagina = _currentPage
         Label1.Text = "Pagina 1 di " & UltimaPagina
-        If _PDoc.PrinterSettings.ToPage = 0 Then
+        If PDoc.PrinterSettings.ToPage = 0 Then
             UltimaPagina = _currentPage
             Label1.Text = "Pagina 1 di " & UltimaPagina
         End If
@@ -237,9 +237,9 @@ InizioPagina:
         If i < Frm_Scadenze.ListView1.Items.Count - 1 Then
             ' With FromPage at 0, every page is sent. Earlier pages are wiped and redrawn as the
             ' next page within the same event.
-            If _currentPage >= _PDoc.PrinterSettings.FromPage Then
+            If _currentPage >= PDoc.PrinterSettings.FromPage Then
                 ' Stopping at ToPage prints the total of only the rows printed so far.
-                If _currentPage = _PDoc.PrinterSettings.ToPage Then
+                If _currentPage = PDoc.PrinterSettings.ToPage Then
                     CurrentY += 20
                     Stampa(e, 10, 0, _Font, _defaultBrush, "S", "Totale premi", CLng(CurrentY), vbFalse, Nothing, False)
                     Stampa(e, 11, 0, _Font, _defaultBrush, "D", TotCommessa(0).ToString("#,##0.00", CultureInfo.InstalledUICulture), CLng(CurrentY), vbFalse, Nothing, False)

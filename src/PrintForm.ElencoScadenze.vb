@@ -221,7 +221,7 @@ NuovaPagina:
 
         UltimaPagina = _currentPage 'PAGINE
         Label1.Text = "Pagina 1 di " & UltimaPagina
-        If _PDoc.PrinterSettings.ToPage = 0 Then
+        If PDoc.PrinterSettings.ToPage = 0 Then
             UltimaPagina = _currentPage  'PAGINE
             Label1.Text = "Pagina 1 di " & UltimaPagina
         End If
@@ -229,14 +229,14 @@ NuovaPagina:
         ' page.
         If RS.EOF Then
             GoTo ElencoScadenze
-        ElseIf _currentPage < _PDoc.PrinterSettings.FromPage Then
+        ElseIf _currentPage < PDoc.PrinterSettings.FromPage Then
             ' The clear wipes the skipped page before the next one is drawn on the same Graphics.
             e.Graphics.Clear(Color.White)
             GoTo NuovaPagina
         End If
 
         ' Reaching ToPage stops printing even when records remain. The recordset is closed.
-        If _currentPage = _PDoc.PrinterSettings.ToPage Then
+        If _currentPage = PDoc.PrinterSettings.ToPage Then
             e.HasMorePages = False
             RS.Close()
 

@@ -37,11 +37,11 @@ Partial Public Class PrintForm
                 ' PostScript to the file, and hands it to the printer as well, which keeps a copy
                 ' of its own: Ghostscript's ps2pdf turns the file into the PDF. The preview's own
                 ' controller is left on the document, hence the standard one.
-                _PDoc.PrinterSettings.PrintFileName = Nome_PDF & ".ps"
-                _PDoc.PrinterSettings.PrintToFile = True
-                _PDoc.PrinterSettings.PrinterName = "PDF"
-                _PDoc.PrintController = New StandardPrintController
-                _PDoc.Print()
+                PDoc.PrinterSettings.PrintFileName = Nome_PDF & ".ps"
+                PDoc.PrinterSettings.PrintToFile = True
+                PDoc.PrinterSettings.PrinterName = "PDF"
+                PDoc.PrintController = New StandardPrintController
+                PDoc.Print()
                 Process.Start("ps2pdf", """" & Nome_PDF & ".ps"" """ & Nome_PDF & """").WaitForExit()
                 ' This remembers the name that actually printed, so the copy below reads that
                 ' file.
@@ -86,10 +86,10 @@ Partial Public Class PrintForm
         Do While True
             Try
                 Dim Nome_PDF As String = "C:\windows\temp\Temp_" & Format$(idx, "000") & ".pdf"
-                _PDoc.PrinterSettings.PrintFileName = Nome_PDF
-                _PDoc.PrinterSettings.PrintToFile = True
-                _PDoc.PrinterSettings.PrinterName = "Microsoft Print to PDF"
-                _PDoc.Print()
+                PDoc.PrinterSettings.PrintFileName = Nome_PDF
+                PDoc.PrinterSettings.PrintToFile = True
+                PDoc.PrinterSettings.PrinterName = "Microsoft Print to PDF"
+                PDoc.Print()
                 UltimoPDF = Nome_PDF
                 Exit Do
             Catch ex As IOException When idx < 999
@@ -293,7 +293,7 @@ Partial Public Class PrintForm
 
 
             ' ToPage 0 means no page range was chosen, so the label shows the pages drawn so far.
-            If _PDoc.PrinterSettings.ToPage = 0 Then
+            If PDoc.PrinterSettings.ToPage = 0 Then
                 UltimaPagina = _currentPage
                 Label1.Text = "Pagina 1 di " & UltimaPagina
             End If
@@ -303,7 +303,7 @@ Partial Public Class PrintForm
                 GoTo brk
             End If
 
-            If _currentPage >= _PDoc.PrinterSettings.FromPage Then
+            If _currentPage >= PDoc.PrinterSettings.FromPage Then
                 Exit Do
             Else
                 e.Graphics.Clear(Color.White)
@@ -311,7 +311,7 @@ Partial Public Class PrintForm
         Loop
 
         ' Printing stops at ToPage and closes the recordset. Otherwise another page is requested.
-        If _currentPage = _PDoc.PrinterSettings.ToPage Then
+        If _currentPage = PDoc.PrinterSettings.ToPage Then
             e.HasMorePages = False
             RS.Close()
             PaginaCorrente = 1
@@ -330,9 +330,9 @@ brk:    e.HasMorePages = False
 
     Private Sub Button1_Click(sender As Object, e As System.EventArgs) Handles Button1.Click
 
-        _PDoc.PrinterSettings.PrinterName = "Microsoft print to PDF"
+        PDoc.PrinterSettings.PrinterName = "Microsoft print to PDF"
 
-        _PDoc.Print()
+        PDoc.Print()
 
     End Sub
 
