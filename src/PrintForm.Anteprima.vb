@@ -490,11 +490,6 @@ Partial Public Class PrintForm
 
     End Sub
 
-    Private Shared Function NewMethod() As ADODB.Stream
-        Dim adoStream As New ADODB.Stream
-        Return adoStream
-    End Function
-
     ''' <summary>
     ''' TipoStampa picks the page routine. An unlisted code leaves HasMorePages False, giving one
     ''' empty page.
