@@ -4,7 +4,6 @@ Imports System.Drawing.Printing
 Imports System.Data.SqlClient
 Imports WindowsApplication1.ModVariabili
 Imports System.Math
-Imports Signature
 Partial Public Class PrintForm
     Inherits System.Windows.Forms.Form
 
@@ -17,7 +16,6 @@ Partial Public Class PrintForm
 
 
         Dim Intestazione As String
-        Dim ds As XDoc
         Dim RigaCorrente As Integer
 
 
