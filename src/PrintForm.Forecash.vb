@@ -16,14 +16,11 @@ Partial Public Class PrintForm
 
 
         Dim Intestazione As String
-        Dim RigaCorrente As Integer
 
 
-        Dim g As Graphics
         Dim contentRect As RectangleF
         Dim headerRect As RectangleF
         Dim footerRect As RectangleF
-        Dim lineCount As Integer
 
         Dim rightMargin As Single = 0
         Dim topMargin As Single = 0
@@ -35,7 +32,6 @@ Partial Public Class PrintForm
         UltimaPagina = _currentPage
         Intestazione = "Intestazione"
 
-        Dim _marginBounds As Rectangle
         Dim Colonne As Integer
         Dim mi As MarginInfo
 
@@ -53,19 +49,16 @@ Partial Public Class PrintForm
         ' between. The Finally releases the handle even if MarginInfo throws, so the drawing below
         ' can proceed.
         ptrDeviceContext = e.Graphics.GetHdc()
-        Dim limitY As Double = 0
         Try
             mi = New MarginInfo(ptrDeviceContext.ToInt32)
         Finally
             e.Graphics.ReleaseHdc(ptrDeviceContext)
         End Try
-        Dim BrushWhite As Brush = Brushes.LightGray
 
         Dim _dottedPen As New Pen(Brushes.LightGray, 1)
         _dottedPen.DashStyle = Drawing2D.DashStyle.Dot
 
         Dim PenGrigio As New Pen(Brushes.Gray, 1)
-        Dim Pennagialla As New Pen(Brushes.Yellow, 1)
         Dim BrushGiallo As New SolidBrush(Color.Yellow)
         Dim SolidBrush As New SolidBrush(Color.FromArgb(240, 240, 240))
 
@@ -102,31 +95,18 @@ Partial Public Class PrintForm
 
         '***********Stampa testata, testo e dati Cliente ****************************************
 
-        Dim riferimento As String = ""
-
-        Dim Nuovo As Boolean = True
-
-        Dim LinesPerPage2 As Double
         Dim font4 As Font
 
         Dim stringSize As SizeF
         Dim TestoLeftMargin As Double
 
-        Dim Pagina As Integer = 2
-
         Dim Interlinea As Single = lineHeight
         Dim LinesPerPage As Integer = Convert.ToInt32(contentRect.Height / Interlinea) - 1
-        Dim leftLogoMargin As Double
-        Dim AddY As Integer = 1
 
-        Dim card_CIG As String = ""
-        Dim COMMESSANR As String = ""
-        Dim QManc As Integer = 0
         Dim CliFor As Integer
         Dim EuroSymbol As Integer = 27
         Dim CercaAzienda As String
         Dim RsComune As New ADODB.Recordset
-        Dim Col As Integer
         ' When not empty, ComboBox1 must hold at least two characters, or Substring throws. An
         ' empty box means the whole group, and the company code then comes from Sede.
         If FrmCashFlow.ComboBox1.Text <> "" Then
@@ -183,8 +163,6 @@ Partial Public Class PrintForm
 
         Dim Alza As Double
 
-        Dim mese_estrazione As String
-
         font4 = New Font("Arial", 10, GraphicsUnit.World)
 
         ' EuroSymbol serves here as a vertical offset taken off fixed Y positions. It is 27 for
@@ -237,8 +215,6 @@ Partial Public Class PrintForm
         Dim AltezzaRiga1 As Integer
 
         Dim ultimoMese As Integer
-        Dim albero As Integer
-        Dim passo As Integer
 
 
         ' The top of the grey band: 140 - 27 = 113.
