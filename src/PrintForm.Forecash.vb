@@ -118,9 +118,8 @@ Partial Public Class PrintForm
                 CercaAzienda = "US"
             End If
         End If
-        ' Doubling single quotes keeps the code inside the SQL string literal. 3 and 1 are the
-        ' ADODB static cursor and read-only lock values.
-        RsComune.Open("Select Logo from AA_Aziende where Codice = '" & Replace(CercaAzienda, "'", "''") & "'", Db, 3, 1)
+        ' Doubling single quotes keeps the code inside the SQL string literal.
+        RsComune.Open("Select Logo from AA_Aziende where Codice = '" & Replace(CercaAzienda, "'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Dim Mese As Integer
 
         ' Mese shifts every Grd1 row from 26 upward on the first page. At Milano it is 0.
@@ -173,7 +172,7 @@ Partial Public Class PrintForm
         If FrmCashFlow.ComboBox1.Text <> "" Then
             ' Only the first two characters of the selection are used as the company code, with
             ' quotes doubled as above.
-            RSElenco.Open("Select RagSociale FROM AA_Aziende where Codice = '" & Replace(Mid(FrmCashFlow.ComboBox1.Text, 1, 2), "'", "''") & "'", Db, 3, 1)
+            RSElenco.Open("Select RagSociale FROM AA_Aziende where Codice = '" & Replace(Mid(FrmCashFlow.ComboBox1.Text, 1, 2), "'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             stringSize = e.Graphics.MeasureString("Stampa FORECASH - Azienda: " & RSElenco.Fields("RagSociale").Value, font4)
             ' Centres the text on the page. With pageWidth 1000, width 300 and leftMargin 25, it
             ' starts at 375.
