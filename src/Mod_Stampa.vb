@@ -82,7 +82,6 @@ Module Mod_Stampa
     Public Function StampaMultilinea(ByVal gfx As XGraphics, ByVal Pagina As PdfPage, ByVal Testo As String, ByVal Carattere As XFont,
                                      ByVal X As Double, ByVal Y As Double, ByVal L As Double, Optional ByVal StampaCornice As Boolean = False,
                                      Optional ByVal ombreggiato As Boolean = False) As Double
-        Dim X1 As Double = X
         Dim Y1 As Double = Y
         Dim Primo_Giro As Boolean = True
         Dim Indice_riga As Integer
@@ -95,7 +94,6 @@ Module Mod_Stampa
         Dim Righe_arrivo As Object = Testo.Split(vbLf)
         For Indice_riga = 0 To UBound(Righe_arrivo)
             Testo = Righe_arrivo(Indice_riga)
-            Dim Testo_parziale As String = ""
             ' Empty lines are skipped without moving Y.
             If Testo.ToString.Length = 0 Then
                 Continue For

@@ -58,10 +58,8 @@ SubPrimaRigaStampa:
         e.Graphics.TranslateTransform(-Marg.Left, -Marg.Top)
 
         ' Set up the text brushes and pen.
-        Dim shadowBrush As Brush = Brushes.LightGray
         Dim dashPen As New Pen(Brushes.Black, 1)
         dashPen.DashStyle = Drawing2D.DashStyle.Dot
-        Dim textBrush As Brush = Brushes.Black
         Dim NewRS As New Recordset
         Dim NoteOrdine As String = ""
         Dim BudgetResiduo As Double = 0

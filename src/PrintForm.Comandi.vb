@@ -580,7 +580,6 @@ Partial Public Class PrintForm
                 .Width = LCol(Colonna) - Sposta
                 .Height = TextMeasurement.Height + 4
             End With
-            Dim Penna As New Pen(colore, 5)
             Dim Brush As New SolidBrush(colore)
 
             If ombreggiato Then
@@ -648,7 +647,6 @@ Partial Public Class PrintForm
                 ' however many lines "G" prints afterwards.
                 .Height = CurrentY - Y + TextMeasurement.Height + 4
             End With
-            Dim Penna As New Pen(colore, 5)
             Dim Brush As New SolidBrush(colore)
 
             e.Graphics.FillRectangle(Brush, Rectangle)

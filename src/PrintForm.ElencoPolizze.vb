@@ -13,7 +13,6 @@ Partial Public Class PrintForm
 ' pages never reach the printer.
 InizioPagina:
         _currentPage = _currentPage + 1
-        Dim Titolo As String = "Intestazione"
         'Definisco informazioni per l'intestazione
         Dim LeftMargin As Single = 0
         Dim RightMargin As Single = 0
@@ -50,11 +49,9 @@ InizioPagina:
         e.Graphics.TranslateTransform(-deviceInfo.Left, -deviceInfo.Top)
 
         ' Get the margin boundaries.
-        Dim SfondoTestata As Drawing.Brush = Drawing.Brushes.LightGray
         Dim SfondoBordo = New Pen(Brushes.Black, 1)
         SfondoBordo.DashStyle = Drawing2D.DashStyle.Dot
 
-        Dim SfondoTesto As Drawing.Brush = Drawing.Brushes.Black
         Dim Rs1 As New ADODB.Recordset
         LeftMargin = e.MarginBounds.Left
         RightMargin = e.MarginBounds.Right
@@ -134,7 +131,6 @@ InizioPagina:
         LCol(9) = 280
         LCol(10) = 200
         LCol(11) = 80
-        Dim Tot As Integer = 0
 
         ' The widths add up to 1510, so the row lines run from 45 to 1560, on a skipped page too.
         xInt = 0

@@ -134,7 +134,6 @@ Partial Public Class PrintForm
 
             _currentPage += 1
 
-            Dim Intestazione As String = "Intestazione"
             Dim leftMargin As Single = 0.0F
             Dim RightMargin As Single = 0.0F
             Dim TopMargin As Single = 0.0F
@@ -160,11 +159,8 @@ Partial Public Class PrintForm
             CentesimiDiPollice(e.Graphics)
             e.Graphics.TranslateTransform(-margInfo.Left, -margInfo.Top)
 
-            Dim greyBrush As Brush = Brushes.LightGray
             Dim greyPen As New Pen(Brushes.Black, 1)
             greyPen.DashStyle = DashStyle.Dot
-
-            Dim defaultBrush As Brush = Brushes.Black
 
 
             leftMargin = e.MarginBounds.Left
@@ -365,7 +361,6 @@ brk:    e.HasMorePages = False
             Rett.X = CInt(PosX + Sposta)
             Rett.Width = LCol(Colonna) - Sposta
             Rett.Height = CInt(TextMeasurement.Height + 4)
-            Dim Penna As New Pen(colore, 5)
             Dim Pennello As New SolidBrush(colore)
             If ombreggiato Then
                 Dim Ombra As New Rectangle
@@ -418,7 +413,6 @@ brk:    e.HasMorePages = False
             Rett.X = CurrentX
             Rett.Width = Lunghezza
             Rett.Height = CInt(TextMeasurement.Height + 4)
-            Dim Penna As New Pen(colore, 5)
             Dim Pennello As New SolidBrush(colore)
             e.Graphics.FillRectangle(Pennello, Rett)
             If ombreggiato Then
