@@ -16,7 +16,7 @@ Partial Public Class PrintForm
         Dim LineLen As Integer
         Dim hdc As IntPtr
         Dim d As String
-        Dim m0 As Single, m1 As Single, m2 As Single, m3 As Single, h As Single
+        Dim LeftMargin As Single, RightMargin As Single, TopMargin As Single, BottomMargin As Single, PageHeight As Single
         Dim headerHeight As Single
         Dim rowHeight As Single, linesPerPage As Integer
         Dim myHeaderBrush As System.Drawing.Brush, myPen As System.Drawing.Pen, myFooterBrush As System.Drawing.Brush
@@ -29,7 +29,7 @@ NuovaPagina:
         ' used by FromPage and ToPage.
         _currentPage += 1
         d = "Intestazione"
-        m0 = 0 : m1 = 0 : m2 = 0 : m3 = 0 : h = 0 '*INIZIALIZZA LE VARIABILI NON ASSEGNATE
+        LeftMargin = 0 : RightMargin = 0 : TopMargin = 0 : BottomMargin = 0 : PageHeight = 0 '*INIZIALIZZA LE VARIABILI NON ASSEGNATE
 
         ' The handle has to be released before any other drawing on e.Graphics. The Finally block
         ' releases it even when MarginInfo throws.
@@ -55,25 +55,25 @@ NuovaPagina:
         myFooterBrush = System.Drawing.Brushes.Black 'image possibile
 
         rsStampa = New ADODB.Recordset
-        m0 = e.MarginBounds.Left
-        m1 = e.MarginBounds.Right
-        m2 = e.MarginBounds.Top - margin.Top
-        m3 = e.MarginBounds.Bottom
-        h = m3 - m2
+        LeftMargin = e.MarginBounds.Left
+        RightMargin = e.MarginBounds.Right
+        TopMargin = e.MarginBounds.Top - margin.Top
+        BottomMargin = e.MarginBounds.Bottom
+        PageHeight = BottomMargin - TopMargin
 
-        pageWidth = m1 - m0
+        pageWidth = RightMargin - LeftMargin
 
         headerHeight = _headerFont.GetHeight(e.Graphics)
         rowHeight = _bodyFont.GetHeight(e.Graphics)
 
         ' Create rectangle for header text 
-        Dim headerRect As New RectangleF(m0, m2, pageWidth, headerHeight)
+        Dim headerRect As New RectangleF(LeftMargin, TopMargin, pageWidth, headerHeight)
 
         ' Create rectangle for body text 
-        Dim bodyRect As New RectangleF(m0, headerRect.Bottom, pageWidth, h - headerRect.Height - rowHeight)
+        Dim bodyRect As New RectangleF(LeftMargin, headerRect.Bottom, pageWidth, PageHeight - headerRect.Height - rowHeight)
 
         ' Create rectangle for footer text 
-        Dim footerRect As New RectangleF(m0, bodyRect.Bottom, pageWidth, rowHeight * 2)
+        Dim footerRect As New RectangleF(LeftMargin, bodyRect.Bottom, pageWidth, rowHeight * 2)
 
         ' Calculate the rough number of lines per page 
         linesPerPage = Convert.ToInt32(bodyRect.Height / rowHeight) - 1
