@@ -103,8 +103,8 @@ Partial Public Class PrintForm
         Dim Interlinea As Single = lineHeight
         Dim LinesPerPage As Integer = Convert.ToInt32(contentRect.Height / Interlinea) - 1
 
-        Dim CliFor As Integer
-        Dim EuroSymbol As Integer = 27
+        Dim CimaFascia As Integer
+        Dim Rialzo As Integer = 27
         Dim CercaAzienda As String
         Dim RsComune As New ADODB.Recordset
         ' When not empty, ComboBox1 must hold at least two characters, or Substring throws. An
@@ -164,9 +164,9 @@ Partial Public Class PrintForm
 
         font4 = New Font("Arial", 10, GraphicsUnit.World)
 
-        ' EuroSymbol serves here as a vertical offset taken off fixed Y positions. It is 27 for
+        ' Rialzo is a vertical offset taken off fixed Y positions. It is 27 for
         ' the header lines, so the title sits at 100 - 27 = 73.
-        Alza = 50 - EuroSymbol
+        Alza = 50 - Rialzo
 
         font4 = New Font("Arial", 14, GraphicsUnit.World)
         If FrmCashFlow.ComboBox1.Text <> "" Then
@@ -177,21 +177,21 @@ Partial Public Class PrintForm
             ' Centres the text on the page. With pageWidth 1000, width 300 and leftMargin 25, it
             ' starts at 375.
             TestoLeftMargin = pageWidth / 2 - stringSize.Width / 2 + leftMargin
-            e.Graphics.DrawString("Stampa FORECASH - Azienda: " & RSElenco.Fields("RagSociale").Value, _bodyFont, _defaultBrush, TestoLeftMargin, 100 - EuroSymbol)
+            e.Graphics.DrawString("Stampa FORECASH - Azienda: " & RSElenco.Fields("RagSociale").Value, _bodyFont, _defaultBrush, TestoLeftMargin, 100 - Rialzo)
             RSElenco.Close()
         Else
             If Sede.ToUpper = "MILANO" Then
                 stringSize = e.Graphics.MeasureString("Stampa FORECASH - " & """Gruppo""" & " (escluso PRE, MARCONI e MERLATA)", font4)
                 TestoLeftMargin = pageWidth / 2 - stringSize.Width / 2 + leftMargin
-                e.Graphics.DrawString("Stampa FORECASH - " & """Gruppo""" & "  (escluso PRE, MARCONI e MERLATA)", _bodyFont, _defaultBrush, TestoLeftMargin, 100 - EuroSymbol)
+                e.Graphics.DrawString("Stampa FORECASH - " & """Gruppo""" & "  (escluso PRE, MARCONI e MERLATA)", _bodyFont, _defaultBrush, TestoLeftMargin, 100 - Rialzo)
             Else
                 stringSize = e.Graphics.MeasureString("Stampa FORECASH - " & """Gruppo""", font4)
                 TestoLeftMargin = pageWidth / 2 - stringSize.Width / 2 + leftMargin
-                e.Graphics.DrawString("Stampa FORECASH - " & """Gruppo""", _bodyFont, _defaultBrush, TestoLeftMargin, 100 - EuroSymbol)
+                e.Graphics.DrawString("Stampa FORECASH - " & """Gruppo""", _bodyFont, _defaultBrush, TestoLeftMargin, 100 - Rialzo)
             End If
         End If
 
-        ' The project line sits at a fixed 112 and is not moved by EuroSymbol.
+        ' The project line sits at a fixed 112 and is not moved by Rialzo.
         If FrmCashFlow.ComboBox2.Text <> "" Then
             stringSize = e.Graphics.MeasureString("Commessa/e " & FrmCashFlow.ComboBox2.Text & " " & FrmCashFlow.ComboBox4.Text & " " & FrmCashFlow.ComboBox5.Text, font4)
             TestoLeftMargin = pageWidth / 2 - stringSize.Width / 2 + leftMargin
@@ -207,7 +207,7 @@ Partial Public Class PrintForm
 
         font4 = New Font("Arial", 8, GraphicsUnit.World)
 
-        Dim Col1 As Integer = 13
+        Dim PassoRiga As Integer = 13
         Dim ColW As Integer = 75
         Dim Col2 As Integer = 1
 
@@ -217,14 +217,14 @@ Partial Public Class PrintForm
 
 
         ' The top of the grey band: 140 - 27 = 113.
-        CliFor = 140 - EuroSymbol
+        CimaFascia = 140 - Rialzo
 
-        AltezzaRiga1 = 35 * Col1 + 320 - EuroSymbol
+        AltezzaRiga1 = 35 * PassoRiga + 320 - Rialzo
         ultimoMese = 210 + UltimoMeseAct * ColW
-        e.Graphics.DrawString("Estrazione: " & FrmCashFlow.Label4.Text, font4, Brushes.DarkBlue, 50, 120 - EuroSymbol)
+        e.Graphics.DrawString("Estrazione: " & FrmCashFlow.Label4.Text, font4, Brushes.DarkBlue, 50, 120 - Rialzo)
         ' From here the offset is 32, so the first-page grid starts at Alza = 150 - 32 = 118 and
         ' its frame at RigaAlza = 108.
-        EuroSymbol = 32
+        Rialzo = 32
         ' The counter is raised before the test below, so the first call sees 1.
         _currentPage += 1
 
@@ -240,16 +240,16 @@ Partial Public Class PrintForm
             ' 10. With 5 months at 70, it is 360 wide. It is 520 tall at Milano and 650 elsewhere,
             ' to cover the ten extra rows.
             If Sede.ToUpper = "MILANO" Then
-                Dim imposta As New System.Drawing.Rectangle(210, CliFor, UltimoMeseAct * ColW + 10, 40 * Col1)
+                Dim imposta As New System.Drawing.Rectangle(210, CimaFascia, UltimoMeseAct * ColW + 10, 40 * PassoRiga)
                 e.Graphics.FillRectangle(SolidBrush, imposta)
             Else
-                Dim importo As New Rectangle(210, CliFor, UltimoMeseAct * ColW + 10, 50 * Col1)
+                Dim importo As New Rectangle(210, CimaFascia, UltimoMeseAct * ColW + 10, 50 * PassoRiga)
                 e.Graphics.FillRectangle(SolidBrush, importo)
             End If
 
             '******* TITOLI GRID
-            Alza = 150 - EuroSymbol
-            RigaAlza = 140 - EuroSymbol
+            Alza = 150 - Rialzo
+            RigaAlza = 140 - Rialzo
             font4 = New Font("Arial", 10, GraphicsUnit.World)
             ' ''**** DESCRIZIONE
             With FrmCashFlow.Grd1
@@ -264,13 +264,13 @@ Partial Public Class PrintForm
                 Next
 
                 ' The extra 3 leaves a gap between the month headings and the yellow row.
-                Alza += Col1 + 3
+                Alza += PassoRiga + 3
 
                 TestoLeftMargin = 50
 
                 ' The yellow band is 1 unit shorter than a row, so the separator drawn at Alza +
-                ' Col1 - 1 stays visible.
-                Dim Importo_inseriti As New Rectangle(45, Alza, 1080, Col1 - 1)
+                ' PassoRiga - 1 stays visible.
+                Dim Importo_inseriti As New Rectangle(45, Alza, 1080, PassoRiga - 1)
                 e.Graphics.FillRectangle(BrushGiallo, Importo_inseriti)
 
                 '******* DATA
@@ -295,7 +295,7 @@ Partial Public Class PrintForm
                 font4 = New Font("Arial", 10, GraphicsUnit.World)
 
                 For Riga = 2 To 11
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -312,16 +312,16 @@ Partial Public Class PrintForm
                         ' Even rows 2 to 10 get a dotted separator and odd rows a solid grey one.
                         ' Changing the row range shifts this pattern.
                         Case 2, 4, 6, 8, 10
-                            DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                            DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                         Case Else
-                            DrawLine(e.Graphics, PenGrigio, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                            DrawLine(e.Graphics, PenGrigio, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                     End Select
                 Next
 
                 ' Adds a gap of 20 before the second section's yellow heading row.
                 Alza += 20
 
-                Dim Importo_inseritiNew As New Rectangle(45, Alza, 1080, Col1 - 1)
+                Dim Importo_inseritiNew As New Rectangle(45, Alza, 1080, PassoRiga - 1)
                 e.Graphics.FillRectangle(BrushGiallo, Importo_inseritiNew)
 
 
@@ -348,7 +348,7 @@ Partial Public Class PrintForm
                 ' Runs 13 rows at Milano and 23 elsewhere. The last row must stay below the 26 +
                 ' Mese totals row.
                 For Riga = 13 To 25 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -366,9 +366,9 @@ Partial Public Class PrintForm
                         ' Only rows up to 25 are listed. When Mese is 10, rows 26 to 35 all fall
                         ' to the solid grey line.
                         Case 13, 15, 17, 19, 21, 23, 25
-                            DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                            DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                         Case Else
-                            DrawLine(e.Graphics, PenGrigio, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                            DrawLine(e.Graphics, PenGrigio, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                     End Select
                 Next
 
@@ -396,7 +396,7 @@ Partial Public Class PrintForm
                     End If
                 Next
 
-                Alza += Col1
+                Alza += PassoRiga
                 TestoLeftMargin = 50
                 e.Graphics.DrawString(.Cell(28 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                 TestoLeftMargin += 160
@@ -414,7 +414,7 @@ Partial Public Class PrintForm
                 Alza += 20
                 ' The loop runs once, for row 30 + Mese only.
                 For Riga = 30 + Mese To 30 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -427,28 +427,28 @@ Partial Public Class PrintForm
                             e.Graphics.DrawString(.Cell(Riga, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                         End If
                     Next
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
                 Alza += 20
                 For Riga = 31 + Mese To 31 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     ' Saldo_Banche_1_1 is drawn 12 units above the row label, in the gap left by
                     ' the extra 20 added before it.
                     e.Graphics.DrawString(Saldo_Banche_1_1, font4, _defaultBrush, TestoLeftMargin, Alza - 12)
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
                 ' Leaves one empty row with its own dotted line between the bank balance label and
                 ' rows 32 to 34.
-                Alza += Col1
-                DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                Alza += PassoRiga
+                DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
 
                 For Riga = 32 + Mese To 34 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -465,20 +465,20 @@ Partial Public Class PrintForm
                             End If
                         End If
                     Next
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
                 '********** SALDO FINALE
 
-                Alza += Col1
+                Alza += PassoRiga
 
-                DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Dim SolidBrush2 As New SolidBrush(Color.FromArgb(240, 240, 240))
                 ' Starts 1 unit inside the 45 border and is 2 units narrower, so the shading does
                 ' not cover the frame lines.
-                Dim Importo_inseriti3 As New Rectangle(46, Alza + Col1 - 1, 1078, Col1 + 1)
+                Dim Importo_inseriti3 As New Rectangle(46, Alza + PassoRiga - 1, 1078, PassoRiga + 1)
                 e.Graphics.FillRectangle(SolidBrush2, Importo_inseriti3)
-                Alza += Col1
+                Alza += PassoRiga
 
                 TestoLeftMargin = 50
                 e.Graphics.DrawString(.Cell(35 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -497,7 +497,7 @@ Partial Public Class PrintForm
             ' Extra entries appear on the first page only for the whole group and only when Mese
             ' is 0.
             If FrmCashFlow.ComboBox1.Text = "" And Mese = 0 Then
-                Alza += Col1
+                Alza += PassoRiga
                 DrawRect(e.Graphics, _defaultPen, 45, Alza, 1080, 2)
 
                 TestoLeftMargin = 50
@@ -509,7 +509,7 @@ Partial Public Class PrintForm
                     Alza += 5
                     ' The first page lists Grd2 rows 1 to 5. The second page lists rows 1 to 8.
                     For Riga = 1 To 5
-                        Alza += Col1
+                        Alza += PassoRiga
                         TestoLeftMargin = 50
                         e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                         TestoLeftMargin += 160
@@ -522,14 +522,14 @@ Partial Public Class PrintForm
                                 e.Graphics.DrawString(.Cell(Riga, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                             End If
                         Next
-                        DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                        DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                     Next
                     ' The rule is drawn 20 below the last extra row, which is the same gap the
                     ' next line adds to Alza.
                     DrawRect(e.Graphics, _defaultPen, 45, Alza + 20, 1080, 1)
 
                     Alza += 20
-                    Alza += Col1
+                    Alza += PassoRiga
 
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(6, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -576,11 +576,11 @@ Partial Public Class PrintForm
                     e.Graphics.DrawString(.Cell(0, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                 Next
 
-                Alza += Col1 + 3
+                Alza += PassoRiga + 3
 
                 TestoLeftMargin = 50
 
-                Dim Importo_inseriti As New Rectangle(45, Alza, 1080, Col1 - 1)
+                Dim Importo_inseriti As New Rectangle(45, Alza, 1080, PassoRiga - 1)
                 e.Graphics.FillRectangle(BrushGiallo, Importo_inseriti)
 
 
@@ -603,7 +603,7 @@ Partial Public Class PrintForm
                 font4 = New Font("Arial", 10, GraphicsUnit.World)
 
                 For Riga = 2 To 11
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
 
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -619,13 +619,13 @@ Partial Public Class PrintForm
                         End If
                     Next
 
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
                 TestoLeftMargin = 50
                 Alza += 20
 
-                Dim Importo_inseriti2 As New Rectangle(45, Alza, 1080, Col1 - 1)
+                Dim Importo_inseriti2 As New Rectangle(45, Alza, 1080, PassoRiga - 1)
                 e.Graphics.FillRectangle(BrushGiallo, Importo_inseriti2)
 
                 '******* DESCRIZIONE
@@ -646,7 +646,7 @@ Partial Public Class PrintForm
                 font4 = New Font("Arial", 10, GraphicsUnit.World)
 
                 For Riga = 13 To 25 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -660,7 +660,7 @@ Partial Public Class PrintForm
                         End If
                     Next
 
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
                 '********** TOTALE ENTRATE
@@ -684,7 +684,7 @@ Partial Public Class PrintForm
                 Next
 
 
-                Alza += Col1
+                Alza += PassoRiga
                 TestoLeftMargin = 50
                 e.Graphics.DrawString(.Cell(28 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                 TestoLeftMargin += 160
@@ -702,7 +702,7 @@ Partial Public Class PrintForm
                 '********** USCITE COMITTED
                 Alza += 20
                 For Riga = 30 + Mese To 30 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -715,25 +715,25 @@ Partial Public Class PrintForm
                             e.Graphics.DrawString(.Cell(Riga, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                         End If
                     Next
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
                 ' This page adds 10 before the bank balance row, not 20, and does not draw
                 ' Saldo_Banche_1_1.
                 Alza += 10
                 For Riga = 31 + Mese To 31 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
-                Alza += Col1
+                Alza += PassoRiga
 
-                DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
 
                 For Riga = 32 + Mese To 34 + Mese
-                    Alza += Col1
+                    Alza += PassoRiga
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                     TestoLeftMargin += 160
@@ -747,19 +747,19 @@ Partial Public Class PrintForm
                         End If
 
                     Next
-                    DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                    DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 Next
 
-                Alza += Col1
+                Alza += PassoRiga
 
                 '********** SALDO FINALE
 
-                DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                 ' Same inset shading as on the first page, so the frame lines stay visible.
                 Dim SolidBrush2 As New SolidBrush(Color.FromArgb(240, 240, 240))
-                Dim Importo_inseriti3 As New Rectangle(46, Alza + Col1 - 1, 1078, Col1 + 1)
+                Dim Importo_inseriti3 As New Rectangle(46, Alza + PassoRiga - 1, 1078, PassoRiga + 1)
                 e.Graphics.FillRectangle(SolidBrush2, Importo_inseriti3)
-                Alza += Col1
+                Alza += PassoRiga
 
                 TestoLeftMargin = 50
                 e.Graphics.DrawString(.Cell(35 + Mese, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
@@ -778,7 +778,7 @@ Partial Public Class PrintForm
             ' As on the first page, the extra entries show for the whole group when Mese is 0. Grd2
             ' rows 1 to 8 print, over columns 13 to 24.
             If FrmCashFlow.ComboBox1.Text = "" And Mese = 0 Then
-                Alza += Col1
+                Alza += PassoRiga
                 DrawRect(e.Graphics, _defaultPen, 45, Alza, 1080, 2)
 
                 TestoLeftMargin = 50
@@ -789,7 +789,7 @@ Partial Public Class PrintForm
                 With FrmCashFlow.Grd2
                     Alza += 5
                     For Riga = 1 To 8
-                        Alza += Col1
+                        Alza += PassoRiga
                         TestoLeftMargin = 50
                         e.Graphics.DrawString(.Cell(Riga, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
                         TestoLeftMargin += 160
@@ -802,13 +802,13 @@ Partial Public Class PrintForm
                                 e.Graphics.DrawString(.Cell(Riga, Col2).Text, font4, _defaultBrush, TestoLeftMargin - stringSize.Width, Alza)
                             End If
                         Next
-                        DrawLine(e.Graphics, _dottedPen, 45, Alza + Col1 - 1, 1125, Alza + Col1 - 1)
+                        DrawLine(e.Graphics, _dottedPen, 45, Alza + PassoRiga - 1, 1125, Alza + PassoRiga - 1)
                     Next
                     DrawRect(e.Graphics, _defaultPen, 45, Alza + 20, 1080, 1)
 
                     Alza += 20
 
-                    Alza += Col1
+                    Alza += PassoRiga
 
                     TestoLeftMargin = 50
                     e.Graphics.DrawString(.Cell(6, 0).Text, font4, _defaultBrush, TestoLeftMargin, Alza)
