@@ -13,7 +13,6 @@ Partial Public Class PrintForm
 ' pages never reach the printer.
 InizioPagina:
         _currentPage = _currentPage + 1
-        Dim Titolo As String = "Intestazione"
         'Definisco informazioni per l'intestazione
         Dim LeftMargin As Single = 0
         Dim RightMargin As Single = 0
@@ -50,11 +49,9 @@ InizioPagina:
         e.Graphics.TranslateTransform(-deviceInfo.Left, -deviceInfo.Top)
 
         ' Get the margin boundaries.
-        Dim SfondoTestata As Drawing.Brush = Drawing.Brushes.LightGray
         Dim SfondoBordo = New Pen(Brushes.Black, 1)
         SfondoBordo.DashStyle = Drawing2D.DashStyle.Dot
 
-        Dim SfondoTesto As Drawing.Brush = Drawing.Brushes.Black
         Dim Rs1 As New ADODB.Recordset
         LeftMargin = e.MarginBounds.Left
         RightMargin = e.MarginBounds.Right
@@ -134,7 +131,6 @@ InizioPagina:
         LCol(9) = 280
         LCol(10) = 200
         LCol(11) = 80
-        Dim Tot As Integer = 0
 
         ' The widths add up to 1510, so the row lines run from 45 to 1560, on a skipped page too.
         xInt = 0
@@ -228,7 +224,7 @@ InizioPagina:
 
         UltimaPagina = _currentPage
         Label1.Text = "Pagina 1 di " & UltimaPagina
-        If _PDoc.PrinterSettings.ToPage = 0 Then
+        If PDoc.PrinterSettings.ToPage = 0 Then
             UltimaPagina = _currentPage
             Label1.Text = "Pagina 1 di " & UltimaPagina
         End If
@@ -237,9 +233,9 @@ InizioPagina:
         If i < Frm_Scadenze.ListView1.Items.Count - 1 Then
             ' With FromPage at 0, every page is sent. Earlier pages are wiped and redrawn as the
             ' next page within the same event.
-            If _currentPage >= _PDoc.PrinterSettings.FromPage Then
+            If _currentPage >= PDoc.PrinterSettings.FromPage Then
                 ' Stopping at ToPage prints the total of only the rows printed so far.
-                If _currentPage = _PDoc.PrinterSettings.ToPage Then
+                If _currentPage = PDoc.PrinterSettings.ToPage Then
                     CurrentY += 20
                     Stampa(e, 10, 0, _Font, _defaultBrush, "S", "Totale premi", CLng(CurrentY), vbFalse, Nothing, False)
                     Stampa(e, 11, 0, _Font, _defaultBrush, "D", TotCommessa(0).ToString("#,##0.00", CultureInfo.InstalledUICulture), CLng(CurrentY), vbFalse, Nothing, False)
