@@ -311,10 +311,6 @@ lst_elenco:
         End If
     End Sub
 
-    Private Sub FrmMDI_Load_1(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
-    End Sub
-
     Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
         Dim frmImportaAgent As New FrmImporta_Weekly
         frmImportaAgent.ShowDialog(Me)
