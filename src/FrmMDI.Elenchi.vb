@@ -83,7 +83,7 @@ lst_elenco:
             FrmAcconti.MdiParent = Me
             FrmAcconti.Show()
         Else
-            MsgBox("La finestra è già aperta.", 48 + 0, "Attenzione")
+            MsgBox("La finestra è già aperta.", MsgBoxStyle.Exclamation, "Attenzione")
         End If
     End Sub
     Private Sub GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GestioneRegistrazioniPrevisionaliDiFineMeseToolStripMenuItem.Click
@@ -96,7 +96,7 @@ lst_elenco:
             FrmRegFineMese.MdiParent = Me
             FrmRegFineMese.Show()
         Else
-            MsgBox("La finestra è già aperta.", 48 + 0, "Attenzione")
+            MsgBox("La finestra è già aperta.", MsgBoxStyle.Exclamation, "Attenzione")
         End If
     End Sub
     Private Sub ToolStripMenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem4.Click
@@ -110,7 +110,7 @@ lst_elenco:
             FrmCashFlow.MdiParent = Me
             FrmCashFlow.Show()
         Else
-            MsgBox("La finestra è già aperta.", 48 + 0, "Attenzione")
+            MsgBox("La finestra è già aperta.", MsgBoxStyle.Exclamation, "Attenzione")
         End If
     End Sub
     Private Sub ToolStripMenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem6.Click
@@ -133,7 +133,7 @@ lst_elenco:
             AssociaConti.MdiParent = Me
             AssociaConti.Show()
         Else
-            MsgBox("La finestra è già aperta.", 48 + 0, "Attenzione")
+            MsgBox("La finestra è già aperta.", MsgBoxStyle.Exclamation, "Attenzione")
         End If
     End Sub
 
