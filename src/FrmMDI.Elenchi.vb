@@ -302,8 +302,6 @@ lst_elenco:
 
         ' Only a failure is reported. A successful send exits silently.
         If (success <> True) Then
-            Dim k12 As String
-            k12 = mailman.LastErrorText
             MsgBox(mailman.LastErrorText)
             Exit Sub
         Else
