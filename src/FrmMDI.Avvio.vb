@@ -70,12 +70,12 @@ Partial Public Class FrmMDI
 
         DriverXXX = "{SQL Server Native Client 11.0}"
 
-        Dim SompigliateLeDriver As String = ""
+        Dim DriverIni As String = ""
 
-        SompigliateLeDriver = LeggiINI(fileini, "DATABASE", "Driver")
+        DriverIni = LeggiINI(fileini, "DATABASE", "Driver")
 
-        If SompigliateLeDriver <> "nn trovato" And SompigliateLeDriver <> "" Then
-            DriverXXX = SompigliateLeDriver
+        If DriverIni <> "nn trovato" And DriverIni <> "" Then
+            DriverXXX = DriverIni
         End If
 
 
@@ -98,10 +98,10 @@ Partial Public Class FrmMDI
 
 
         'Colore campi obbligatori con colore impostato nel file .ini
-        Dim SplittatissimoColore As Object = Split(LeggiINI(fileini, "OPZIONI", "coloreCampiObbligatori"), ",")
+        Dim ComponentiColore As Object = Split(LeggiINI(fileini, "OPZIONI", "coloreCampiObbligatori"), ",")
 
-        If UBound(SplittatissimoColore) >= 2 Then
-            coloreCampiObbligatori = Color.FromArgb(255, SplittatissimoColore(0), SplittatissimoColore(1), SplittatissimoColore(2))
+        If UBound(ComponentiColore) >= 2 Then
+            coloreCampiObbligatori = Color.FromArgb(255, ComponentiColore(0), ComponentiColore(1), ComponentiColore(2))
         End If
         colore = coloreCampiObbligatori
 
