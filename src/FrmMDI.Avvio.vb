@@ -318,7 +318,7 @@ Partial Public Class FrmMDI
                     MsgBox("Programma aggiornato. Il programma viene chiuso e riavviato automaticamente. ")
 
                     ' With "\" Mono runs the new program without its USgo.exe.config (binding redirects).
-                    Shell(Application.StartupPath + "/USgo.exe " + UserPGM + "," + PasswordPGM, 2)
+                    Shell(Application.StartupPath + "/USgo.exe " + UserPGM + "," + PasswordPGM, AppWinStyle.MinimizedFocus)
                     End
                 Catch ex As Exception
                     Rename(Application.StartupPath + "\FC.xxx", Application.StartupPath + "\USgo.exe")
