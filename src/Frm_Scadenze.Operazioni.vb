@@ -1,5 +1,4 @@
 Imports ADODB
-Imports MstGrid
 Imports BaiqiSoft.GridControl
 Imports System.IO
 
