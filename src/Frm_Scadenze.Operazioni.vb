@@ -371,7 +371,7 @@ Partial Public Class Frm_Scadenze
     Private Sub Label9_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Label9.Click
     End Sub
 
-    Private Sub Button1_Click1(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
         RicercaVeloce(TextBoxTipoContratto, "Select codiceTipoContratto,descrizione from SC_TipoContratto", 0)
 
         If VoceElenco(1) <> "" Then Label1.Text = VoceElenco(1)

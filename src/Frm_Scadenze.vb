@@ -81,7 +81,7 @@ Partial Public Class Frm_Scadenze
             CercaRecord()
         End If
     End Sub
-    Private Sub FrmTest2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frm_Scadenze_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then Close()
         If CmdNuovo.Visible = True And e.KeyCode = Keys.F5 Then
             NuovoRecord = True
@@ -93,11 +93,11 @@ Partial Public Class Frm_Scadenze
         If CmdRinuncia.Visible = True And e.KeyCode = Keys.Escape Then Rinuncia()
         If CmdRegistra.Visible = True And e.KeyCode = Keys.F9 Then Registra()
     End Sub
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub Frm_Scadenze_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ComboBoxAziende.Text = ""
         frm_Users_attivo = False
     End Sub
-    Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub Frm_Scadenze_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim Sql As String
         Me.Width = 995
         Me.Height = 660

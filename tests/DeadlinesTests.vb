@@ -251,7 +251,7 @@ Public Class DeadlinesTests
             Assert.False(f.CmdNoteTesoreria.Enabled)
             ApriContratto(f, 2)
             Assert.False(f.Button2.Enabled)
-            Dim messaggi = Utente(Sub() Chiama(f, "FrmTest2_KeyDown", f, New KeyEventArgs(Keys.F3)))
+            Dim messaggi = Utente(Sub() Chiama(f, "Frm_Scadenze_KeyDown", f, New KeyEventArgs(Keys.F3)))
             Assert.Empty(messaggi)
             Assert.Equal(1L, CLng(Valore("Select count(*) from SC_Scadenze where Codice = 2")))
         Finally
@@ -455,10 +455,10 @@ Public Class DeadlinesTests
         Dim f = Apri()
         Try
             ApriContratto(f, 98)
-            Assert.Contains("cancellare", Utente(Sub() Chiama(f, "FrmTest2_KeyDown", f, New KeyEventArgs(Keys.F3)), risposta:="No").Single())
+            Assert.Contains("cancellare", Utente(Sub() Chiama(f, "Frm_Scadenze_KeyDown", f, New KeyEventArgs(Keys.F3)), risposta:="No").Single())
             Assert.Equal(1L, CLng(Valore("Select count(*) from SC_Scadenze where Codice = 98")))
 
-            Utente(Sub() Chiama(f, "FrmTest2_KeyDown", f, New KeyEventArgs(Keys.F3)))
+            Utente(Sub() Chiama(f, "Frm_Scadenze_KeyDown", f, New KeyEventArgs(Keys.F3)))
             Assert.Equal(0L, CLng(Valore("Select count(*) from SC_Scadenze where Codice = 98")))
             Assert.Equal(0L, CLng(Valore("Select count(*) from SC_ScadenzeDettagli where CodiceScadenze = 98")))
             Assert.Equal(0L, CLng(Valore("Select count(*) from SC_ScadenzePDF where CodiceScadenze = 98")))
