@@ -83,7 +83,7 @@ Public Class Frm_TipoContratto
         End If
     End Sub
 
-    Private Sub FrmTest2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Frm_TipoContratto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' KeyPreview lets the form see these keys before the focused control. Each shortcut works
         ' only while its button is visible, so only in the panel that is showing.
         If CmdFine.Visible And e.KeyCode = Keys.F10 Then Me.Close()
@@ -97,11 +97,11 @@ Public Class Frm_TipoContratto
         If CmdRegistra.Visible And e.KeyCode = Keys.F9 Then Registra()
     End Sub
 
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
+    Private Sub Frm_TipoContratto_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
         frm_Users_attivo = False
     End Sub
 
-    Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_TipoContratto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
         ' follows the group box as scaled.
         Width = (679 + 2) * GroupBox1.Width / 639
@@ -451,18 +451,18 @@ Public Class Frm_TipoContratto
         CaricaGriglia()
     End Sub
 
-    Private Sub GG_Preavviso_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.Click
+    Private Sub TextBoxDescrizione_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.Click
         GotF(sender, StatusBar1)
     End Sub
 
-    Private Sub GG_Preavviso_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.GotFocus
+    Private Sub TextBoxDescrizione_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.GotFocus
         GotF(sender, StatusBar1)
     End Sub
 
-    Private Sub GG_Preavviso_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxDescrizione.KeyPress
+    Private Sub TextBoxDescrizione_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxDescrizione.KeyPress
         KeyP(sender, e)
     End Sub
-    Private Sub GG_Preavviso_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDescrizione.KeyUp
+    Private Sub TextBoxDescrizione_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDescrizione.KeyUp
         KeyU(sender, e, StatusBar1)
     End Sub
 
