@@ -80,7 +80,7 @@ Public Class FrmUffici
         End If
     End Sub
 
-    Private Sub FrmTest2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub FrmUffici_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' A button inside a hidden group box reports Visible = False. So each function key works
         ' only while its panel is on screen.
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then Me.Close()
@@ -96,11 +96,11 @@ Public Class FrmUffici
     End Sub
 
 
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub FrmUffici_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         frm_Users_attivo = False
     End Sub
 
-    Private Sub FrmTest2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmUffici_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
         ' follows the group box as scaled.
         Me.Width = 464 * GroupBox1.Width / 440
