@@ -36,7 +36,7 @@ Public Class Frm_ControlloScadenze
         i = "Select UltimaEsecuzione, convert(varchar, getdate(), 103) as DataSistema from SC_UltimoControlloScadenze where Id = 1"
         ' ADO cursor 0 is forward-only and lock 3 is optimistic, which lets Update write the row
         ' back.
-        Rs.Open(i, Db, 0, 3)
+        Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         ' The procedure runs only when the last stored run is earlier than today. The update at
         ' the end stores today at midnight, so a second start on the same day skips it.
         If Rs.Fields("UltimaEsecuzione").Value < Rs.Fields("DataSistema").Value Then
@@ -75,7 +75,7 @@ Public Class Frm_ControlloScadenze
 
             ' Field 1 of the lock row stays at 1 while the check runs and is set back to 0 once
             ' the mails are sent.
-            Rs.Open("Select * from SC_LockControlloScadenze where Id = 1", Db, 0, 3)
+            Rs.Open("Select * from SC_LockControlloScadenze where Id = 1", Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Rs.Fields(1).Value = 1
             Rs.Update()
             Rs.Close()
@@ -85,7 +85,7 @@ Public Class Frm_ControlloScadenze
             'PRIMO AVVISO
             i = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso1 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 60 and Year(Scadenza) > 1900 and Scadenza > GETDATE()"
 
-            Rs.Open(i, Db, 0, 3)
+            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 'il 14/1/2021 mail passive raggruppate per Ag. marit. di Olbia, Ag. marit. di Golfo Aranci, ecc.
                 uff = "AMM_"
@@ -105,7 +105,7 @@ Public Class Frm_ControlloScadenze
 
             'SECONDO AVVISO DA 30 GG DALLA DATA DI SCADENZA
             i = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso2 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 30 and Year(Scadenza) > 1900 and Scadenza > GETDATE() "
-            Rs.Open(i, Db, 0, 3)
+            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 uff = "AMM_"
                 If Rs.Fields("TipoCliFor").Value = "C" Then
@@ -125,7 +125,7 @@ Public Class Frm_ControlloScadenze
             'TERZO AVVISO DA 10 GG DALLA DATA DI SCADENZA
             'Il 14/1/2021 mail passive raggruppate per Ag. marit. di Olbia, Ag. marit. di Golfo Aranci, ecc.
             i = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso3 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 10 and Year(Scadenza) > 1900 and Scadenza > GETDATE() "
-            Rs.Open(i, Db, 0, 3)
+            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 uff = "AMM_"
                 If Rs.Fields("TipoCliFor").Value = "C" Then
@@ -143,7 +143,7 @@ Public Class Frm_ControlloScadenze
             'CONTRATTI SCADUTI E NON RINNOVATI PER AVVISO CH EE FERMO DA PIù DI 10 GIORNI
             '14/11/2023 aggiunto controllo sul rinnovo
             i = "Select * from SC_Scadenze where Rinnovato = 0 and ContrattoChiuso = 0 and DateDiff(day, Scadenza - GG_Preavviso, GETDATE()) > 10 and (DateDiff(day,DtaUltimoInvioMail, GETDATE()) >= 10 or DtaUltimoInvioMail is Null) and Year(Scadenza) > 1900 and Rinnovato = 0"
-            Rs.Open(i, Db, 0, 3)
+            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 uff = "AMM_"
                 If Rs.Fields("TipoCliFor").Value = "C" Then
@@ -170,12 +170,12 @@ Public Class Frm_ControlloScadenze
             ' Rows come sorted by office and then by notice, so each office's lines arrive
             ' together. The loop sends an office's mail as soon as MailTo changes, and the last
             ' office is sent after the loop.
-            Rs.Open(i, Db, 3, 1)
+            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not Rs.EOF
                 ' Mail_TO still holds the previous row's office and StrUtf that office's text.
                 ' GuestaPass stops a send before the first row has been added.
                 If Rs.Fields("MailTo").Value <> Mail_TO And Not GuestaPass Then
-                    Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, 3, 1)
+                    Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
                     ' An office with no SC_Uffici row has no one to mail: it is skipped, and the
                     ' other offices are still mailed.
                     If Not Rs1.EOF Then
@@ -250,7 +250,7 @@ Public Class Frm_ControlloScadenze
 
             'L'ultimo che non entra nel loop
             If Mail_TO <> "" Then
-                Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, 3, 1)
+                Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
                 If Not Rs1.EOF Then
 
                 System.Net.ServicePointManager.Expect100Continue = True
@@ -283,7 +283,7 @@ Public Class Frm_ControlloScadenze
                 Rs1.Close()
             End If
 
-            Rs.Open("Select * from SC_LockControlloScadenze where Id = 1", Db, 0, 3)
+            Rs.Open("Select * from SC_LockControlloScadenze where Id = 1", Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Rs.Fields(1).Value = 0
             Rs.Update()
             Rs.Close()
@@ -304,8 +304,8 @@ Fine:
         ' is shown and the start goes on.
 Errore:
         CloseLoading()
-        If Rs.State = 1 Then Rs.Close()
-        If Rs1.State = 1 Then Rs1.Close()
+        If Rs.State = ADODB.ObjectStateEnum.adStateOpen Then Rs.Close()
+        If Rs1.State = ADODB.ObjectStateEnum.adStateOpen Then Rs1.Close()
         Db.RollbackTrans()
         MsgBox(ErrorToString(), MsgBoxStyle.Exclamation, "Controllo scadenze")
         Resume Fine
