@@ -136,7 +136,7 @@ Public Class FrmUffici
         ' last column sort.
         ListView1.ListViewItemSorter = Nothing
         ListView1.Sorting = Windows.Forms.SortOrder.None
-        RSElenco.Open(Sql, Db, 3, 1)
+        RSElenco.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0L, 0L, False, Nothing, 0, False)
         ' riempio_elenco leaves RSElenco at EOF: the first item is selected when the list has rows,
         ' so that Enter in the list opens it.
@@ -154,7 +154,7 @@ Public Class FrmUffici
               " where Ufficio = '" & Replace(TxtCerca.Text, "'", "''") & "'"
 
         With Rs
-            .Open(Sql, Db, 3, 1, 1)
+            .Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
             If .EOF = True Then
                 .Close()
                 MsgBox("Record non trovato!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, " A T T E N Z I O N E !!!")
@@ -314,7 +314,7 @@ Public Class FrmUffici
             Db.BeginTrans()
             ' On an edit, the row to update is the one matching Condizione. It is found by
             ' Ufficio, which is why TextBox1 is locked while editing.
-            Rs.Open("Select * from " & Tabella & " where " & Condizione, Db, 0, 3)
+            Rs.Open("Select * from " & Tabella & " where " & Condizione, Db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             ' AddNew runs only for a new office. Otherwise the row just opened is changed in
             ' place.
             If NuovoRecord = True Then Rs.AddNew()
@@ -337,7 +337,7 @@ Public Class FrmUffici
 
         Catch ex As Exception
             Cursor.Current = Cursors.Default
-            If Rs.State = 1 Then Rs.Close()
+            If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
             ' Any exception while the transaction is open rolls the whole save back.
             Db.RollbackTrans()
             MsgBox(ErrorToString())
@@ -359,7 +359,7 @@ Public Class FrmUffici
         Condizione = "Ufficio = '" & Replace(TextBox1.Text, "'", "''") & "'"
         Sql = "Select * from " & Tabella & " where " & Condizione
         With Rs
-            .Open(Sql, Db, 3, 1)
+            .Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             ' The delete runs only if the office still exists. An office removed in the meantime
             ' is skipped without a message.
             If .EOF = False Then Db.Execute("Delete from " & Tabella & " where " & Condizione)
