@@ -28,7 +28,7 @@ Public Class Frm_NoteTesoreriaScadenze
 
         Riga = -1
         ' 3 and 1 open a static, read-only recordset.
-        Tabella.Open("Select * from SC_TipologiaPolizze order By Sequenza", Db, 3, 1)
+        Tabella.Open("Select * from SC_TipologiaPolizze order By Sequenza", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Do While Not Tabella.EOF
 
             ' Riga starts at -1, so after this increment it is the zero-based position of the row
@@ -51,7 +51,7 @@ Public Class Frm_NoteTesoreriaScadenze
         If ComboBox2.Text <> "" Then
             Me.ComboBox1.Items.Clear()
             ' Doubling single quotes keeps the code inside the SQL string literal.
-            Tabella.Open("Select * from SC_RamiAssicurazioni where Tipologia = '" & Replace(Me.ComboBox2.Text.Substring(0, 1), "'", "''") & "' order By Ramo", Db, 3, 1)
+            Tabella.Open("Select * from SC_RamiAssicurazioni where Tipologia = '" & Replace(Me.ComboBox2.Text.Substring(0, 1), "'", "''") & "' order By Ramo", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             Do While Not Tabella.EOF
 
                 Riga = Riga + 1
@@ -80,7 +80,7 @@ Public Class Frm_NoteTesoreriaScadenze
         Dim Tabella As New ADODB.Recordset
         If ComboBox2.Text <> "" Then
             Me.ComboBox1.Items.Clear()
-            Tabella.Open("Select * from SC_RamiAssicurazioni where Tipologia = '" & Replace(Me.ComboBox2.Text.Substring(0, 1), "'", "''") & "' order By Ramo", Db, 3, 1)
+            Tabella.Open("Select * from SC_RamiAssicurazioni where Tipologia = '" & Replace(Me.ComboBox2.Text.Substring(0, 1), "'", "''") & "' order By Ramo", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             Do While Not Tabella.EOF
 
                 Riga = Riga + 1
