@@ -208,7 +208,7 @@ Partial Public Class Frm_Scadenze
 
 
                     If NuovoRecord = True Then
-                        Rs.Open("Select Max(Codice) as N From SC_Scadenze", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+                        Rs.Open("Select Max(Codice) as N From SC_Scadenze", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
                         If Not IsDBNull(Rs.Fields(0).Value) Then
                             CodiceScadenza = Rs.Fields(0).Value + 1
                         Else
@@ -420,7 +420,7 @@ Partial Public Class Frm_Scadenze
             Stream1.LoadFromFile(file)
             Dim Contratore As Integer = 0
 
-            Rxx.Open("Select Max(NFile) as N from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+            Rxx.Open("Select Max(NFile) as N from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
             If Not IsDBNull(Rxx.Fields(0).Value) Then
                 Contratore = Rxx.Fields(0).Value + 1
             Else
@@ -445,7 +445,7 @@ Partial Public Class Frm_Scadenze
             ' Carica il ListBox 
             ListBox1.Items.Clear()
 
-            Rs.Open("Select NFile, Descrizione FROM SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+            Rs.Open("Select NFile, Descrizione FROM SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
 
             Do Until Rs.EOF
                 ListBox1.Items.Add(Format(Rs.Fields("NFile").Value, "000") & " - " & Rs.Fields("Descrizione").Value)
@@ -470,7 +470,7 @@ Partial Public Class Frm_Scadenze
         Stream1.Type = ADODB.StreamTypeEnum.adTypeBinary
         Stream1.Open()
 
-        Rxx.Open("Select * from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text) & " and NFile = " & Val(ListBox1.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+        Rxx.Open("Select * from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text) & " and NFile = " & Val(ListBox1.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
         ' No attachment picked, or it is stored no more: there is nothing to open.
         If Rxx.EOF Then Rxx.Close() : Exit Sub
 

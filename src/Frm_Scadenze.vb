@@ -260,7 +260,7 @@ Partial Public Class Frm_Scadenze
         'Cerca record
         Sql = "Select sc.Codice,sc.Azienda, tipocontratto.codiceTipoContratto,GG_Preavviso,CliFor,RagSocSoggetto, TipoCliFor, Note ,Rinnovato,contrattochiuso,Scadenza, UfficioCompetente, Oggetto, DataContratto, NoScadenza, Importo, NoteTesoreria, NoteTesoreriaTipologia, NoteTesoreriaRamo from SC_Scadenze As sc JOIN SC_TipoContratto As tipocontratto On TipoContratto = codiceTipoContratto JOIN AA_Aziende As aziende On Azienda = aziende.Codice where sc.Codice = '" & Replace(TxtCerca.Text, "'", "''") & "'"
         codice = TxtCerca.Text
-        Rs.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rs.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
 
         If Rs.EOF Then
             Rs.Close()
@@ -294,7 +294,7 @@ Partial Public Class Frm_Scadenze
         ComboBoxAziende.Items.Clear()
         Sql = "Select Codice, RagSociale from AA_Aziende"
         ComboBoxAziende.Items.Add("")
-        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
         While Not Rxx.EOF
             ComboBoxAziende.Items.Add(Rxx.Fields("Codice").Value & " - " & Rxx.Fields("RagSociale").Value)
             Rxx.MoveNext()
@@ -303,7 +303,7 @@ Partial Public Class Frm_Scadenze
         ComboBoxUffici.Items.Clear()
         Sql = "Select Ufficio from AA_Uffici Order By Ufficio"
         ComboBoxUffici.Items.Add("")
-        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
         While Not Rxx.EOF
             ComboBoxUffici.Items.Add(Rxx.Fields("Ufficio").Value)
             Rxx.MoveNext()
