@@ -24,11 +24,11 @@ Partial Public Class Frm_Scadenze
         ' Set the sort order and column number, and 
         ' sort with custom comparer.
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 17
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colType0toXnoDot, ListView1.Sorting)
-            Case 11, 200, 202, 203
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colTypeStrnoSpace, ListView1.Sorting)
-            Case 7, 133, 135
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colTypeDate, ListView1.Sorting)
         End Select
 
