@@ -30,11 +30,11 @@ Public Class FrmUffici
         ' A column type not listed here keeps the previous sorter, but the list is still
         ' recoloured.
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 17
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwAlphaNumeric, ListView1.Sorting)
-            Case 11, 200, 202, 203
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwReal, ListView1.Sorting)
-            Case 7, 133, 135
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwDate, ListView1.Sorting)
         End Select
         Colora_ListView(Me.ListView1)
