@@ -27,11 +27,11 @@ Public Class Frm_TipoContratto
 
         Select Case tipoColonnaListView(e.Column)
 
-            Case 2, 3, 4, 5, 6, 17 ' campo stringa
+            Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adUnsignedTinyInt ' campo stringa
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvString, ListView1.Sorting)
-            Case 11, 200, 202, 203 ' campo data
+            Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar ' campo data
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvDate, ListView1.Sorting)
-            Case 7, 133, 135 ' campo numerico
+            Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp ' campo numerico
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvNum, ListView1.Sorting)
         End Select
         Colora_ListView(ListView1)
