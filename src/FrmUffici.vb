@@ -46,7 +46,7 @@ Public Class FrmUffici
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
         ' 13 is Enter, which opens the selected office like a double click.
-        If Asc(e.KeyChar.ToString) = 13 Then ListViewDblClick()
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub ListViewDblClick()
@@ -74,7 +74,7 @@ Public Class FrmUffici
     End Sub
 
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             CercaRecord()
         End If
@@ -227,7 +227,7 @@ Public Class FrmUffici
     End Sub
 
     Private Sub CheckBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = 13 Then WindowsApplication1.Text.SendTab()
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then WindowsApplication1.Text.SendTab()
     End Sub
 
     Private Sub MixedControls_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.GotFocus, TextBox1.GotFocus

@@ -44,7 +44,7 @@ Public Class Frm_TipoContratto
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
         ' 13 is Enter; it opens the selected type like a double click.
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then
             ListViewDblClick()
         End If
     End Sub
@@ -76,7 +76,7 @@ Public Class Frm_TipoContratto
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
         ' Enter is marked handled so the text box does not also process it, then the typed code is
         ' looked up as a stored type (as from the list), also after a New given up.
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             NuovoRecord = False
             CercaRecord()
@@ -272,7 +272,7 @@ Public Class Frm_TipoContratto
         End If
     End Sub
     Private Sub CheckBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then
             SendTab()
         End If
     End Sub
