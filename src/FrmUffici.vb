@@ -198,8 +198,7 @@ Public Class FrmUffici
     Private Function Riempi_Record() As String
         Riempio_Record(TextBox1, Rs)
         Riempio_Record(TextBox2, Rs)
-        Dim ret As Boolean = Record_update(Rs)
-        Return ret
+        Return Record_update(Rs)
     End Function
     Private Sub ReimpostaColoreCampiObbligatori()
         TextBox2.BackColor = Color.FromArgb(255, 255, 255)
@@ -302,13 +301,12 @@ Public Class FrmUffici
             Exit Sub
         End If
 
-        Dim Condizione As String, Sql As String, Data As String
+        Dim Condizione As String
         Dim Ret As Boolean
 
         ' Ufficio is the row key. Single quotes are doubled so a name such as "Sant'Anna" stays
         ' inside the SQL literal.
         Condizione = "Ufficio = '" & Replace(TextBox1.Text, "'", "''") & "'"
-        Data = Oggi()
 
         Try
             Db.BeginTrans()
