@@ -230,9 +230,7 @@ Public Class Frm_TipoContratto
     End Sub
 
     Private Function Riempi_Record() As String
-        Dim Rss As Boolean
-        Rss = Record_update(Rs)
-        Return Rss
+        Return Record_update(Rs)
     End Function
 
     Private Sub ReimpostaColoreCampiObbligatori()
