@@ -74,7 +74,7 @@ Partial Public Class Frm_Scadenze
         StatusBar1.Panels(0).Text = "F3 = Cancella   -   F7 = Rinuncia   -   F9 = Registra"
         Vuoto_Campi()
 
-        GG_Preavviso.Text = CInt(0)
+        GG_Preavviso.Text = 0
         GroupBox4.Visible = True
         GroupBox1.Visible = False
 
@@ -192,7 +192,6 @@ Partial Public Class Frm_Scadenze
                     End If
 
                     Dim myWhere As String = "Codice = " & CInt(TxtCerca.Text) & ""
-                    Dim myData As String = Oggi()
                     Dim CodTipoContratto As Integer = TextBoxTipoContratto.Text
                     Dim SiglaAzienda As String
 

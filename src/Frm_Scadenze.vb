@@ -426,11 +426,10 @@ Partial Public Class Frm_Scadenze
 
     Private Sub CaricaGriglia()
         Dim Sql As String = ""
-        Dim n As Integer = 0
 
         If NuovoRecord = False Then 'riempio campi
             Sql = "Select descrizione,valore from SC_ScadenzeDettagli where codiceScadenze=?"
-            Rxx.Open(ComandoCodice(Sql, CStr(codice)), , CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Rxx.Open(ComandoCodice(Sql, codice), , CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             Call riempiGriglia()
 
             Rxx.Close()
