@@ -11,7 +11,7 @@ Public Class Frm_ControlloScadenze
 
         Dim Rs As New ADODB.Recordset
         Dim Rs1 As New ADODB.Recordset
-        Dim i As String = ""
+        Dim Sql As String = ""
         Dim EseguiProcedura As Boolean = False
         Dim Msg As Object
         Msg = New MailMessage
@@ -30,13 +30,13 @@ Public Class Frm_ControlloScadenze
         ' date, so the notices can start again. Example: Scadenza 100 days ahead and GG_Preavviso
         ' 30 gives 100 - 30 - 60 = 10 days ahead, so the flags are reset. This runs before the
         ' once-a-day check, so it runs on every start.
-        i = "Update Sc_Scadenze  set Avviso1 = 0, Avviso2 = 0, Avviso3 = 0, Avviso4 = 0, Rinnovato = 0 where Scadenza - GG_Preavviso - 60 > GETDATE() and Avviso1 = 1 and contrattoChiuso = 0"
-        Db.Execute(i)
+        Sql = "Update Sc_Scadenze  set Avviso1 = 0, Avviso2 = 0, Avviso3 = 0, Avviso4 = 0, Rinnovato = 0 where Scadenza - GG_Preavviso - 60 > GETDATE() and Avviso1 = 1 and contrattoChiuso = 0"
+        Db.Execute(Sql)
 
-        i = "Select UltimaEsecuzione, convert(varchar, getdate(), 103) as DataSistema from SC_UltimoControlloScadenze where Id = 1"
+        Sql = "Select UltimaEsecuzione, convert(varchar, getdate(), 103) as DataSistema from SC_UltimoControlloScadenze where Id = 1"
         ' ADO cursor 0 is forward-only and lock 3 is optimistic, which lets Update write the row
         ' back.
-        Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         ' The procedure runs only when the last stored run is earlier than today. The update at
         ' the end stores today at midnight, so a second start on the same day skips it.
         If Rs.Fields("UltimaEsecuzione").Value < Rs.Fields("DataSistema").Value Then
@@ -83,9 +83,9 @@ Public Class Frm_ControlloScadenze
             System.Windows.Forms.Application.DoEvents()
 
             'PRIMO AVVISO
-            i = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso1 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 60 and Year(Scadenza) > 1900 and Scadenza > GETDATE()"
+            Sql = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso1 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 60 and Year(Scadenza) > 1900 and Scadenza > GETDATE()"
 
-            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+            Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 'il 14/1/2021 mail passive raggruppate per Ag. marit. di Olbia, Ag. marit. di Golfo Aranci, ecc.
                 uff = "AMM_"
@@ -104,8 +104,8 @@ Public Class Frm_ControlloScadenze
 
 
             'SECONDO AVVISO DA 30 GG DALLA DATA DI SCADENZA
-            i = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso2 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 30 and Year(Scadenza) > 1900 and Scadenza > GETDATE() "
-            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+            Sql = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso2 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 30 and Year(Scadenza) > 1900 and Scadenza > GETDATE() "
+            Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 uff = "AMM_"
                 If Rs.Fields("TipoCliFor").Value = "C" Then
@@ -124,8 +124,8 @@ Public Class Frm_ControlloScadenze
 
             'TERZO AVVISO DA 10 GG DALLA DATA DI SCADENZA
             'Il 14/1/2021 mail passive raggruppate per Ag. marit. di Olbia, Ag. marit. di Golfo Aranci, ecc.
-            i = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso3 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 10 and Year(Scadenza) > 1900 and Scadenza > GETDATE() "
-            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+            Sql = "Select * from SC_Scadenze where Rinnovato = 0 and Avviso3 = 0 and ContrattoChiuso = 0 and DateDiff(day, GETDATE(), Scadenza - GG_Preavviso) < 10 and Year(Scadenza) > 1900 and Scadenza > GETDATE() "
+            Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 uff = "AMM_"
                 If Rs.Fields("TipoCliFor").Value = "C" Then
@@ -142,8 +142,8 @@ Public Class Frm_ControlloScadenze
 
             'CONTRATTI SCADUTI E NON RINNOVATI PER AVVISO CH EE FERMO DA PIù DI 10 GIORNI
             '14/11/2023 aggiunto controllo sul rinnovo
-            i = "Select * from SC_Scadenze where Rinnovato = 0 and ContrattoChiuso = 0 and DateDiff(day, Scadenza - GG_Preavviso, GETDATE()) > 10 and (DateDiff(day,DtaUltimoInvioMail, GETDATE()) >= 10 or DtaUltimoInvioMail is Null) and Year(Scadenza) > 1900 and Rinnovato = 0"
-            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+            Sql = "Select * from SC_Scadenze where Rinnovato = 0 and ContrattoChiuso = 0 and DateDiff(day, Scadenza - GG_Preavviso, GETDATE()) > 10 and (DateDiff(day,DtaUltimoInvioMail, GETDATE()) >= 10 or DtaUltimoInvioMail is Null) and Year(Scadenza) > 1900 and Rinnovato = 0"
+            Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             Do While Not Rs.EOF
                 uff = "AMM_"
                 If Rs.Fields("TipoCliFor").Value = "C" Then
@@ -165,12 +165,12 @@ Public Class Frm_ControlloScadenze
             Dim Mail_TO As String = ""
 
             'Ora devo mandare le mail
-            i = "Select SC_Mail.UfficioCompetente as MailTo, SC_Scadenze.*, SC_Mail.Avviso from SC_Mail Left Join SC_Scadenze on SC_Mail.Codice = SC_Scadenze.Codice Order By SC_Mail.UfficioCompetente, SC_Mail.Avviso"
+            Sql = "Select SC_Mail.UfficioCompetente as MailTo, SC_Scadenze.*, SC_Mail.Avviso from SC_Mail Left Join SC_Scadenze on SC_Mail.Codice = SC_Scadenze.Codice Order By SC_Mail.UfficioCompetente, SC_Mail.Avviso"
 
             ' Rows come sorted by office and then by notice, so each office's lines arrive
             ' together. The loop sends an office's mail as soon as MailTo changes, and the last
             ' office is sent after the loop.
-            Rs.Open(i, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+            Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not Rs.EOF
                 ' Mail_TO still holds the previous row's office and StrUtf that office's text.
                 ' GuestaPass stops a send before the first row has been added.
