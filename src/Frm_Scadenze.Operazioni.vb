@@ -183,9 +183,9 @@ Partial Public Class Frm_Scadenze
 
                     Db.BeginTrans()
 
-                    Dim y As Boolean
-                    y = (GG_Preavviso.Text <> Nothing) Or (GG_Preavviso.Text <> "")
-                    If Not y Then
+                    Dim CampiRiempiti As Boolean
+                    CampiRiempiti = (GG_Preavviso.Text <> Nothing) Or (GG_Preavviso.Text <> "")
+                    If Not CampiRiempiti Then
                         Db.RollbackTrans()
                         MsgBox("I campi obbligatori devono essere riempiti", MsgBoxStyle.Exclamation)
                         Exit Sub
