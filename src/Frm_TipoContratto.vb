@@ -442,13 +442,6 @@ Public Class Frm_TipoContratto
 
     End Sub
 
-    Private Sub Button1_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If Not VoceElenco(1) = "" Then
-        End If
-
-        CaricaGriglia()
-    End Sub
-
     Private Sub TextBoxDescrizione_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.Click
         GotF(sender, StatusBar1)
     End Sub
