@@ -45,7 +45,7 @@ Public Class FrmUffici
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        ' 13 is Enter, which opens the selected office like a double click.
+        ' Enter opens the selected office like a double click.
         If Asc(e.KeyChar.ToString) = Keys.Enter Then ListViewDblClick()
     End Sub
 

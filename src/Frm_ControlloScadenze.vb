@@ -34,8 +34,7 @@ Public Class Frm_ControlloScadenze
         Db.Execute(Sql)
 
         Sql = "Select UltimaEsecuzione, convert(varchar, getdate(), 103) as DataSistema from SC_UltimoControlloScadenze where Id = 1"
-        ' ADO cursor 0 is forward-only and lock 3 is optimistic, which lets Update write the row
-        ' back.
+        ' The optimistic lock lets Update write the row back.
         Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         ' The procedure runs only when the last stored run is earlier than today. The update at
         ' the end stores today at midnight, so a second start on the same day skips it.

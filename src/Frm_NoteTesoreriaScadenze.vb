@@ -27,7 +27,6 @@ Public Class Frm_NoteTesoreriaScadenze
         Dim Tabella As New ADODB.Recordset
 
         Riga = -1
-        ' 3 and 1 open a static, read-only recordset.
         Tabella.Open("Select * from SC_TipologiaPolizze order By Sequenza", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Do While Not Tabella.EOF
 

@@ -43,7 +43,7 @@ Public Class Frm_TipoContratto
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        ' 13 is Enter; it opens the selected type like a double click.
+        ' Enter opens the selected type like a double click.
         If Asc(e.KeyChar.ToString) = Keys.Enter Then
             ListViewDblClick()
         End If
