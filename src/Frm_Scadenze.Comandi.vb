@@ -53,7 +53,7 @@ Partial Public Class Frm_Scadenze
         ' The company code is the first two characters of the combo text. With no company chosen
         ' (as right after Duplica) there is nothing to print.
         If ComboBoxAziende.Text = "" Then Exit Sub
-        Dim CODAZIE As String = ComboBoxAziende.Text.ToString.Substring(0, 2)
+        Dim CODAZIE As String = ComboBoxAziende.Text.Substring(0, 2)
         Rx.Open("Select RagSociale, DataBaseName from AA_Aziende where Codice = '" & Replace(CODAZIE, "'", "''") & "'", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         If Rx.EOF = False Then
             Db1 = Rx.Fields("DataBaseName").Value
@@ -73,7 +73,7 @@ Partial Public Class Frm_Scadenze
         qry = qry & "where SC_Scadenze.Codice = " & Val(TxtCerca.Text)
 
         QryElenco = qry
-        CartaAzienda = ComboBoxAziende.Text.ToString.Substring(0, 2)
+        CartaAzienda = ComboBoxAziende.Text.Substring(0, 2)
         TipoStampa = 7001
         PrintForm.ShowDialog()
         PrintForm.Close()
