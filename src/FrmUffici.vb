@@ -30,11 +30,11 @@ Public Class FrmUffici
         ' A column type not listed here keeps the previous sorter, but the list is still
         ' recoloured.
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 17
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwAlphaNumeric, ListView1.Sorting)
-            Case 11, 200, 202, 203
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwReal, ListView1.Sorting)
-            Case 7, 133, 135
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwDate, ListView1.Sorting)
         End Select
         Colora_ListView(Me.ListView1)
@@ -45,8 +45,8 @@ Public Class FrmUffici
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        ' 13 is Enter, which opens the selected office like a double click.
-        If Asc(e.KeyChar.ToString) = 13 Then ListViewDblClick()
+        ' Enter opens the selected office like a double click.
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub ListViewDblClick()
@@ -74,13 +74,13 @@ Public Class FrmUffici
     End Sub
 
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             CercaRecord()
         End If
     End Sub
 
-    Private Sub FrmTest2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub FrmUffici_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' A button inside a hidden group box reports Visible = False. So each function key works
         ' only while its panel is on screen.
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then Me.Close()
@@ -96,11 +96,11 @@ Public Class FrmUffici
     End Sub
 
 
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub FrmUffici_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         frm_Users_attivo = False
     End Sub
 
-    Private Sub FrmTest2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmUffici_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
         ' follows the group box as scaled.
         Me.Width = 464 * GroupBox1.Width / 440
@@ -136,7 +136,7 @@ Public Class FrmUffici
         ' last column sort.
         ListView1.ListViewItemSorter = Nothing
         ListView1.Sorting = Windows.Forms.SortOrder.None
-        RSElenco.Open(Sql, Db, 3, 1)
+        RSElenco.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0L, 0L, False, Nothing, 0, False)
         ' riempio_elenco leaves RSElenco at EOF: the first item is selected when the list has rows,
         ' so that Enter in the list opens it.
@@ -154,7 +154,7 @@ Public Class FrmUffici
               " where Ufficio = '" & Replace(TxtCerca.Text, "'", "''") & "'"
 
         With Rs
-            .Open(Sql, Db, 3, 1, 1)
+            .Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
             If .EOF = True Then
                 .Close()
                 MsgBox("Record non trovato!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, " A T T E N Z I O N E !!!")
@@ -198,8 +198,7 @@ Public Class FrmUffici
     Private Function Riempi_Record() As String
         Riempio_Record(TextBox1, Rs)
         Riempio_Record(TextBox2, Rs)
-        Dim ret As Boolean = Record_update(Rs)
-        Return ret
+        Return Record_update(Rs)
     End Function
     Private Sub ReimpostaColoreCampiObbligatori()
         TextBox2.BackColor = Color.FromArgb(255, 255, 255)
@@ -227,7 +226,7 @@ Public Class FrmUffici
     End Sub
 
     Private Sub CheckBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = 13 Then WindowsApplication1.Text.SendTab()
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then WindowsApplication1.Text.SendTab()
     End Sub
 
     Private Sub MixedControls_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.GotFocus, TextBox1.GotFocus
@@ -302,19 +301,18 @@ Public Class FrmUffici
             Exit Sub
         End If
 
-        Dim Condizione As String, Sql As String, Data As String
+        Dim Condizione As String
         Dim Ret As Boolean
 
         ' Ufficio is the row key. Single quotes are doubled so a name such as "Sant'Anna" stays
         ' inside the SQL literal.
         Condizione = "Ufficio = '" & Replace(TextBox1.Text, "'", "''") & "'"
-        Data = Oggi()
 
         Try
             Db.BeginTrans()
             ' On an edit, the row to update is the one matching Condizione. It is found by
             ' Ufficio, which is why TextBox1 is locked while editing.
-            Rs.Open("Select * from " & Tabella & " where " & Condizione, Db, 0, 3)
+            Rs.Open("Select * from " & Tabella & " where " & Condizione, Db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             ' AddNew runs only for a new office. Otherwise the row just opened is changed in
             ' place.
             If NuovoRecord = True Then Rs.AddNew()
@@ -337,7 +335,7 @@ Public Class FrmUffici
 
         Catch ex As Exception
             Cursor.Current = Cursors.Default
-            If Rs.State = 1 Then Rs.Close()
+            If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
             ' Any exception while the transaction is open rolls the whole save back.
             Db.RollbackTrans()
             MsgBox(ErrorToString())
@@ -359,7 +357,7 @@ Public Class FrmUffici
         Condizione = "Ufficio = '" & Replace(TextBox1.Text, "'", "''") & "'"
         Sql = "Select * from " & Tabella & " where " & Condizione
         With Rs
-            .Open(Sql, Db, 3, 1)
+            .Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             ' The delete runs only if the office still exists. An office removed in the meantime
             ' is skipped without a message.
             If .EOF = False Then Db.Execute("Delete from " & Tabella & " where " & Condizione)

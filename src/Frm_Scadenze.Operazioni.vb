@@ -1,5 +1,4 @@
 Imports ADODB
-Imports MstGrid
 Imports BaiqiSoft.GridControl
 Imports System.IO
 
@@ -75,7 +74,7 @@ Partial Public Class Frm_Scadenze
         StatusBar1.Panels(0).Text = "F3 = Cancella   -   F7 = Rinuncia   -   F9 = Registra"
         Vuoto_Campi()
 
-        GG_Preavviso.Text = CInt(0)
+        GG_Preavviso.Text = 0
         GroupBox4.Visible = True
         GroupBox1.Visible = False
 
@@ -184,16 +183,15 @@ Partial Public Class Frm_Scadenze
 
                     Db.BeginTrans()
 
-                    Dim y As Boolean
-                    y = (GG_Preavviso.Text <> Nothing) Or (GG_Preavviso.Text <> "")
-                    If Not y Then
+                    Dim CampiRiempiti As Boolean
+                    CampiRiempiti = (GG_Preavviso.Text <> Nothing) Or (GG_Preavviso.Text <> "")
+                    If Not CampiRiempiti Then
                         Db.RollbackTrans()
                         MsgBox("I campi obbligatori devono essere riempiti", MsgBoxStyle.Exclamation)
                         Exit Sub
                     End If
 
                     Dim myWhere As String = "Codice = " & CInt(TxtCerca.Text) & ""
-                    Dim myData As String = Oggi()
                     Dim CodTipoContratto As Integer = TextBoxTipoContratto.Text
                     Dim SiglaAzienda As String
 
@@ -209,7 +207,7 @@ Partial Public Class Frm_Scadenze
 
 
                     If NuovoRecord = True Then
-                        Rs.Open("Select Max(Codice) as N From SC_Scadenze", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+                        Rs.Open("Select Max(Codice) as N From SC_Scadenze", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
                         If Not IsDBNull(Rs.Fields(0).Value) Then
                             CodiceScadenza = Rs.Fields(0).Value + 1
                         Else
@@ -372,7 +370,7 @@ Partial Public Class Frm_Scadenze
     Private Sub Label9_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Label9.Click
     End Sub
 
-    Private Sub Button1_Click1(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
         RicercaVeloce(TextBoxTipoContratto, "Select codiceTipoContratto,descrizione from SC_TipoContratto", 0)
 
         If VoceElenco(1) <> "" Then Label1.Text = VoceElenco(1)
@@ -421,7 +419,7 @@ Partial Public Class Frm_Scadenze
             Stream1.LoadFromFile(file)
             Dim Contratore As Integer = 0
 
-            Rxx.Open("Select Max(NFile) as N from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+            Rxx.Open("Select Max(NFile) as N from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
             If Not IsDBNull(Rxx.Fields(0).Value) Then
                 Contratore = Rxx.Fields(0).Value + 1
             Else
@@ -446,7 +444,7 @@ Partial Public Class Frm_Scadenze
             ' Carica il ListBox 
             ListBox1.Items.Clear()
 
-            Rs.Open("Select NFile, Descrizione FROM SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+            Rs.Open("Select NFile, Descrizione FROM SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
 
             Do Until Rs.EOF
                 ListBox1.Items.Add(Format(Rs.Fields("NFile").Value, "000") & " - " & Rs.Fields("Descrizione").Value)
@@ -471,7 +469,7 @@ Partial Public Class Frm_Scadenze
         Stream1.Type = ADODB.StreamTypeEnum.adTypeBinary
         Stream1.Open()
 
-        Rxx.Open("Select * from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text) & " and NFile = " & Val(ListBox1.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+        Rxx.Open("Select * from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text) & " and NFile = " & Val(ListBox1.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
         ' No attachment picked, or it is stored no more: there is nothing to open.
         If Rxx.EOF Then Rxx.Close() : Exit Sub
 

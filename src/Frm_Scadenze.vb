@@ -24,11 +24,11 @@ Partial Public Class Frm_Scadenze
         ' Set the sort order and column number, and 
         ' sort with custom comparer.
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 17
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colType0toXnoDot, ListView1.Sorting)
-            Case 11, 200, 202, 203
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colTypeStrnoSpace, ListView1.Sorting)
-            Case 7, 133, 135
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colTypeDate, ListView1.Sorting)
         End Select
 
@@ -39,7 +39,7 @@ Partial Public Class Frm_Scadenze
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        If Asc(e.KeyChar.ToString) = 13 Then ListViewDblClick()
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub ListViewDblClick()
@@ -75,13 +75,13 @@ Partial Public Class Frm_Scadenze
     End Sub
 
     Private Sub TxtCerca_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             NuovoRecord = False
             CercaRecord()
         End If
     End Sub
-    Private Sub FrmTest2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frm_Scadenze_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then Close()
         If CmdNuovo.Visible = True And e.KeyCode = Keys.F5 Then
             NuovoRecord = True
@@ -93,11 +93,11 @@ Partial Public Class Frm_Scadenze
         If CmdRinuncia.Visible = True And e.KeyCode = Keys.Escape Then Rinuncia()
         If CmdRegistra.Visible = True And e.KeyCode = Keys.F9 Then Registra()
     End Sub
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub Frm_Scadenze_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ComboBoxAziende.Text = ""
         frm_Users_attivo = False
     End Sub
-    Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub Frm_Scadenze_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim Sql As String
         Me.Width = 995
         Me.Height = 660
@@ -260,7 +260,7 @@ Partial Public Class Frm_Scadenze
         'Cerca record
         Sql = "Select sc.Codice,sc.Azienda, tipocontratto.codiceTipoContratto,GG_Preavviso,CliFor,RagSocSoggetto, TipoCliFor, Note ,Rinnovato,contrattochiuso,Scadenza, UfficioCompetente, Oggetto, DataContratto, NoScadenza, Importo, NoteTesoreria, NoteTesoreriaTipologia, NoteTesoreriaRamo from SC_Scadenze As sc JOIN SC_TipoContratto As tipocontratto On TipoContratto = codiceTipoContratto JOIN AA_Aziende As aziende On Azienda = aziende.Codice where sc.Codice = '" & Replace(TxtCerca.Text, "'", "''") & "'"
         codice = TxtCerca.Text
-        Rs.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rs.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
 
         If Rs.EOF Then
             Rs.Close()
@@ -294,7 +294,7 @@ Partial Public Class Frm_Scadenze
         ComboBoxAziende.Items.Clear()
         Sql = "Select Codice, RagSociale from AA_Aziende"
         ComboBoxAziende.Items.Add("")
-        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
         While Not Rxx.EOF
             ComboBoxAziende.Items.Add(Rxx.Fields("Codice").Value & " - " & Rxx.Fields("RagSociale").Value)
             Rxx.MoveNext()
@@ -303,7 +303,7 @@ Partial Public Class Frm_Scadenze
         ComboBoxUffici.Items.Clear()
         Sql = "Select Ufficio from AA_Uffici Order By Ufficio"
         ComboBoxUffici.Items.Add("")
-        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rxx.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
         While Not Rxx.EOF
             ComboBoxUffici.Items.Add(Rxx.Fields("Ufficio").Value)
             Rxx.MoveNext()
@@ -426,11 +426,10 @@ Partial Public Class Frm_Scadenze
 
     Private Sub CaricaGriglia()
         Dim Sql As String = ""
-        Dim n As Integer = 0
 
         If NuovoRecord = False Then 'riempio campi
             Sql = "Select descrizione,valore from SC_ScadenzeDettagli where codiceScadenze=?"
-            Rxx.Open(ComandoCodice(Sql, CStr(codice)), , CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
+            Rxx.Open(ComandoCodice(Sql, codice), , CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
             Call riempiGriglia()
 
             Rxx.Close()

@@ -27,11 +27,11 @@ Public Class Frm_TipoContratto
 
         Select Case tipoColonnaListView(e.Column)
 
-            Case 2, 3, 4, 5, 6, 17 ' campo stringa
+            Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adUnsignedTinyInt ' campo stringa
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvString, ListView1.Sorting)
-            Case 11, 200, 202, 203 ' campo data
+            Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar ' campo data
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvDate, ListView1.Sorting)
-            Case 7, 133, 135 ' campo numerico
+            Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp ' campo numerico
                 ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvNum, ListView1.Sorting)
         End Select
         Colora_ListView(ListView1)
@@ -43,8 +43,8 @@ Public Class Frm_TipoContratto
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        ' 13 is Enter; it opens the selected type like a double click.
-        If Asc(e.KeyChar.ToString) = 13 Then
+        ' Enter opens the selected type like a double click.
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then
             ListViewDblClick()
         End If
     End Sub
@@ -76,14 +76,14 @@ Public Class Frm_TipoContratto
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtCerca.KeyPress
         ' Enter is marked handled so the text box does not also process it, then the typed code is
         ' looked up as a stored type (as from the list), also after a New given up.
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             NuovoRecord = False
             CercaRecord()
         End If
     End Sub
 
-    Private Sub FrmTest2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Frm_TipoContratto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' KeyPreview lets the form see these keys before the focused control. Each shortcut works
         ' only while its button is visible, so only in the panel that is showing.
         If CmdFine.Visible And e.KeyCode = Keys.F10 Then Me.Close()
@@ -97,11 +97,11 @@ Public Class Frm_TipoContratto
         If CmdRegistra.Visible And e.KeyCode = Keys.F9 Then Registra()
     End Sub
 
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
+    Private Sub Frm_TipoContratto_Closed(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Closed
         frm_Users_attivo = False
     End Sub
 
-    Private Sub FrmTest2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_TipoContratto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
         ' follows the group box as scaled.
         Width = (679 + 2) * GroupBox1.Width / 639
@@ -230,9 +230,7 @@ Public Class Frm_TipoContratto
     End Sub
 
     Private Function Riempi_Record() As String
-        Dim Rss As Boolean
-        Rss = Record_update(Rs)
-        Return Rss
+        Return Record_update(Rs)
     End Function
 
     Private Sub ReimpostaColoreCampiObbligatori()
@@ -272,7 +270,7 @@ Public Class Frm_TipoContratto
         End If
     End Sub
     Private Sub CheckBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar.ToString) = Keys.Enter Then
             SendTab()
         End If
     End Sub
@@ -444,25 +442,18 @@ Public Class Frm_TipoContratto
 
     End Sub
 
-    Private Sub Button1_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If Not VoceElenco(1) = "" Then
-        End If
-
-        CaricaGriglia()
-    End Sub
-
-    Private Sub GG_Preavviso_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.Click
+    Private Sub TextBoxDescrizione_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.Click
         GotF(sender, StatusBar1)
     End Sub
 
-    Private Sub GG_Preavviso_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.GotFocus
+    Private Sub TextBoxDescrizione_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxDescrizione.GotFocus
         GotF(sender, StatusBar1)
     End Sub
 
-    Private Sub GG_Preavviso_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxDescrizione.KeyPress
+    Private Sub TextBoxDescrizione_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxDescrizione.KeyPress
         KeyP(sender, e)
     End Sub
-    Private Sub GG_Preavviso_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDescrizione.KeyUp
+    Private Sub TextBoxDescrizione_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDescrizione.KeyUp
         KeyU(sender, e, StatusBar1)
     End Sub
 
