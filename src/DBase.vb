@@ -606,7 +606,7 @@ Err_Errore:
         End If
         catExcel.Tables.Append(tblExcel)
         RsExcel = CreateObject("ADODB.Recordset")
-        RsExcel.Open("Select * from " & tblExcel.Name, cnExcel, 1, 3)
+        RsExcel.Open("Select * from " & tblExcel.Name, cnExcel, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
 
         T.Value = 0
