@@ -588,13 +588,13 @@ Err_Errore:
             colExcel = CreateObject("ADOX.Column")
             Select Case RSElenco.Fields(i).Type
                 Case ADODB.DataTypeEnum.adBoolean
-                    colExcel.Type = VariantType.Boolean
+                    colExcel.Type = ADODB.DataTypeEnum.adBoolean
                 Case ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adInteger, _
                         ADODB.DataTypeEnum.adNumeric, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adUnsignedTinyInt
 
-                    colExcel.Type = 2
+                    colExcel.Type = ADODB.DataTypeEnum.adSmallInt
                 Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate
-                    colExcel.Type = 7
+                    colExcel.Type = ADODB.DataTypeEnum.adDate
 
             End Select
             colExcel.Name = RSElenco.Fields(i).Name
@@ -701,13 +701,13 @@ xover:
             colExcel = CreateObject("ADOX.Column")
             Select Case RSElenco.Fields(i).Type
                 Case ADODB.DataTypeEnum.adBoolean
-                    colExcel.Type = VariantType.Boolean
+                    colExcel.Type = ADODB.DataTypeEnum.adBoolean
                 Case ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adInteger,
                         ADODB.DataTypeEnum.adNumeric, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adUnsignedTinyInt
 
-                    colExcel.Type = 2
+                    colExcel.Type = ADODB.DataTypeEnum.adSmallInt
                 Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate
-                    colExcel.Type = 7
+                    colExcel.Type = ADODB.DataTypeEnum.adDate
 
             End Select
             colExcel.Name = RSElenco.Fields(i).Name
@@ -824,13 +824,13 @@ xover:
             colExcel = CreateObject("ADOX.Column")
             Select Case RSElenco.Fields(i).Type
                 Case ADODB.DataTypeEnum.adBoolean
-                    colExcel.Type = VariantType.Boolean
+                    colExcel.Type = ADODB.DataTypeEnum.adBoolean
                 Case ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adInteger,
                         ADODB.DataTypeEnum.adNumeric, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adUnsignedTinyInt
 
-                    colExcel.Type = 2
+                    colExcel.Type = ADODB.DataTypeEnum.adSmallInt
                 Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate
-                    colExcel.Type = 7
+                    colExcel.Type = ADODB.DataTypeEnum.adDate
 
             End Select
             colExcel.Name = RSElenco.Fields(i).Name
