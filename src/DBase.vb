@@ -87,11 +87,11 @@ Module DBase
                     If Dati(2) = 0 Then
                         txt.Text = xrs.Fields(campo).Value
                     Else
-                        Dim pippo As String
+                        Dim Formato As String
                         ' Builds the format from the decimals count. For example, 2 gives "0.00",
                         ' so 3.14159 shows as 3.14. At most ten decimals are possible.
-                        pippo = "0." & Mid("0000000000", 1, CInt(Dati(2)))
-                        txt.Text = Format(xrs.Fields(campo).Value, pippo)
+                        Formato = "0." & Mid("0000000000", 1, CInt(Dati(2)))
+                        txt.Text = Format(xrs.Fields(campo).Value, Formato)
                     End If
                 Else
                     txt.Text = ""
@@ -174,9 +174,9 @@ Module DBase
                 If Dati(2) = 0 Then
                     txt.Text = "0"
                 Else
-                    Dim pippo As String
-                    pippo = "0." & Mid("0000000000", 1, CInt(Dati(2)))
-                    txt.Text = Format(0, pippo)
+                    Dim Formato As String
+                    Formato = "0." & Mid("0000000000", 1, CInt(Dati(2)))
+                    txt.Text = Format(0, Formato)
                 End If
 
             ' Tipo is numeric, so "10" is compared as the number 10.
@@ -199,14 +199,14 @@ Module DBase
         Dim s As Integer
         Dim rFornitori As Object
         Dim Riga As Integer
-        Dim rsfornitori As New ADODB.Recordset
+        Dim RsQuery As New ADODB.Recordset
         If Query = "" Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
         rFornitori = New ADODB.Recordset
 
-        rsfornitori.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
-        If rsfornitori.EOF Then
-            rsfornitori.Close()
+        RsQuery.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+        If RsQuery.EOF Then
+            RsQuery.Close()
             Exit Sub
         End If
 
@@ -214,41 +214,41 @@ Module DBase
         oExcel = CreateObject("Excel.application")
         oExcel.Workbooks.Add()
 
-        rsfornitori.MoveFirst()
+        RsQuery.MoveFirst()
 
         Riga = 1
-        For s = 0 To rsfornitori.Fields.Count - 1
-            oExcel.cells(Riga, s + 1).Formula = rsfornitori.Fields(s).Name
+        For s = 0 To RsQuery.Fields.Count - 1
+            oExcel.cells(Riga, s + 1).Formula = RsQuery.Fields(s).Name
         Next
 
 
-        Do While Not rsfornitori.EOF
+        Do While Not RsQuery.EOF
             Riga = Riga + 1
-            For s = 0 To rsfornitori.Fields.Count - 1
-                Select Case rsfornitori.Fields(s).Type
+            For s = 0 To RsQuery.Fields.Count - 1
+                Select Case RsQuery.Fields(s).Type
                     Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBTimeStamp
-                        If Not IsDBNull(rsfornitori.Fields(s).Value) Then
+                        If Not IsDBNull(RsQuery.Fields(s).Value) Then
                             ' A date equal to 12/31/1799 leaves the cell empty.
-                            If rsfornitori.Fields(s).Value <> #12/31/1799# Then
-                                oExcel.cells(Riga, s + 1).Value = Format(rsfornitori.Fields(s).Value, "MM/dd/yyyy")
+                            If RsQuery.Fields(s).Value <> #12/31/1799# Then
+                                oExcel.cells(Riga, s + 1).Value = Format(RsQuery.Fields(s).Value, "MM/dd/yyyy")
                             End If
                         End If
 
                     Case ADODB.DataTypeEnum.adChar, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adLongVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adWChar, ADODB.DataTypeEnum.adLongVarWChar
                         ' The leading apostrophe makes Excel keep the cell as text, so "00123"
                         ' keeps its zeros.
-                        oExcel.cells(Riga, s + 1).Formula = "'" & Trim(rsfornitori.Fields(s).Value & "")
+                        oExcel.cells(Riga, s + 1).Formula = "'" & Trim(RsQuery.Fields(s).Value & "")
                     Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adDecimal, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adInteger, _
                             ADODB.DataTypeEnum.adNumeric, ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adTinyInt, ADODB.DataTypeEnum.adUnsignedTinyInt, _
                             ADODB.DataTypeEnum.adBigInt, ADODB.DataTypeEnum.adBinary
 
-                        oExcel.cells(Riga, s + 1).Formula = rsfornitori.Fields(s).Value
+                        oExcel.cells(Riga, s + 1).Formula = RsQuery.Fields(s).Value
                     Case Else
                         ' Other field types leave the cell blank and show one message per cell.
                         MsgBox("errore ! dato non riconosciuto" & s + 1)
                 End Select
             Next s
-            rsfornitori.MoveNext()
+            RsQuery.MoveNext()
             ' Keeps the form responsive during long exports. Events may run while the recordset is
             ' open.
             Application.DoEvents()
@@ -256,7 +256,7 @@ Module DBase
 
         ' Excel is shown only after all rows are written. The workbook is left unsaved.
         oExcel.Visible = True
-        rsfornitori.Close()
+        RsQuery.Close()
 
 
         Cursor.Current = Cursors.Default
@@ -407,16 +407,16 @@ Module DBase
     Sub Esporta_Query_CSV(Query As String, ByRef NomeFile As String)
         Dim s As Integer
         Dim conta As Integer
-        Dim rsfornitori As New ADODB.Recordset
+        Dim RsQuery As New ADODB.Recordset
         Dim testo As String
         Dim FileNum As Integer
         If Query = "" Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
 
 
-        rsfornitori.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
-        If rsfornitori.EOF Then
-            rsfornitori.Close()
+        RsQuery.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+        If RsQuery.EOF Then
+            RsQuery.Close()
             Exit Sub
         End If
 
@@ -430,31 +430,31 @@ Module DBase
             Exit Sub
         End Try
 
-        rsfornitori.MoveFirst()
+        RsQuery.MoveFirst()
 
-        Do While Not rsfornitori.EOF
+        Do While Not RsQuery.EOF
 
             conta = conta + 1
             testo = ""
             If conta = 1 Then
-                For s = 0 To rsfornitori.Fields.Count - 1
-                    testo = testo & rsfornitori.Fields(s).Name & ";"
+                For s = 0 To RsQuery.Fields.Count - 1
+                    testo = testo & RsQuery.Fields(s).Name & ";"
 
                 Next
                 PrintLine(FileNum, testo)
                 testo = ""
             End If
-            For s = 0 To rsfornitori.Fields.Count - 1
-                testo = testo & rsfornitori.Fields(s).Value & ";"
+            For s = 0 To RsQuery.Fields.Count - 1
+                testo = testo & RsQuery.Fields(s).Value & ";"
 
             Next
             PrintLine(FileNum, testo)
-            rsfornitori.MoveNext()
+            RsQuery.MoveNext()
             Application.DoEvents()
         Loop
 
         FileClose(FileNum)
-        rsfornitori.Close()
+        RsQuery.Close()
 
 
         Cursor.Current = Cursors.Default
@@ -476,11 +476,11 @@ Err_Errore:
     End Function
 
     Public Sub RicercaVeloce(ByRef txt As TextBox, Query As String, campo As Byte)
-        Dim xx As Integer
+        Dim i As Integer
         ' Clears slots 0 to 50, so VoceElenco needs at least 51 elements and campo must be at most
         ' 50.
-        For xx = 0 To 50
-            VoceElenco(xx) = ""
+        For i = 0 To 50
+            VoceElenco(i) = ""
         Next
         ' RSElenco must be closed on entry. It is closed again before returning.
         RSElenco.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
@@ -720,7 +720,7 @@ xover:
         catExcel.Tables.Append(tblExcel)
         RsExcel = CreateObject("ADODB.Recordset")
         RsExcel.Open("Select * from " & tblExcel.Name, cnExcel, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
-        Dim yy As String
+        Dim Valore As String
 
 
         Do While Not RSElenco.EOF
@@ -734,15 +734,15 @@ xover:
                     ' Every value passes through a String, so numbers and dates are stored in
                     ' their string form. A leading apostrophe, as added by the text exports, is
                     ' removed.
-                    yy = RSElenco.Fields(i).Value
-                    If Mid(yy, 1, 1) = "'" Then yy = Mid(yy, 2)
+                    Valore = RSElenco.Fields(i).Value
+                    If Mid(Valore, 1, 1) = "'" Then Valore = Mid(Valore, 2)
 
-                    If Len(yy) <= 255 Then
+                    If Len(Valore) <= 255 Then
                         On Error GoTo xover
-                        RsExcel.Fields(i).Value = yy
+                        RsExcel.Fields(i).Value = Valore
                         On Error GoTo 0
                     Else
-                        RsExcel.Fields(i).Value = Mid(yy, 1, 255)
+                        RsExcel.Fields(i).Value = Mid(Valore, 1, 255)
                     End If
 
                 End If
@@ -841,7 +841,7 @@ xover:
         catExcel.Tables.Append(tblExcel)
         RsExcel = CreateObject("ADODB.Recordset")
         RsExcel.Open("Select * from " & tblExcel.Name, cnExcel, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
-        Dim yy As String
+        Dim Valore As String
 
 
         Do While Not RSElenco.EOF
@@ -859,15 +859,15 @@ xover:
 
             For i = 0 To RSElenco.Fields.Count - 1
                 If Not IsDBNull(RSElenco.Fields(i).Value) Then
-                    yy = RSElenco.Fields(i).Value
-                    If Mid(yy, 1, 1) = "'" Then yy = Mid(yy, 2)
+                    Valore = RSElenco.Fields(i).Value
+                    If Mid(Valore, 1, 1) = "'" Then Valore = Mid(Valore, 2)
 
-                    If Len(yy) <= 255 Then
+                    If Len(Valore) <= 255 Then
                         On Error GoTo xover
-                        RsExcel.Fields(i).Value = yy
+                        RsExcel.Fields(i).Value = Valore
                         On Error GoTo 0
                     Else
-                        RsExcel.Fields(i).Value = Mid(yy, 1, 255)
+                        RsExcel.Fields(i).Value = Mid(Valore, 1, 255)
                     End If
 
                 End If
