@@ -197,12 +197,10 @@ Module DBase
     Sub Esporta_Query_xls(Query As String, Db As ADODB.Connection)
         Dim oExcel As Object
         Dim s As Integer
-        Dim rFornitori As Object
         Dim Riga As Integer
         Dim RsQuery As New ADODB.Recordset
         If Query = "" Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
-        rFornitori = New ADODB.Recordset
 
         RsQuery.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If RsQuery.EOF Then
@@ -274,7 +272,6 @@ Module DBase
         Cursor.Current = Cursors.WaitCursor
 
         RSElenco = New ADODB.Recordset
-        Dim rsfornitori As New ADODB.Recordset
 
         RSElenco.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If RSElenco.EOF Then
@@ -344,7 +341,6 @@ Module DBase
         Cursor.Current = Cursors.WaitCursor
 
         RSElenco = New ADODB.Recordset
-        Dim rsfornitori As New ADODB.Recordset
 
         RSElenco.Open(Query, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If RSElenco.EOF Then
@@ -565,7 +561,7 @@ Err_Errore:
 
         Dim cnExcel, catExcel, tblExcel, colExcel
         Dim RsExcel
-        Dim i, j As Integer
+        Dim i As Integer
         Dim connect As String
         ' Prepare Excel Comnnection
         cnExcel = CreateObject("ADODB.Connection")
@@ -583,7 +579,6 @@ Err_Errore:
         ' Greate Field
 
         RSElenco.MoveFirst()
-        j = 1
         For i = 0 To RSElenco.Fields.Count - 1
             colExcel = CreateObject("ADOX.Column")
             Select Case RSElenco.Fields(i).Type
@@ -615,7 +610,6 @@ Err_Errore:
             ' handling to xover.
             On Error Resume Next
             T.Value = T.Value + 1
-            j = j + 1
             RsExcel.AddNew()
             For i = 0 To RSElenco.Fields.Count - 1
                 If Not IsDBNull(RSElenco.Fields(i).Value) Then
@@ -678,7 +672,7 @@ xover:
 
         Dim cnExcel, catExcel, tblExcel, colExcel
         Dim RsExcel
-        Dim i, j As Integer
+        Dim i As Integer
         Dim connect As String
         ' Prepare Excel Comnnection
         cnExcel = CreateObject("ADODB.Connection")
@@ -696,7 +690,6 @@ xover:
         ' Greate Field
 
         RSElenco.MoveFirst()
-        j = 1
         For i = 0 To RSElenco.Fields.Count - 1
             colExcel = CreateObject("ADOX.Column")
             Select Case RSElenco.Fields(i).Type
@@ -725,7 +718,6 @@ xover:
 
         Do While Not RSElenco.EOF
 
-            j = j + 1
             RsExcel.AddNew()
 
 
@@ -905,8 +897,7 @@ xover:
     ''' </summary>
     Sub ActivatePrevInstance(ByVal argStrAppToFind As String)
         Dim hwnd As Long
-        Dim mylong As Long
-        Dim Process1 As New Process
+        Dim Process1 As Process
         Dim AllProcess() As Process
         AllProcess = Process.GetProcesses()
 
@@ -922,8 +913,8 @@ xover:
         ' is restored and brought forward, and this process ends.
         If hwnd = 0 Then Exit Sub
 
-        mylong = OpenIcon(hwnd)
-        mylong = SetForegroundWindow(hwnd)
+        OpenIcon(hwnd)
+        SetForegroundWindow(hwnd)
 
         End
     End Sub
