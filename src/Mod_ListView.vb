@@ -71,7 +71,7 @@ Module Mod_ListView
 
             For i = 0 To RSElenco.Fields.Count - 1
                 Allinea = HorizontalAlignment.Left
-                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = 131 Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
+                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = adNumeric Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
                 ' Offset by one so that the index matches the list column holding the field.
                 tipoColonnaListView(i + 1) = RSElenco.Fields(i).Type
                 App.Columns.Add(RSElenco.Fields(i).Name, 100, Allinea)
@@ -109,7 +109,7 @@ Module Mod_ListView
                     Else
                         'riempie colonna '
                         Select Case tipores(i)
-                            Case 131
+                            Case adNumeric
                                 If Migliaia = False Then
                                     sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
@@ -358,7 +358,7 @@ Module Mod_ListView
 
             For i = 0 To RSElenco.Fields.Count - 1
                 Allinea = HorizontalAlignment.Left
-                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = 131 Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
+                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = adNumeric Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
                 tipoColonnaListView(i + 1) = RSElenco.Fields(i).Type
                 .Columns.Add(RSElenco.Fields(i).Name, 100, Allinea)
             Next i
@@ -389,7 +389,7 @@ Module Mod_ListView
                     Else
                         'riempie colonna '
                         Select Case RSElenco.Fields(i).Type
-                            Case 131
+                            Case adNumeric
                                 If Migliaia = False Then
                                     sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
@@ -471,7 +471,7 @@ Module Mod_ListView
 
             For i = 0 To RSElenco.Fields.Count - 1
                 Allinea = HorizontalAlignment.Left
-                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = 131 Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
+                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = adNumeric Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
                 tipoColonnaListView(i + 1) = RSElenco.Fields(i).Type
                 App.Columns.Add(RSElenco.Fields(i).Name, 100, Allinea)
             Next i
@@ -508,7 +508,7 @@ Module Mod_ListView
                     Else
                         'riempie colonna '
                         Select Case tipores(i)
-                            Case 131
+                            Case adNumeric
                                 If Migliaia = False Then
                                     sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
