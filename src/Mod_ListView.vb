@@ -578,24 +578,15 @@ Module Mod_ListView
     ''' is the list window. Must run after both spacer columns are added.
     ''' </summary>
     Public Sub Adatta_ListView(ByVal griglia As ListView, ByVal frm As System.Windows.Forms.Form)
-        Dim TotalLarg As Long
-
         Cursor.Current = Cursors.WaitCursor
 
         Dim i, apw As Integer
-        Dim helperListView As ListView
 
-
-        helperListView = griglia
         ' The column count includes both trailing spacers. With 3 fields there are 6 columns
         ' (placeholder 0, fields 1 to 3, spacers 4 and 5), so columns 1 to 4 are autosized.
-        ' TotalLarg carries the column index passed as wParam.
         For i = 1 To griglia.Columns.Count - 2
-            TotalLarg = i
-            Call SendMessage(helperListView.Handle, LVM_SETCOLUMNWIDTH, TotalLarg, LVSCW_AUTOSIZE_USEHEADER)
+            Call SendMessage(griglia.Handle, LVM_SETCOLUMNWIDTH, i, LVSCW_AUTOSIZE_USEHEADER)
         Next i
-
-        helperListView = Nothing
 
         Cursor.Current = Cursors.Default
 
