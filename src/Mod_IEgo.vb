@@ -174,7 +174,7 @@ Module Mod_IEgo
 
         Catch ex As Exception
             db.RollbackTrans()
-            If RSElenco.State = 1 Then RSElenco.Close()
+            If RSElenco.State = ObjectStateEnum.adStateOpen Then RSElenco.Close()
             frm.Label1.Visible = False
             frm.ProgressBar1.Visible = False
             MsgBox(ErrorToString())
@@ -1129,9 +1129,9 @@ Module Mod_IEgo
 
         Catch ex As Exception
             db.RollbackTrans()
-            If Rs1.State = 1 Then Rs1.Close()
-            If Rs2.State = 1 Then Rs2.Close()
-            If Rs3.State = 1 Then Rs3.Close()
+            If Rs1.State = ObjectStateEnum.adStateOpen Then Rs1.Close()
+            If Rs2.State = ObjectStateEnum.adStateOpen Then Rs2.Close()
+            If Rs3.State = ObjectStateEnum.adStateOpen Then Rs3.Close()
             MsgBox(ErrorToString())
         End Try
 
@@ -1178,7 +1178,7 @@ Module Mod_IEgo
 
         Catch ex As Exception
             db.RollbackTrans()
-            If Rs.State = 1 Then Rs.Close()
+            If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
             MsgBox(ErrorToString())
         End Try
 
@@ -1292,7 +1292,7 @@ Module Mod_IEgo
 
 
         Catch ex As Exception
-            If RsConnection.State = 1 Then
+            If RsConnection.State = ObjectStateEnum.adStateOpen Then
                 RsConnection.RollbackTrans()
                 RsConnection.Close()
             End If
