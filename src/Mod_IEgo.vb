@@ -1211,7 +1211,7 @@ Module Mod_IEgo
             RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'APP'", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Do While Not RsDocWord.EOF
 
-                Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
+                Azienda = CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
 
                 RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
@@ -1224,7 +1224,7 @@ Module Mod_IEgo
                 Do While Not Rs4.EOF
                     If Rs4.Fields("ReferenceDocNo").Value <> "OK" Then
                         RsElencoDoc.AddNew()
-                        Select Case CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
+                        Select Case CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
                             Case "OL"
                                 RsElencoDoc.Fields("Azienda").Value = "CC"
                             Case "IE"
@@ -1257,7 +1257,7 @@ Module Mod_IEgo
             RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'AUT'", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Do While Not RsDocWord.EOF
 
-                Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
+                Azienda = CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
 
                 RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
@@ -1274,7 +1274,7 @@ Module Mod_IEgo
             RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'ORD'", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Do While Not RsDocWord.EOF
 
-                Azienda = CStr(RsDocWord.Fields("BarCode").Value).ToString.Substring(0, 2)
+                Azienda = CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
 
                 RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
                 NDataBase = RsApp.Fields("DatabaseName").Value
