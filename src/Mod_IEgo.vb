@@ -362,7 +362,6 @@ Module Mod_IEgo
 
     Sub GeneraRisconti(ByVal Azienda As String, ByVal DataBase As String, ByVal PNId As Long, ByVal PNSubId As Integer, Simulation As String)
 
-        Dim RsNumeratore As New Recordset
         Dim Rs1 As New Recordset
         Dim Rs2 As New Recordset
         Dim Rs3 As New Recordset
