@@ -328,34 +328,34 @@ Module Mod_IEgo
     End Sub
 
     Sub AggiornaSaldiConti(DataBase As String, Conto As String, DtaReg As String, ImportoDare As Double, ImportoAvere As Double)
-        Dim RsMyTable As New Recordset
+        Dim RsSaldi As New Recordset
 
-        RsMyTable.Open("Select * from " & DataBase & ".dbo.MA_ChartOfAccountsBalances where Account = '" & Replace(Conto, "'", "''") & "' and FiscalYear = " & DtaReg.Substring(6, 4) & " and BalanceMonth = " &
+        RsSaldi.Open("Select * from " & DataBase & ".dbo.MA_ChartOfAccountsBalances where Account = '" & Replace(Conto, "'", "''") & "' and FiscalYear = " & DtaReg.Substring(6, 4) & " and BalanceMonth = " &
                        DtaReg.Substring(3, 2) & " and BalanceType = 3145730 and Nature = 9306113", db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
 
 
         ''*************   AGGIORNO SALDI SUI CONTI GENERALI *************
-        If RsMyTable.EOF Then
-            RsMyTable.AddNew()
-            RsMyTable.Fields("Account").Value = Conto
-            RsMyTable.Fields("FiscalYear").Value = DtaReg.Substring(6, 4)
-            RsMyTable.Fields("BalanceYear").Value = DtaReg.Substring(6, 4)
-            RsMyTable.Fields("BalanceType").Value = 3145730
-            RsMyTable.Fields("BalanceMonth").Value = DtaReg.Substring(3, 2)
-            RsMyTable.Fields("Debit").Value = 0
-            RsMyTable.Fields("Credit").Value = 0
-            RsMyTable.Fields("Nature").Value = 9306113
-            RsMyTable.Fields("Currency").Value = "EUR"
-            RsMyTable.Fields("TbModifiedID").Value = 0
+        If RsSaldi.EOF Then
+            RsSaldi.AddNew()
+            RsSaldi.Fields("Account").Value = Conto
+            RsSaldi.Fields("FiscalYear").Value = DtaReg.Substring(6, 4)
+            RsSaldi.Fields("BalanceYear").Value = DtaReg.Substring(6, 4)
+            RsSaldi.Fields("BalanceType").Value = 3145730
+            RsSaldi.Fields("BalanceMonth").Value = DtaReg.Substring(3, 2)
+            RsSaldi.Fields("Debit").Value = 0
+            RsSaldi.Fields("Credit").Value = 0
+            RsSaldi.Fields("Nature").Value = 9306113
+            RsSaldi.Fields("Currency").Value = "EUR"
+            RsSaldi.Fields("TbModifiedID").Value = 0
 
         End If
 
-        RsMyTable.Fields("Debit").Value += ImportoDare
-        RsMyTable.Fields("Credit").Value += ImportoAvere
+        RsSaldi.Fields("Debit").Value += ImportoDare
+        RsSaldi.Fields("Credit").Value += ImportoAvere
 
-        RsMyTable.Fields("TbModifiedID").Value = 0
-        RsMyTable.Update()
-        RsMyTable.Close()
+        RsSaldi.Fields("TbModifiedID").Value = 0
+        RsSaldi.Update()
+        RsSaldi.Close()
 
     End Sub
 
@@ -367,21 +367,21 @@ Module Mod_IEgo
         Dim Rs3 As New Recordset
         Dim DataDa As Date
         Dim DataA As Date
-        Dim DataBase1 As Date
+        Dim DataRegistrazione As Date
         Dim Ind As Integer
         Dim Importo As Double
         Dim RiscontiMese(36) As Double
         Dim MesiPN(36) As Long
-        Dim DiffMese As Double
+        Dim ImportoGiornaliero As Double
         Dim PNCAId As Long
         Dim PNCABaseEntryId As Long
         Dim PNCAEntryId As Long
-        Dim Behaviour As String
-        Dim DataBase2 As Date
+        Dim ContoContropartita As String
+        Dim FineMeseInizio As Date
         Dim ImportoDare As Double
         Dim ImportoAvere As Double
         Dim TotaleInser As Double
-        Dim ContaMesi(100) As Double
+        Dim QuotaRiga(100) As Double
         Dim GiorniMese(12) As Integer
         GiorniMese(1) = 31
         GiorniMese(2) = 28
@@ -445,7 +445,7 @@ Module Mod_IEgo
             Rs3.Fields("TBModified").Value = Now()
             Rs3.Update()
 
-            DataBase1 = Rs2.Fields("PostingDate").Value
+            DataRegistrazione = Rs2.Fields("PostingDate").Value
             Rs2.Update()
 
             Rs1.Close()
@@ -498,9 +498,9 @@ Module Mod_IEgo
             Importo = Rs1.Fields("Amount").Value
 
             If Rs1.Fields("Account").Value.ToString.Substring(0, 2) = "CB" Or Rs1.Fields("Account").Value.ToString.Substring(0, 2) = "CC" Then
-                Behaviour = "AD0102010010"
+                ContoContropartita = "AD0102010010"
             Else
-                Behaviour = "BE0102010010"
+                ContoContropartita = "BE0102010010"
             End If
 
             Rs3.AddNew()
@@ -526,7 +526,7 @@ Module Mod_IEgo
             Rs2.Fields("JournalEntryId").Value = PNCABaseEntryId
             Rs2.Fields("Line").Value = 2
             Rs2.Fields("SubId").Value = 2
-            Rs2.Fields("Account").Value = Behaviour
+            Rs2.Fields("Account").Value = ContoContropartita
             If Rs1.Fields("DebitCreditSign").Value = 4980737 Then
                 Rs2.Fields("DebitCreditSign").Value = 4980737
             Else
@@ -617,7 +617,7 @@ Module Mod_IEgo
                 Rs2.Fields("TbModified").Value = Now()
                 Rs2.Fields("TBCreatedID").Value = 0
                 Rs2.Fields("TbModifiedID").Value = 0
-                ContaMesi(Rs1.Fields("Line").Value) = Rs1.Fields("Amount").Value / Importo
+                QuotaRiga(Rs1.Fields("Line").Value) = Rs1.Fields("Amount").Value / Importo
 
                 Rs2.Update()
 
@@ -631,22 +631,22 @@ Module Mod_IEgo
 
             ' Calcolo Risconti
             Dim Giorni As Integer = DateDiff("d", DataDa, DataA) + 1
-            DataBase2 = CDate(Format(Date.DaysInMonth(Year(DataDa), Month(DataDa)), "00") & "/" & Mid(Format(DataDa, "dd/MM/yyyy"), 4))
-            Dim GiorniInizio As Integer = DateDiff("d", DataDa, DataBase2) + 1
+            FineMeseInizio = CDate(Format(Date.DaysInMonth(Year(DataDa), Month(DataDa)), "00") & "/" & Mid(Format(DataDa, "dd/MM/yyyy"), 4))
+            Dim GiorniInizio As Integer = DateDiff("d", DataDa, FineMeseInizio) + 1
 
-            DiffMese = Importo / Giorni
+            ImportoGiornaliero = Importo / Giorni
 
             Ind = 1
             Dim Ann = Year(DataDa)
             If Date.IsLeapYear(Ann) Then GiorniMese(2) = 29
             Dim DataMese As Integer = Month(DataDa)
-            Dim DataBase3 As Long = (Year(DataDa) * 100) + Month(DataDa)
-            Dim DataBase4 As Long = (Year(DataA) * 100) + Month(DataA)
-            Dim DataBase5 As Long
-            RiscontiMese(Ind) = System.Math.Round(DiffMese * GiorniInizio, 2)
+            Dim AnnoMeseInizio As Long = (Year(DataDa) * 100) + Month(DataDa)
+            Dim AnnoMeseFine As Long = (Year(DataA) * 100) + Month(DataA)
+            Dim AnnoMese As Long
+            RiscontiMese(Ind) = System.Math.Round(ImportoGiornaliero * GiorniInizio, 2)
             TotaleInser += RiscontiMese(Ind)
             MesiPN(Ind) = Ann * 100 + Month(DataDa)
-            If DataBase3 = DataBase4 Then
+            If AnnoMeseInizio = AnnoMeseFine Then
                 RiscontiMese(1) = Importo
                 Ind = 1
             Else
@@ -658,19 +658,19 @@ Module Mod_IEgo
                         Ann += 1
                         GiorniMese(2) = If(Date.IsLeapYear(Ann), 29, 28)
                     End If
-                    DataBase5 = Ann * 100 + DataMese
-                    If DataBase5 > DataBase4 Then Exit Do
-                    If DataBase5 <> DataBase4 Then
-                        RiscontiMese(Ind) = System.Math.Round(DiffMese * GiorniMese(DataMese), 2)
+                    AnnoMese = Ann * 100 + DataMese
+                    If AnnoMese > AnnoMeseFine Then Exit Do
+                    If AnnoMese <> AnnoMeseFine Then
+                        RiscontiMese(Ind) = System.Math.Round(ImportoGiornaliero * GiorniMese(DataMese), 2)
                         TotaleInser += RiscontiMese(Ind)
                     Else
-                        RiscontiMese(Ind) = System.Math.Round(DiffMese * Val(Mid(Format(DataA, "dd/MM/yyyy"), 1, 2)), 2)
+                        RiscontiMese(Ind) = System.Math.Round(ImportoGiornaliero * Val(Mid(Format(DataA, "dd/MM/yyyy"), 1, 2)), 2)
                         TotaleInser += RiscontiMese(Ind)
                         If TotaleInser <> Importo Then
                             RiscontiMese(Ind) += System.Math.Round(Importo - TotaleInser, 2)
                         End If
                     End If
-                    MesiPN(Ind) = DataBase5
+                    MesiPN(Ind) = AnnoMese
                 Loop
                 Ind -= 1
             End If
@@ -779,7 +779,7 @@ Module Mod_IEgo
                 Rs2.Fields("FiscalAmount").Value = System.Math.Round(RiscontiMese(i), 2)
                 Rs2.Fields("ValueDate").Value = Rs2.Fields("PostingDate").Value
 
-                DataBase1 = Rs1.Fields("PostingDate").Value
+                DataRegistrazione = Rs1.Fields("PostingDate").Value
                 Rs2.Update()
             Next
 
@@ -812,7 +812,7 @@ Module Mod_IEgo
                 Rs2.Fields("FiscalAmount").Value = System.Math.Round(RiscontiMese(i), 2)
                 Rs2.Fields("ValueDate").Value = Rs2.Fields("PostingDate").Value
 
-                DataBase1 = Rs1.Fields("PostingDate").Value
+                DataRegistrazione = Rs1.Fields("PostingDate").Value
                 Rs2.Update()
             Next
 
@@ -904,7 +904,7 @@ Module Mod_IEgo
                             RS6.Fields("DebitCreditSign").Value = 4980736
                             Ind1 = 0
                         End If
-                        RS6.Fields("Amount").Value = System.Math.Round(RiscontiMese(i) * ContaMesi(RS5.Fields("Line").Value), 2)
+                        RS6.Fields("Amount").Value = System.Math.Round(RiscontiMese(i) * QuotaRiga(RS5.Fields("Line").Value), 2)
 
                         AggiornaSaldiContabili(DataBase, RS5.Fields("Account").Value, RS5.Fields("Job").Value, RS5.Fields("CostCenter").Value, RS6.Fields("Amount").Value, Month(RS6.Fields("AccrualDate").Value), Year(RS6.Fields("AccrualDate").Value), Ind1, False)
                         RS6.Update()
@@ -941,118 +941,118 @@ Module Mod_IEgo
     End Sub
 
     Private Sub AggiornaSaldiContabili(Database As String, Conto As String, Commessa As String, CCosto As String, Importo As Double, Mese As Integer, Anno As Integer, DareAvere As Integer, Storno As Boolean)
-        Dim RsMyTable As New Recordset
+        Dim RsSaldi As New Recordset
         Dim Strsql As String
 
         '*************   AGGIORNO SALDI SUI CONTI GENERALI *************
         Strsql = "Select * from " & Database & ".dbo.MA_ChartOfAccountsBalances where Account = '" & Conto & "' and FiscalYear = " & Anno & " and BalanceYear = " & Anno & " and BalanceType = 3145730  and Nature = 9306113 and BalanceMonth = " & Mese
 
-        RsMyTable.Open(Strsql, db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+        RsSaldi.Open(Strsql, db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
 
 
-        If RsMyTable.EOF Then
+        If RsSaldi.EOF Then
 
-            RsMyTable.AddNew()
-            RsMyTable.Fields("Account").Value = Conto
-            RsMyTable.Fields("FiscalYear").Value = Anno
-            RsMyTable.Fields("BalanceYear").Value = Anno
-            RsMyTable.Fields("BalanceType").Value = 3145730
-            RsMyTable.Fields("BalanceMonth").Value = Mese
-            RsMyTable.Fields("Debit").Value = 0
-            RsMyTable.Fields("Credit").Value = 0
-            RsMyTable.Fields("Nature").Value = 9306113
-            RsMyTable.Fields("Currency").Value = "EUR"
+            RsSaldi.AddNew()
+            RsSaldi.Fields("Account").Value = Conto
+            RsSaldi.Fields("FiscalYear").Value = Anno
+            RsSaldi.Fields("BalanceYear").Value = Anno
+            RsSaldi.Fields("BalanceType").Value = 3145730
+            RsSaldi.Fields("BalanceMonth").Value = Mese
+            RsSaldi.Fields("Debit").Value = 0
+            RsSaldi.Fields("Credit").Value = 0
+            RsSaldi.Fields("Nature").Value = 9306113
+            RsSaldi.Fields("Currency").Value = "EUR"
         End If
 
         If Not Storno Then
             If DareAvere = 1 Then
-                RsMyTable.Fields("Credit").Value += Importo
+                RsSaldi.Fields("Credit").Value += Importo
             Else
-                RsMyTable.Fields("Debit").Value += Importo
+                RsSaldi.Fields("Debit").Value += Importo
             End If
         Else
             If DareAvere = 1 Then
-                RsMyTable.Fields("Credit").Value -= Importo
+                RsSaldi.Fields("Credit").Value -= Importo
             Else
-                RsMyTable.Fields("Debit").Value -= Importo
+                RsSaldi.Fields("Debit").Value -= Importo
             End If
         End If
 
-        RsMyTable.Update()
-        RsMyTable.Close()
+        RsSaldi.Update()
+        RsSaldi.Close()
 
         ' *************   AGGIORNO SALDI SULLE COMMESSE  *************
         If Commessa <> "" Then
             Strsql = "Select * from " & Database & ".dbo.MA_JobsBalances where Job = '" & Commessa & "' and Account = '" & Conto & "' and FiscalYear = " & Anno & " and BalanceYear = " & Anno & " and BalanceType = 3145730 and BalanceMonth = " & Mese
-            RsMyTable.Open(Strsql, db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+            RsSaldi.Open(Strsql, db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
 
-            If RsMyTable.EOF Then
-                RsMyTable.AddNew()
-                RsMyTable.Fields("Job").Value = Commessa
-                RsMyTable.Fields("Account").Value = Conto
-                RsMyTable.Fields("FiscalYear").Value = Anno
-                RsMyTable.Fields("BalanceYear").Value = Anno
-                RsMyTable.Fields("BalanceType").Value = 3145730
-                RsMyTable.Fields("BalanceMonth").Value = Mese
-                RsMyTable.Fields("ForecastDebit").Value = 0
-                RsMyTable.Fields("ForecastCredit").Value = 0
+            If RsSaldi.EOF Then
+                RsSaldi.AddNew()
+                RsSaldi.Fields("Job").Value = Commessa
+                RsSaldi.Fields("Account").Value = Conto
+                RsSaldi.Fields("FiscalYear").Value = Anno
+                RsSaldi.Fields("BalanceYear").Value = Anno
+                RsSaldi.Fields("BalanceType").Value = 3145730
+                RsSaldi.Fields("BalanceMonth").Value = Mese
+                RsSaldi.Fields("ForecastDebit").Value = 0
+                RsSaldi.Fields("ForecastCredit").Value = 0
 
             End If
 
             If Not Storno Then
                 If DareAvere = 1 Then
-                    RsMyTable.Fields("ForecastCredit").Value += Importo
+                    RsSaldi.Fields("ForecastCredit").Value += Importo
                 Else
-                    RsMyTable.Fields("ForecastDebit").Value += Importo
+                    RsSaldi.Fields("ForecastDebit").Value += Importo
                 End If
             Else
                 If DareAvere = 1 Then
-                    RsMyTable.Fields("ForecastCredit").Value -= Importo
+                    RsSaldi.Fields("ForecastCredit").Value -= Importo
                 Else
-                    RsMyTable.Fields("ForecastDebit").Value -= Importo
+                    RsSaldi.Fields("ForecastDebit").Value -= Importo
                 End If
             End If
 
 
-            RsMyTable.Update()
-            RsMyTable.Close()
+            RsSaldi.Update()
+            RsSaldi.Close()
         End If
 
         ' *************   AGGIORNO SALDI SUI CENTRI DI COSTO  *************
 
         If CCosto <> "" Then
             Strsql = "Select * from " & Database & ".dbo.MA_CostCentersBalances where CostCenter = '" & CCosto & "' and Account = '" & Conto & "' and FiscalYear = " & Anno & " and BalanceYear = " & Anno & " and BalanceType = 3145730 and BalanceMonth = " & Mese
-            RsMyTable.Open(Strsql, db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+            RsSaldi.Open(Strsql, db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
 
-            If RsMyTable.EOF Then
-                RsMyTable.AddNew()
-                RsMyTable.Fields("CostCenter").Value = CCosto
-                RsMyTable.Fields("Account").Value = Conto
-                RsMyTable.Fields("FiscalYear").Value = Anno
-                RsMyTable.Fields("BalanceYear").Value = Anno
-                RsMyTable.Fields("BalanceType").Value = 3145730
-                RsMyTable.Fields("BalanceMonth").Value = Mese
-                RsMyTable.Fields("ForecastDebit").Value = 0
-                RsMyTable.Fields("ForecastCredit").Value = 0
+            If RsSaldi.EOF Then
+                RsSaldi.AddNew()
+                RsSaldi.Fields("CostCenter").Value = CCosto
+                RsSaldi.Fields("Account").Value = Conto
+                RsSaldi.Fields("FiscalYear").Value = Anno
+                RsSaldi.Fields("BalanceYear").Value = Anno
+                RsSaldi.Fields("BalanceType").Value = 3145730
+                RsSaldi.Fields("BalanceMonth").Value = Mese
+                RsSaldi.Fields("ForecastDebit").Value = 0
+                RsSaldi.Fields("ForecastCredit").Value = 0
             End If
 
             If Not Storno Then
                 If DareAvere = 1 Then
-                    RsMyTable.Fields("ForecastCredit").Value += Importo
+                    RsSaldi.Fields("ForecastCredit").Value += Importo
                 Else
-                    RsMyTable.Fields("ForecastDebit").Value += Importo
+                    RsSaldi.Fields("ForecastDebit").Value += Importo
                 End If
             Else
                 If DareAvere = 1 Then
-                    RsMyTable.Fields("ForecastCredit").Value -= Importo
+                    RsSaldi.Fields("ForecastCredit").Value -= Importo
                 Else
-                    RsMyTable.Fields("ForecastDebit").Value -= Importo
+                    RsSaldi.Fields("ForecastDebit").Value -= Importo
                 End If
             End If
 
 
-            RsMyTable.Update()
-            RsMyTable.Close()
+            RsSaldi.Update()
+            RsSaldi.Close()
         End If
 
     End Sub
@@ -1067,7 +1067,7 @@ Module Mod_IEgo
 
         Rs1.Open("Select * from " & DataBase & ".dbo.MA_JournalEntries where AccTpl = 'PREVIRS' and RefNo LIKE '" & Hex(PNId) & "-" & PNLine & "%' and SUBSTRING(RefNo, " & Len(Hex(PNId) & "-" & PNLine) + 1 & ", 1) NOT BETWEEN '0' AND '9'", db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
 
-        Dim Behaviour As Integer
+        Dim DareAvere As Integer
         Dim ImportoDare As Double
         Dim ImportoAvere As Double
         Dim Righe As Integer
@@ -1086,12 +1086,12 @@ Module Mod_IEgo
                 Do While Not Rs3.EOF
                     If Rs3.Fields("DebitCreditSign").Value Then
                         If Rs3.Fields("DebitCreditSign").Value = 4980736 Then
-                            Behaviour = 0
+                            DareAvere = 0
                         Else
-                            Behaviour = 1
+                            DareAvere = 1
                         End If
                     End If
-                    AggiornaSaldiContabili(DataBase, Rs3.Fields("Account").Value, Rs3.Fields("Job").Value, Rs3.Fields("CostCenter").Value, Rs3.Fields("Amount").Value, Month(Rs3.Fields("AccrualDate").Value), Year(Rs3.Fields("AccrualDate").Value), Behaviour, True)
+                    AggiornaSaldiContabili(DataBase, Rs3.Fields("Account").Value, Rs3.Fields("Job").Value, Rs3.Fields("CostCenter").Value, Rs3.Fields("Amount").Value, Month(Rs3.Fields("AccrualDate").Value), Year(Rs3.Fields("AccrualDate").Value), DareAvere, True)
                     Rs3.MoveNext()
                 Loop
                 Rs3.Close()
@@ -1188,38 +1188,38 @@ Module Mod_IEgo
         Dim RsApp As New Recordset
         Dim Rs4 As New Recordset
         Dim RsDocWord As New Recordset
-        Dim RsConnection As New ADODB.Connection
+        Dim Connessione As New ADODB.Connection
         Dim Azienda As String
 
-        Dim StrInsert As String = "server=" & ServerXXX & ";driver=" & DriverXXX & ";uid=" & UserXXX & ";pwd=" & DECRIPTA(PasswordXXX) & ";DATABASE=" & DataBaseXXX
+        Dim StringaConnessione As String = "server=" & ServerXXX & ";driver=" & DriverXXX & ";uid=" & UserXXX & ";pwd=" & DECRIPTA(PasswordXXX) & ";DATABASE=" & DataBaseXXX
 
         Try
-            RsConnection.Close()
+            Connessione.Close()
         Catch ex As Exception
 
         End Try
 
         Try
 
-            RsConnection.CursorLocation = ADODB.CursorLocationEnum.adUseClient
-            RsConnection.ConnectionTimeout = 36000
-            RsConnection.Open(StrInsert)
-            RsConnection.CommandTimeout = 36000
-            RsConnection.BeginTrans()
+            Connessione.CursorLocation = ADODB.CursorLocationEnum.adUseClient
+            Connessione.ConnectionTimeout = 36000
+            Connessione.Open(StringaConnessione)
+            Connessione.CommandTimeout = 36000
+            Connessione.BeginTrans()
 
-            RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'APP'", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+            RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'APP'", Connessione, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Do While Not RsDocWord.EOF
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", Connessione)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
-                RsElencoDoc.Open("Select * from CC_Archivio_Autorizzazioni where Azienda = ''", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+                RsElencoDoc.Open("Select * from CC_Archivio_Autorizzazioni where Azienda = ''", Connessione, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
                 Dim Strsql As String = "Select * from " & NDataBase & ".dbo.MA_SuppQuotasDetail where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value
 
-                Rs4.Open(Strsql, RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+                Rs4.Open(Strsql, Connessione, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
                 Do While Not Rs4.EOF
                     If Rs4.Fields("ReferenceDocNo").Value <> "OK" Then
                         RsElencoDoc.AddNew()
@@ -1245,55 +1245,55 @@ Module Mod_IEgo
                 Rs4.Close()
                 RsElencoDoc.Close()
 
-                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_SuppQuotasDetail Set ReferenceDocNo = 'OK' where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
+                Connessione.Execute("Update " & NDataBase & ".dbo.MA_SuppQuotasDetail Set ReferenceDocNo = 'OK' where SuppQuotaId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
-                RsConnection.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
+                Connessione.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
 
                 RsDocWord.MoveNext()
             Loop
             RsDocWord.Close()
 
-            RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'AUT'", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+            RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'AUT'", Connessione, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Do While Not RsDocWord.EOF
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", Connessione)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
-                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_PurchaseOrdDetails Set ReferenceDocNo = 'OK' where PurchaseOrdId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
+                Connessione.Execute("Update " & NDataBase & ".dbo.MA_PurchaseOrdDetails Set ReferenceDocNo = 'OK' where PurchaseOrdId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
-                RsConnection.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
+                Connessione.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
 
                 RsDocWord.MoveNext()
             Loop
             RsDocWord.Close()
 
-            RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'ORD'", RsConnection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+            RsDocWord.Open("Select * from DW_Documenti where Stato_DW like 'INDEX_%' and CodDocumento = 'ORD'", Connessione, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
             Do While Not RsDocWord.EOF
 
                 Azienda = CStr(RsDocWord.Fields("BarCode").Value).Substring(0, 2)
 
-                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", RsConnection)
+                RsApp.Open("Select * from AA_Aziende where Codice = '" & Azienda & "'", Connessione)
                 NDataBase = RsApp.Fields("DatabaseName").Value
                 RsApp.Close()
 
-                RsConnection.Execute("Update " & NDataBase & ".dbo.MA_PurchaseOrdDetails Set ReferenceDocNo = 'OK' where PurchaseOrdId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
+                Connessione.Execute("Update " & NDataBase & ".dbo.MA_PurchaseOrdDetails Set ReferenceDocNo = 'OK' where PurchaseOrdId = " & RsDocWord.Fields("IdDoc").Value & " and ReferenceDocNo <> 'OK'")
 
-                RsConnection.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
+                Connessione.Execute("Update DW_Documenti Set Stato_DW = 'OK' where Barcode = '" & RsDocWord.Fields("Barcode").Value & "'")
 
                 RsDocWord.MoveNext()
             Loop
             RsDocWord.Close()
-            RsConnection.CommitTrans()
-            RsConnection.Close()
+            Connessione.CommitTrans()
+            Connessione.Close()
 
 
         Catch ex As Exception
-            If RsConnection.State = ObjectStateEnum.adStateOpen Then
-                RsConnection.RollbackTrans()
-                RsConnection.Close()
+            If Connessione.State = ObjectStateEnum.adStateOpen Then
+                Connessione.RollbackTrans()
+                Connessione.Close()
             End If
             MsgBox(ErrorToString())
         End Try
