@@ -61,7 +61,7 @@ Public Module Text
         If ctl Is Nothing Then Exit Sub
         Dim txt As TextBoxBase = TryCast(ctl, TextBoxBase)
 
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ChrW(Keys.Enter) Then
             If txt IsNot Nothing AndAlso txt.Multiline Then Exit Sub
             e.Handled = True
             Avanza(ctl, True)
