@@ -71,7 +71,7 @@ Module Mod_ListView
 
             For i = 0 To RSElenco.Fields.Count - 1
                 Allinea = HorizontalAlignment.Left
-                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = 131 Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
+                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = adNumeric Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
                 ' Offset by one so that the index matches the list column holding the field.
                 tipoColonnaListView(i + 1) = RSElenco.Fields(i).Type
                 App.Columns.Add(RSElenco.Fields(i).Name, 100, Allinea)
@@ -109,7 +109,7 @@ Module Mod_ListView
                     Else
                         'riempie colonna '
                         Select Case tipores(i)
-                            Case 131
+                            Case adNumeric
                                 If Migliaia = False Then
                                     sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
@@ -358,7 +358,7 @@ Module Mod_ListView
 
             For i = 0 To RSElenco.Fields.Count - 1
                 Allinea = HorizontalAlignment.Left
-                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = 131 Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
+                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = adNumeric Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
                 tipoColonnaListView(i + 1) = RSElenco.Fields(i).Type
                 .Columns.Add(RSElenco.Fields(i).Name, 100, Allinea)
             Next i
@@ -389,7 +389,7 @@ Module Mod_ListView
                     Else
                         'riempie colonna '
                         Select Case RSElenco.Fields(i).Type
-                            Case 131
+                            Case adNumeric
                                 If Migliaia = False Then
                                     sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
@@ -471,7 +471,7 @@ Module Mod_ListView
 
             For i = 0 To RSElenco.Fields.Count - 1
                 Allinea = HorizontalAlignment.Left
-                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = 131 Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
+                If RSElenco.Fields(i).Type = adDouble Or RSElenco.Fields(i).Type = adNumeric Or RSElenco.Fields(i).Type = adInteger Or RSElenco.Fields(i).Type = adSmallInt Then Allinea = HorizontalAlignment.Right
                 tipoColonnaListView(i + 1) = RSElenco.Fields(i).Type
                 App.Columns.Add(RSElenco.Fields(i).Name, 100, Allinea)
             Next i
@@ -508,7 +508,7 @@ Module Mod_ListView
                     Else
                         'riempie colonna '
                         Select Case tipores(i)
-                            Case 131
+                            Case adNumeric
                                 If Migliaia = False Then
                                     sValore = Strings.Format(RSElenco.Fields(i).Value, "")
                                 Else
@@ -578,24 +578,15 @@ Module Mod_ListView
     ''' is the list window. Must run after both spacer columns are added.
     ''' </summary>
     Public Sub Adatta_ListView(ByVal griglia As ListView, ByVal frm As System.Windows.Forms.Form)
-        Dim TotalLarg As Long
-
         Cursor.Current = Cursors.WaitCursor
 
         Dim i, apw As Integer
-        Dim helperListView As ListView
 
-
-        helperListView = griglia
         ' The column count includes both trailing spacers. With 3 fields there are 6 columns
         ' (placeholder 0, fields 1 to 3, spacers 4 and 5), so columns 1 to 4 are autosized.
-        ' TotalLarg carries the column index passed as wParam.
         For i = 1 To griglia.Columns.Count - 2
-            TotalLarg = i
-            Call SendMessage(helperListView.Handle, LVM_SETCOLUMNWIDTH, TotalLarg, LVSCW_AUTOSIZE_USEHEADER)
+            Call SendMessage(griglia.Handle, LVM_SETCOLUMNWIDTH, i, LVSCW_AUTOSIZE_USEHEADER)
         Next i
-
-        helperListView = Nothing
 
         Cursor.Current = Cursors.Default
 
