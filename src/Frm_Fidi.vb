@@ -137,15 +137,15 @@ Public Class Frm_Fidi
 
     Private Sub ListView1_DoubleClick(sender As Object, e As EventArgs) Handles ListView1.DoubleClick
 
-        grigliadclick()
+        ListViewDblClick()
 
     End Sub
 
-    Public Function grigliadclick() As Int32
+    Public Sub ListViewDblClick()
 
         Dim i As Int32, v As Int32
 
-        If ListView1.SelectedItems.Count = 0 Then Exit Function
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
         If ListView1.Items.Count <> 0 Then
 
             If ListView1.Columns.Count > 1 Then
@@ -197,12 +197,12 @@ Public Class Frm_Fidi
 
         GroupBox1.Enabled = True
 
-    End Function
+    End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
         Dim KeyAscii As Integer = Asc(e.KeyChar)
         ' Enter opens the selected entry, the same as a double-click.
-        If KeyAscii = 13 Then grigliadclick()
+        If KeyAscii = 13 Then ListViewDblClick()
     End Sub
 
     Private Sub CmdNuovo_Click(sender As Object, e As EventArgs) Handles CmdNuovo.Click

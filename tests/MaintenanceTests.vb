@@ -544,7 +544,7 @@ Public Class MaintenanceTests
             Fidi(Sub(f)
                      f.ComboBox2.Text = "2026"
                      Seleziona(f.ListView1, "Azienda", "US")
-                     f.grigliadclick()
+                     f.ListViewDblClick()
                      aperto = {f.ComboBox1.Text, f.TextBox1.Text, f.Grd1.Cell(1, 1).Text, f.Grd1.Cell(12, 1).Text, CStr(f.GroupBox1.Enabled)}
                      f.Grd1.Cell(3, 1).Text = "35000,50"
                      f.CmdRegistra.PerformClick()
@@ -592,7 +592,7 @@ Public Class MaintenanceTests
             Dim messaggi = Fidi(Sub(f)
                                     f.ComboBox2.Text = "2026"
                                     Seleziona(f.ListView1, "Azienda", "IE")
-                                    f.grigliadclick()
+                                    f.ListViewDblClick()
                                     f.Grd1.Cell(5, 1).Text = "molti"
                                     f.CmdRegistra.PerformClick()
                                     abilitato = f.GroupBox1.Enabled
@@ -615,7 +615,7 @@ Public Class MaintenanceTests
         Fidi(Sub(f)
                  f.ComboBox2.Text = "2026"
                  Seleziona(f.ListView1, "Azienda", "US")
-                 f.grigliadclick()
+                 f.ListViewDblClick()
                  f.CmdRinuncia.PerformClick()
                  For Each anno In {"2027", "2026"}
                      f.ComboBox2.Text = anno
