@@ -10,7 +10,7 @@ Public Class Frm_Fidi
 
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Fidi_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ComboBox2.Items.Clear()
         For i As Integer = 2018 To 2030
@@ -216,7 +216,7 @@ Public Class Frm_Fidi
 
     End Sub
 
-    Private Sub ComboBox2_TextChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
+    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
 
         QryElenco = "SELECT * from AA_Fidi WHERE Anno = " & Val(ComboBox2.Text) & " ORDER BY Anno, Azienda, PdC"
         RSElenco.Open(QryElenco, Db, 3, 1)
