@@ -24,7 +24,7 @@ Public Class Frm_Fidi
         AllineaCampi(TextBox1)
 
         ComboBox1.Items.Clear()
-        RS.Open("Select Codice, Descrizione from AA_Aziende Order by Codice", Db, 3, 1)
+        RS.Open("Select Codice, Descrizione from AA_Aziende Order by Codice", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Do While RS.EOF = False
             ComboBox1.Items.Add(RS.Fields("Codice").Value & " - " & RS.Fields("Descrizione").Value)
             RS.MoveNext()
@@ -113,7 +113,7 @@ Public Class Frm_Fidi
             Cursor.Current = Cursors.Default
             ' Exit Sub skips the list refresh and leaves the group enabled, so the entry can be
             ' corrected and saved again (RS, left open by a failure after its Open, is closed).
-            If RS.State <> 0 Then RS.Close()
+            If RS.State <> ObjectStateEnum.adStateClosed Then RS.Close()
             Db.RollbackTrans()
             MsgBox(ErrorToString())
             Exit Sub
@@ -123,7 +123,7 @@ Public Class Frm_Fidi
         GroupBox1.Enabled = False
 
         QryElenco = "SELECT * from AA_Fidi WHERE Anno = " & Val(ComboBox2.Text) & " ORDER BY Anno, Azienda, PdC"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 1000, 1000, False, , 10)
         RSElenco.Close()
 
@@ -219,7 +219,7 @@ Public Class Frm_Fidi
     Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
 
         QryElenco = "SELECT * from AA_Fidi WHERE Anno = " & Val(ComboBox2.Text) & " ORDER BY Anno, Azienda, PdC"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 1000, 1000, False, , 10)
         RSElenco.Close()
 
