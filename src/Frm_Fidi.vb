@@ -200,9 +200,8 @@ Public Class Frm_Fidi
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        Dim KeyAscii As Integer = Asc(e.KeyChar)
         ' Enter opens the selected entry, the same as a double-click.
-        If KeyAscii = 13 Then ListViewDblClick()
+        If Asc(e.KeyChar) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub CmdNuovo_Click(sender As Object, e As EventArgs) Handles CmdNuovo.Click
