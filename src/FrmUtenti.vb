@@ -71,7 +71,7 @@ Public Class FrmUtenti
             CercaRecord()
         End If
     End Sub
-    Private Sub FrmTest2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
+    Private Sub FrmUtenti_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
         Handles Me.KeyDown
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then
             Me.Close()
@@ -93,11 +93,11 @@ Public Class FrmUtenti
             Registra()
         End If
     End Sub
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub FrmUtenti_Closed(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles Me.Closed
         frm_Users_attivo = False
     End Sub
-    Private Sub FrmTest2_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub FrmUtenti_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles MyBase.Load
         ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
         ' follows the group box as scaled.
