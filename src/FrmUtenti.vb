@@ -166,7 +166,7 @@ Public Class FrmUtenti
     End Sub
     Private Sub CercaRecord()
         Dim Stringa As String = "Select * from AA_Utenti where Codice = '" & Replace(TxtCerca.Text, "'", "''") & "'"
-        Rs.Open(Stringa, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rs.Open(Stringa, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
         If Rs.EOF Then
             Rs.Close()
             MsgBox("Record non trovato!", MsgBoxStyle.Critical, " A T T E N Z I O N E !!!")
@@ -488,7 +488,7 @@ Public Class FrmUtenti
             If MsgBox("Si é sicuri di voler cancellare il record corrente?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2, " A T T E N Z I O N E !!!") = MsgBoxResult.Yes Then
                 Dim Stringa As String = "Codice = '" & Replace(TextBox1.Text, "'", "''") & "'"
                 Dim RicercaDato As String = "Select * from " & Tabella & " where " & Stringa
-                Rs.Open(RicercaDato, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+                Rs.Open(RicercaDato, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
                 If Not Rs.EOF Then
                     Db.Execute("Delete from " & Tabella & " where " & Stringa)
                 End If
