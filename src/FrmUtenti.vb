@@ -42,7 +42,7 @@ Public Class FrmUtenti
     End Sub
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) _
     Handles ListView1.KeyPress
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             ListViewDblClick()
         End If
     End Sub
@@ -66,7 +66,7 @@ Public Class FrmUtenti
     End Sub
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) _
     Handles TxtCerca.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             CercaRecord()
         End If
@@ -327,7 +327,7 @@ Public Class FrmUtenti
         End If
     End Sub
     Private Sub CheckBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             SendTab()
         End If
     End Sub
