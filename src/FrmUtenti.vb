@@ -337,8 +337,6 @@ Public Class FrmUtenti
     End Sub
     Private Sub GroupBox2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
     Handles GroupBox2.Paint
-        Dim MyBorderColor As New Pen(Drawing.Color.Gray, 1.0F)
-        Dim MyBackGroundColor As New Pen(Drawing.Color.White, 1.0F)
     End Sub
 #End Region
 #Region " Allineamento fra il menu strumenti e le routine"
