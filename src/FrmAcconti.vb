@@ -38,11 +38,11 @@ Public Class FrmAcconti
         ' Column types not listed here keep the previous sorter, but the header icons still
         ' change.
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 16, 17, 131
+            Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adTinyInt, ADODB.DataTypeEnum.adUnsignedTinyInt, ADODB.DataTypeEnum.adNumeric
                 ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adStrValue, ListView2.Sorting)
-            Case 11, 200, 202, 203
+            Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar
                 ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adNumValue, ListView2.Sorting)
-            Case 7, 133, 135
+            Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp
                 ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adCurValue, ListView2.Sorting)
 
         End Select

@@ -30,11 +30,11 @@ Public Class FrmCheckScritture
         With ListView2
             ' Type codes not listed leave the previous sorter in place.
             Select Case tipoColonnaListView(e.Column)
-                Case 2, 3, 4, 5, 6, 16, 17, 131
+                Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt, DataTypeEnum.adNumeric
                     .ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, .Sorting)
-                Case 11, 200, 202, 203
+                Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
                     .ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, .Sorting)
-                Case 7, 133, 135
+                Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
                     .ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, .Sorting)
             End Select
             If .Sorting = SortOrder.Descending Then

@@ -27,11 +27,11 @@ Public Class FrmUtenti
     Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) _
     Handles ListView1.ColumnClick
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 17 ' -- numeri --
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt ' -- numeri --
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_number, Me.ListView1.Sorting)
-            Case 11, 200, 202, 203 ' -- date --
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar ' -- date --
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_date, Me.ListView1.Sorting)
-            Case 7, 133, 135 ' -- prezzi --
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp ' -- prezzi --
                 Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_price, Me.ListView1.Sorting)
         End Select
         Colora_ListView(ListView1)
