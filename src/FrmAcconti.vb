@@ -39,11 +39,11 @@ Public Class FrmAcconti
         ' change.
         Select Case tipoColonnaListView(e.Column)
             Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adTinyInt, ADODB.DataTypeEnum.adUnsignedTinyInt, ADODB.DataTypeEnum.adNumeric
-                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adStrValue, ListView2.Sorting)
+                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView2.Sorting)
             Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar
-                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adNumValue, ListView2.Sorting)
+                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView2.Sorting)
             Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp
-                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adCurValue, ListView2.Sorting)
+                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView2.Sorting)
 
         End Select
         If ListView2.Sorting = SortOrder.Descending Then

@@ -28,11 +28,11 @@ Public Class FrmRegFineMese
         ' Column types not listed keep the previous sorter.
         Select Case tipoColonnaListView(e.Column)
             Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adTinyInt, ADODB.DataTypeEnum.adUnsignedTinyInt, ADODB.DataTypeEnum.adNumeric
-                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adNumeric, ListView2.Sorting)
+                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView2.Sorting)
             Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar
-                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adChar, ListView2.Sorting)
+                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView2.Sorting)
             Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp
-                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adDate, ListView2.Sorting)
+                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView2.Sorting)
         End Select
         If ListView2.Sorting = Windows.Forms.SortOrder.Descending Then
             ListView2.Columns.Item(e.Column).ImageIndex = 14

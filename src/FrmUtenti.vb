@@ -28,11 +28,11 @@ Public Class FrmUtenti
     Handles ListView1.ColumnClick
         Select Case tipoColonnaListView(e.Column)
             Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt ' -- numeri --
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_number, Me.ListView1.Sorting)
-            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar ' -- date --
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_date, Me.ListView1.Sorting)
-            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp ' -- prezzi --
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_price, Me.ListView1.Sorting)
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, Me.ListView1.Sorting)
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar ' -- testi --
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, Me.ListView1.Sorting)
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp ' -- date --
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, Me.ListView1.Sorting)
         End Select
         Colora_ListView(ListView1)
     End Sub
