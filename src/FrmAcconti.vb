@@ -3,11 +3,11 @@ Public Class FrmAcconti
     Dim RS As New ADODB.Recordset
     Dim FixData As Date
 
-    Private Sub FrmCheckScritture_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmAcconti_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         frm_Acconti_attivo = False
     End Sub
 
-    Private Sub FrmCheckScritture_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmAcconti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sql As String
 
         sql = "SELECT Codice from AA_Aziende Order By Codice "

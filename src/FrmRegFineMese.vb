@@ -2,11 +2,11 @@ Public Class FrmRegFineMese
     Private Sql As String
     Private RS As New ADODB.Recordset
 
-    Private Sub FrmCheckScritture_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmRegFineMese_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         frm_RegFineMese_attivo = False
     End Sub
 
-    Private Sub FrmCheckScritture_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRegFineMese_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim Sql As String
         Sql = "SELECT Codice from AA_Aziende Order By Codice "
         RSElenco.Open(Sql, Db, 3, 1)
