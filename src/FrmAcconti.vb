@@ -11,9 +11,8 @@ Public Class FrmAcconti
         Dim sql As String
 
         sql = "SELECT Codice from AA_Aziende Order By Codice "
-        ' Opened with 3, 1 (static, read-only). RSElenco is shared and must be closed before it is
-        ' opened again.
-        RSElenco.Open(sql, Db, 3, 1)
+        ' RSElenco is shared and must be closed before it is opened again.
+        RSElenco.Open(sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 
@@ -85,7 +84,7 @@ Public Class FrmAcconti
         azienda = ListView1.Items.Item(I).SubItems(1).Text
 
         QryElenco = "Select * from AA_Acconti where Azienda = " & "'" & Replace(azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 
@@ -135,7 +134,7 @@ Public Class FrmAcconti
         azienda = ListView1.Items.Item(I).SubItems(1).Text
 
         QryElenco = "Select * from AA_Acconti where Azienda = " & "'" & Replace(azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 

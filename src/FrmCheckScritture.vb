@@ -8,7 +8,7 @@ Public Class FrmCheckScritture
 
     Private Sub FrmCheckScritture_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Dim Sql As String = "SELECT Codice from AA_Aziende Order By Codice "
-        RSElenco.Open(Sql, Db, 3, 1)
+        RSElenco.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
     End Sub
@@ -65,14 +65,14 @@ Public Class FrmCheckScritture
         Sql = "Select Count(*) as NRec" & _
         " from XX_Actual Left Join AA_PdC on XX_Actual.Pdc = AA_PdC.PdC" & _
         " where Azienda = '" & LAzi & "' and (Riga = 0" & Condizione & " or Gruppo = '')"
-        RS.Open(Sql, Db, 3, 1)
+        RS.Open(Sql, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         ' The count sets the progress bar range; with no matching entries the maximum is 0.
         ProgressBar1.Maximum = RS.Fields("NRec").Value
         RS.Close()
 
         'Verifica presenza di BC
         Dim Bc As Boolean = False
-        RS.Open("Select * from AA_Aziende where Codice = '" & LAzi & "'", Db, 3, 1)
+        RS.Open("Select * from AA_Aziende where Codice = '" & LAzi & "'", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         ' For companies with BC = 1 only a missing row is checked; project and group are ignored
         ' whatever the checkbox says.
         If RS.Fields("BC").Value = 1 Then Bc = True
@@ -88,7 +88,7 @@ Public Class FrmCheckScritture
         End If
         ' RSElenco must be open before riempio_elenco runs and is closed afterwards so it can be
         ' reused.
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView2, "", 0, 0, False, ProgressBar1, 0, False)
         RSElenco.Close()
 

@@ -9,7 +9,7 @@ Public Class FrmRegFineMese
     Private Sub FrmRegFineMese_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim Sql As String
         Sql = "SELECT Codice from AA_Aziende Order By Codice "
-        RSElenco.Open(Sql, Db, 3, 1)
+        RSElenco.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Call riempio_elenco(Me, "", ListView1, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
     End Sub
@@ -68,7 +68,7 @@ Public Class FrmRegFineMese
         ' The company code is read from the second column.
         Azienda = ListView1.Items(Riga).SubItems(1).Text
         QryElenco = "Select * from AA_RegFineMese where Azienda = '" & Replace(Azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Call riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
     End Sub
@@ -109,7 +109,7 @@ Public Class FrmRegFineMese
         Riga = Val(ListView1.SelectedItems(0).Index)
         Azienda = ListView1.Items(Riga).SubItems(1).Text
         QryElenco = "Select * from AA_RegFineMese where Azienda = '" & Replace(Azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Call riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 
@@ -126,7 +126,7 @@ Public Class FrmRegFineMese
     Private Sub FrmRegFineMese_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             Db.BeginTrans()
-            RS.Open("Select Top 1 FixDate From XX_Actual", Db, 3, 1)
+            RS.Open("Select Top 1 FixDate From XX_Actual", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             Dim Now_ As String
             ' With no row in XX_Actual, the stamp is the current time; otherwise it is the first
             ' FixDate returned.
