@@ -54,7 +54,7 @@ Public Class Frm_CancellaImportazione
                     ComboBox1.Items.Clear()
                     ' The list is rebuilt from ZZ_Actual, so the deleted snapshot no longer
                     ' appears; these items carry only the date, without a description.
-                    RSElenco.Open("Select FixDate From ZZ_Actual Group by FixDate order By FixDate Desc", Db, 3, 1)
+                    RSElenco.Open("Select FixDate From ZZ_Actual Group by FixDate order By FixDate Desc", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
                     Do While Not RSElenco.EOF
                         ComboBox1.Items.Add(Format(RSElenco.Fields(0).Value, "dd/MM/yyyy HH:mm:ss"))
                         RSElenco.MoveNext()
@@ -148,9 +148,8 @@ Public Class Frm_CancellaImportazione
     Private Sub Frm_CancellaImportazione_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ComboBox1.Items.Clear()
         ' The left join keeps snapshots that have no row in ZZ_Periodi. The list is sorted by
-        ' description, then newest date first. ADODB arguments 3 and 1 open a static, read-only
-        ' recordset.
-        RSElenco.Open("Select A.FixDate, B.Descrizione From ZZ_Actual as A Left Join ZZ_Periodi as B on A.FixDate = B.FixDate Group by A.FixDate, B.Descrizione order By b.Descrizione, A.FixDate Desc", Db, 3, 1)
+        ' description, then newest date first.
+        RSElenco.Open("Select A.FixDate, B.Descrizione From ZZ_Actual as A Left Join ZZ_Periodi as B on A.FixDate = B.FixDate Group by A.FixDate, B.Descrizione order By b.Descrizione, A.FixDate Desc", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Do While Not RSElenco.EOF
             ComboBox1.Items.Add(Format(RSElenco.Fields(0).Value, "dd/MM/yyyy HH:mm:ss") + " - " & RSElenco.Fields(1).Value)
             RSElenco.MoveNext()

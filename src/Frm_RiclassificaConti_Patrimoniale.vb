@@ -21,8 +21,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         dt.Columns.Add("Codice", GetType(String))
         dt.Columns.Add("Nome", GetType(String))
 
-        ' Cursor type 3 and lock type 1 open a static, read-only recordset.
-        rsTemp.Open("Select Codice, Descrizione from AA_Aziende", Db, 3, 1)
+        rsTemp.Open("Select Codice, Descrizione from AA_Aziende", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         While Not rsTemp.EOF
             dt.Rows.Add(rsTemp.Fields("Codice").Value, rsTemp.Fields("Descrizione").Value)
             rsTemp.MoveNext()
@@ -104,7 +103,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
             '*** toglie i ritorni a menu dalla Query per salvarla in variabile esterna 
             QryElenco = Replace(Stringa5, vbCrLf, " ")
 
-            rsTemp.Open(Stringa5, Db, 3, 1)
+            rsTemp.Open(Stringa5, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
 
             '***** Legge i dati dalla variabili esterna e li 
             '***** passa alla griglia
@@ -171,7 +170,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         Dim rsTemp As New ADODB.Recordset
 
         '**** valorizza la variabile esterna ndatabase con quello del database della società corrispondente
-        rsTemp.Open("Select * from AA_Aziende where Codice = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "'", Db, 3, 1)
+        rsTemp.Open("Select * from AA_Aziende where Codice = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If Not rsTemp.EOF Then NDataBase = CStr(rsTemp.Fields("DatabaseName").Value)
         rsTemp.Close()
     End Sub
