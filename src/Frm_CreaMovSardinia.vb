@@ -200,8 +200,7 @@ Public Class Frm_CreaMovSardinia
         MyConnection = New ADODB.Connection
         With MyConnection
             Try
-                ' 3 is adUseClient.
-                .CursorLocation = 3
+                .CursorLocation = CursorLocationEnum.adUseClient
                 .ConnectionTimeout = 300
                 .Open(Stringa_connes)
                 .CommandTimeout = 180
