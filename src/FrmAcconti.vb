@@ -80,7 +80,7 @@ Public Class FrmAcconti
         If ListView1.SelectedItems.Count = 0 Then Exit Sub
 
         ' Legge l'azienda  
-        I = Val(ListView1.SelectedItems(0).Index)
+        I = ListView1.SelectedItems(0).Index
         azienda = ListView1.Items.Item(I).SubItems(1).Text
 
         QryElenco = "Select * from AA_Acconti where Azienda = " & "'" & Replace(azienda, "'", "''") & "'"
@@ -119,7 +119,7 @@ Public Class FrmAcconti
         ' A company must also be selected, because the list is reloaded for it after the delete.
         If ListView2.SelectedItems.Count = 0 Or ListView1.SelectedItems.Count = 0 Then Exit Sub
 
-        I = Val(ListView2.SelectedItems(0).Index)
+        I = ListView2.SelectedItems(0).Index
         Risposta = MsgBox("Si è sicuri di voler cancellare la riga selezionata?", vbQuestion + vbYesNo + vbDefaultButton2, "A T T E N Z I O N E !!!")
 
         If Risposta = vbYes Then
@@ -130,7 +130,7 @@ Public Class FrmAcconti
         End If
 
         ' Legge l'azienda
-        I = Val(ListView1.SelectedItems(0).Index)
+        I = ListView1.SelectedItems(0).Index
         azienda = ListView1.Items.Item(I).SubItems(1).Text
 
         QryElenco = "Select * from AA_Acconti where Azienda = " & "'" & Replace(azienda, "'", "''") & "'"

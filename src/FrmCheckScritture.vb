@@ -53,7 +53,7 @@ Public Class FrmCheckScritture
     End Sub
     Private Sub RiempiLista()
         ' This needs a selected company; MultiSelect is off, so item 0 is the only selection.
-        Dim k As Integer = Val(ListView1.SelectedItems(0).Index)
+        Dim k As Integer = ListView1.SelectedItems(0).Index
         Dim LAzi As String = ListView1.Items(k).SubItems(1).Text
         ' Single quotes are doubled so the company code stays one literal inside the SQL strings
         ' built below.

@@ -64,7 +64,7 @@ Public Class FrmRegFineMese
         Dim Azienda As String
         ' With no company selected, ListView2 keeps its current contents.
         If ListView1.SelectedItems.Count = 0 Then Exit Sub
-        Riga = Val(ListView1.SelectedItems(0).Index)
+        Riga = ListView1.SelectedItems(0).Index
         ' The company code is read from the second column.
         Azienda = ListView1.Items(Riga).SubItems(1).Text
         QryElenco = "Select * from AA_RegFineMese where Azienda = '" & Replace(Azienda, "'", "''") & "'"
@@ -97,7 +97,7 @@ Public Class FrmRegFineMese
 
         ' A company must also be selected, because the list is reloaded for it after the delete.
         If ListView2.SelectedItems.Count = 0 Or ListView1.SelectedItems.Count = 0 Then Exit Sub
-        Riga = Val(ListView2.SelectedItems(0).Index)
+        Riga = ListView2.SelectedItems(0).Index
 
         If MsgBox("Si è sicuri di voler cancellare la riga selezionata?", MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Question + MsgBoxStyle.YesNo, "A T T E N Z I O N E !!!") = MsgBoxResult.Yes Then
             ' The row is matched on five displayed columns. Id and PrevistoSaldo are put in
@@ -106,7 +106,7 @@ Public Class FrmRegFineMese
             Db.Execute("Delete from AA_RegFineMese where Azienda = '" & Replace(ListView2.Items(Riga).SubItems(1).Text, "'", "''") & "' and Gruppo = '" & Replace(ListView2.Items(Riga).SubItems(2).Text, "'", "''") & "' and Commessa = '" & Replace(ListView2.Items(Riga).SubItems(3).Text, "'", "''") & "' and Id = " & ListView2.Items(Riga).SubItems(11).Text & " and PrevistoSaldo = " & ListView2.Items(Riga).SubItems(5).Text)
         End If
         ' The list is reloaded whether or not the deletion was confirmed.
-        Riga = Val(ListView1.SelectedItems(0).Index)
+        Riga = ListView1.SelectedItems(0).Index
         Azienda = ListView1.Items(Riga).SubItems(1).Text
         QryElenco = "Select * from AA_RegFineMese where Azienda = '" & Replace(Azienda, "'", "''") & "'"
         RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
