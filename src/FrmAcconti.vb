@@ -112,7 +112,7 @@ Public Class FrmAcconti
     End Sub
 
     Private Sub CmdCancella_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancella.Click
-        Dim Risposta As VariantType
+        Dim Risposta As MsgBoxResult
         Dim I As Integer
         Dim azienda As String
 
