@@ -127,21 +127,21 @@ Public Class FrmRegFineMese
         Try
             Db.BeginTrans()
             RS.Open("Select Top 1 FixDate From XX_Actual", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
-            Dim Now_ As String
+            Dim SqlDat As String
             ' With no row in XX_Actual, the stamp is the current time; otherwise it is the first
             ' FixDate returned.
             If RS.EOF Then
                 ' Minutes are the finest unit kept; seconds are dropped by the format.
-                Now_ = "CONVERT(DATETIME, '" & Format(Now, "yyyy-MM-dd HH:mm") & "', 102)"
+                SqlDat = "CONVERT(DATETIME, '" & Format(Now, "yyyy-MM-dd HH:mm") & "', 102)"
             Else
-                Now_ = "CONVERT(DATETIME, '" & Format(RS.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
+                SqlDat = "CONVERT(DATETIME, '" & Format(RS.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
             End If
             RS.Close()
             Db.Execute("Truncate Table XX_RegFineMese")
 
             ' This relies on XX_RegFineMese having AA_RegFineMese's columns in the same order,
             ' plus one trailing date column.
-            Db.Execute("INSERT INTO XX_RegFineMese Select AA_RegFineMese.*, " & Now_ & " from AA_RegFineMese")
+            Db.Execute("INSERT INTO XX_RegFineMese Select AA_RegFineMese.*, " & SqlDat & " from AA_RegFineMese")
             Db.CommitTrans()
         Catch ex As Exception
             Cursor.Current = System.Windows.Forms.Cursors.Default
