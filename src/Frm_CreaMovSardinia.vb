@@ -90,7 +90,7 @@ Public Class Frm_CreaMovSardinia
                         ' the rest with the current culture, so a 9-character cell text has only
                         ' its first 7 parsed. A cell with fewer than two characters throws, and
                         ' the whole import rolls back.
-                        Rs("Importo").Value = CDbl(CType(Col.Cells(indice, 7).Value.ToString.Substring(0, (Col.Cells(indice, 7).Value.ToString.Length - 2)), String))
+                        Rs("Importo").Value = CDbl(Col.Cells(indice, 7).Value.ToString.Substring(0, (Col.Cells(indice, 7).Value.ToString.Length - 2)))
                         Rs("Banca").Value = Col.Cells(indice, 9).Value ' Banca
                         Rs("Cliente").Value = Col.Cells(indice, 4).Value ' Cliente
                         Rs.Update()
