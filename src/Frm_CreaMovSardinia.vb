@@ -41,7 +41,6 @@ Public Class Frm_CreaMovSardinia
         End If
 
         Dim objexecl As Object 'Dichiara oggetto Excel
-        Dim filename As String = MiaStringa
         Dim Wb As Excel.Workbook
         Dim Col As Excel.Range
         Dim indice As Integer = 1
@@ -51,7 +50,7 @@ Public Class Frm_CreaMovSardinia
         objexecl = CreateObject("Excel.Application")
 
         Try
-            objexecl.Workbooks.Open(filename)
+            objexecl.Workbooks.Open(MiaStringa)
         Catch ex As Exception
             objexecl.Quit()
             MsgBox(ErrorToString())
