@@ -41,7 +41,6 @@ Public Class Frm_CreaMovSardinia
         End If
 
         Dim objexecl As Object 'Dichiara oggetto Excel
-        Dim Wb As Excel.Workbook
         Dim Col As Excel.Range
         Dim indice As Integer = 1
         Dim xSht As Microsoft.Office.Interop.Excel.Worksheet
@@ -56,7 +55,6 @@ Public Class Frm_CreaMovSardinia
             MsgBox(ErrorToString())
             Exit Sub
         End Try
-        Wb = objexecl.ActiveWorkbook
         xSht = objexecl.Worksheets(1)
         Col = xSht.UsedRange
         Dim a As Object

@@ -5,7 +5,6 @@ Public Class Frm_CtrlPartite
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim Percorso As String
         Dim xlsApp As Object
-        Dim xlsBook As Excel.Workbook
         Dim xlsSheet As Excel.Worksheet
         Dim i As Integer
         Dim Rs_Doc As ADODB.Recordset
@@ -43,7 +42,6 @@ Public Class Frm_CtrlPartite
             MsgBox(ErrorToString())
             Exit Sub
         End Try
-        xlsBook = xlsApp.ActiveWorkbook
 
         'Inizializza le variabili
         i = 1
