@@ -9,7 +9,6 @@ Public Class Frm_CtrlPartite
         Dim i As Integer
         Dim Rs_Doc As ADODB.Recordset
         Dim xlsmodifrangestart As Excel.Range
-        Dim Wrk As String
         Dim Variabile As Object
 
         With OpenFileDialog1
@@ -30,13 +29,12 @@ Public Class Frm_CtrlPartite
             Exit Sub
         End If
 
-        Wrk = Percorso
         'Apre l'applicazione Excel
         xlsApp = CreateObject("Excel.Application")
 
         'Apre il workbook
         Try
-            xlsApp.Workbooks.Open(Wrk)
+            xlsApp.Workbooks.Open(Percorso)
         Catch ex As Exception
             xlsApp.Quit()
             MsgBox(ErrorToString())
