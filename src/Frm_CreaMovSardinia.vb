@@ -40,26 +40,26 @@ Public Class Frm_CreaMovSardinia
             Exit Sub
         End If
 
-        Dim objexecl As Object 'Dichiara oggetto Excel
-        Dim Col As Excel.Range
+        Dim objExcel As Object 'Dichiara oggetto Excel
+        Dim xlsRange As Excel.Range
         Dim indice As Integer = 1
         Dim xSht As Microsoft.Office.Interop.Excel.Worksheet
 
 
-        objexecl = CreateObject("Excel.Application")
+        objExcel = CreateObject("Excel.Application")
 
         Try
-            objexecl.Workbooks.Open(MiaStringa)
+            objExcel.Workbooks.Open(MiaStringa)
         Catch ex As Exception
-            objexecl.Quit()
+            objExcel.Quit()
             MsgBox(ErrorToString())
             Exit Sub
         End Try
-        xSht = objexecl.Worksheets(1)
-        Col = xSht.UsedRange
-        Dim a As Object
+        xSht = objExcel.Worksheets(1)
+        xlsRange = xSht.UsedRange
+        Dim Cella As Object
 
-        a = Col.Cells(140, 64).Value
+        Cella = xlsRange.Cells(140, 64).Value
         Select Case MsgBox("Procedo con l'elaborazione del file " & MiaStringa & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Importazione delivery Samsung")
             Case MsgBoxResult.Yes
                 LoadingThread = New Threading.Thread(AddressOf ShowLoading)
@@ -74,22 +74,22 @@ Public Class Frm_CreaMovSardinia
                     indice = 1
                     Do
                         indice = indice + 1
-                        a = Col.Cells(indice, 1).Value
+                        Cella = xlsRange.Cells(indice, 1).Value
                         ' Row 1 is skipped as a header. The first row with an empty column A ends
                         ' the import, so a blank row in the middle drops every row below it.
-                        If a = Nothing Then Exit Do
+                        If Cella = Nothing Then Exit Do
                         Rs.AddNew()
                         Rs("User").Value = Environment.UserName.ToString
-                        Rs("Ordine").Value = Col.Cells(indice, 1).Value ' Utente che ha effettuato l'ordine
-                        Rs("Fornitore").Value = Col.Cells(indice, 2).Value ' Fornitore
-                        Rs("Data").Value = Col.Cells(indice, 3).Value ' Data
+                        Rs("Ordine").Value = xlsRange.Cells(indice, 1).Value ' Utente che ha effettuato l'ordine
+                        Rs("Fornitore").Value = xlsRange.Cells(indice, 2).Value ' Fornitore
+                        Rs("Data").Value = xlsRange.Cells(indice, 3).Value ' Data
                         ' The last two characters of the cell text are dropped before CDbl parses
                         ' the rest with the current culture, so a 9-character cell text has only
                         ' its first 7 parsed. A cell with fewer than two characters throws, and
                         ' the whole import rolls back.
-                        Rs("Importo").Value = CDbl(Col.Cells(indice, 7).Value.ToString.Substring(0, (Col.Cells(indice, 7).Value.ToString.Length - 2)))
-                        Rs("Banca").Value = Col.Cells(indice, 9).Value ' Banca
-                        Rs("Cliente").Value = Col.Cells(indice, 4).Value ' Cliente
+                        Rs("Importo").Value = CDbl(xlsRange.Cells(indice, 7).Value.ToString.Substring(0, (xlsRange.Cells(indice, 7).Value.ToString.Length - 2)))
+                        Rs("Banca").Value = xlsRange.Cells(indice, 9).Value ' Banca
+                        Rs("Cliente").Value = xlsRange.Cells(indice, 4).Value ' Cliente
                         Rs.Update()
                     Loop
                     Rs.Close()
@@ -97,7 +97,7 @@ Public Class Frm_CreaMovSardinia
                 Catch ex As Exception
                     If Rs.State = ObjectStateEnum.adStateOpen Then Rs.Close()
                     Db.RollbackTrans()
-                    objexecl.Quit()
+                    objExcel.Quit()
                     CloseLoading()
                     MsgBox(ErrorToString())
                     Exit Sub
@@ -114,11 +114,11 @@ Public Class Frm_CreaMovSardinia
                 Loop
                 Rs.Close()
 
-                objexecl.Workbooks.Close()
+                objExcel.Workbooks.Close()
                 CloseLoading()
                 Me.Show()
         End Select
-        objexecl.Quit()
+        objExcel.Quit()
     End Sub
     ''' <summary>
     ''' This runs on a separate thread so the progress dialog stays up while the UI thread works.
