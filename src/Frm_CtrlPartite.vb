@@ -8,8 +8,8 @@ Public Class Frm_CtrlPartite
         Dim xlsSheet As Excel.Worksheet
         Dim i As Integer
         Dim Rs_Doc As ADODB.Recordset
-        Dim xlsmodifrangestart As Excel.Range
-        Dim Variabile As Object
+        Dim xlsRange As Excel.Range
+        Dim Cella As Object
 
         With OpenFileDialog1
             .FileName = ""
@@ -45,8 +45,8 @@ Public Class Frm_CtrlPartite
         i = 1
         Rs_Doc = New Recordset
         xlsSheet = xlsApp.Worksheets(1)
-        xlsmodifrangestart = xlsSheet.UsedRange
-        Variabile = xlsmodifrangestart.Cells(10000, 64).Value
+        xlsRange = xlsSheet.UsedRange
+        Cella = xlsRange.Cells(10000, 64).Value
         'Chiede conferma prima di elaborare il file
         If MsgBox("Procedo con l'elaborazione del file " & Percorso & "?", vbQuestion + vbYesNo + vbDefaultButton2, "Importazione delivery Samsung") = vbNo Then
             xlsApp.Quit()
@@ -62,23 +62,23 @@ Public Class Frm_CtrlPartite
             Do
                 'Legge i dati nella riga successiva e controlla se sono da elaborare
                 i = i + 1
-                Variabile = xlsmodifrangestart.Cells(i, 1).Value
-                If Variabile = Nothing Then Exit Do
+                Cella = xlsRange.Cells(i, 1).Value
+                If Cella = Nothing Then Exit Do
                 ' Only negative amounts in column 8 are counted as refunds, with the sign flipped
                 ' so totals are positive. For example, -12.50 and -7.50 for the same supplier in
                 ' column 12 give Importo 20.00.
-                If CDbl(xlsmodifrangestart.Cells(i, 8).Value) < 0 Then
+                If CDbl(xlsRange.Cells(i, 8).Value) < 0 Then
                     ' Quotes are doubled so supplier names with apostrophes don't break the query.
-                    Rs_Doc.Open("Select * from SeC_Pagamenti where Fornitore = '" & Replace(CStr(xlsmodifrangestart.Cells(i, 12).Value), "'", "''") & "'", Db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
+                    Rs_Doc.Open("Select * from SeC_Pagamenti where Fornitore = '" & Replace(CStr(xlsRange.Cells(i, 12).Value), "'", "''") & "'", Db, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
                     ' The first refund for a supplier creates its row with Importo 0 before the
                     ' amount is added.
                     If Rs_Doc.EOF Then
                         Rs_Doc.AddNew()
-                        Rs_Doc.Fields("Fornitore").Value = xlsmodifrangestart.Cells(i, 12).Value
+                        Rs_Doc.Fields("Fornitore").Value = xlsRange.Cells(i, 12).Value
                         Rs_Doc.Fields("Id").Value = 0
                         Rs_Doc.Fields("Importo").Value = 0
                     End If
-                    Rs_Doc.Fields("Importo").Value += (CDbl(xlsmodifrangestart.Cells(i, 8).Value) * -1)
+                    Rs_Doc.Fields("Importo").Value += (CDbl(xlsRange.Cells(i, 8).Value) * -1)
                     Rs_Doc.Update()
                     Rs_Doc.Close()
                 End If
