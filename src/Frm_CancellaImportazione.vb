@@ -1,7 +1,7 @@
 Public Class Frm_CancellaImportazione
 
     Private Sub CmdCancella_Click(sender As Object, e As EventArgs) Handles CmdCancella.Click
-        Dim Partita As Object, SqlDat As String
+        Dim Estrazione As Object, SqlDat As String
 
         ' With a DropDownList the text is empty only when nothing has been chosen.
         If ComboBox1.Text = "" Then
@@ -15,11 +15,11 @@ Public Class Frm_CancellaImportazione
             Case 1 'modalita cancellazione
                 ' vbDefaultButton2 makes No the default button, so pressing Enter does not delete.
                 If MsgBox("Si è sicuri di voler eliminare questa estrazione?", vbQuestion + vbYesNo + vbDefaultButton2, "Cancellazione di una estrazione") = vbYes Then
-                    Partita = ComboBox1.Text
+                    Estrazione = ComboBox1.Text
                     ' Mid reads the combo text as "dd/MM/yyyy HH:mm:ss": chars 7-10 give the year,
                     ' 4-5 the month, 1-2 the day, 12-19 the time, producing "yyyy-MM-dd HH:mm:ss".
                     ' Any " - description" text after char 19 is ignored.
-                    SqlDat = "CONVERT(DATETIME, '" + Mid(Partita, 7, 4) + "-" + Mid(Partita, 4, 2) + "-" + Mid(Partita, 1, 2) + " " + Mid(Partita, 12, 8) + "', 102)"
+                    SqlDat = "CONVERT(DATETIME, '" + Mid(Estrazione, 7, 4) + "-" + Mid(Estrazione, 4, 2) + "-" + Mid(Estrazione, 1, 2) + " " + Mid(Estrazione, 12, 8) + "', 102)"
 
                     Try
                         ' All archive tables are deleted in one transaction, so a failure on any
@@ -64,8 +64,8 @@ Public Class Frm_CancellaImportazione
             Case 2 'modalita ripristino
                 ' This Yes/No prompt also defaults to No.
                 If MsgBox("Si è sicuri di voler ripristinare questa estrazione?", vbQuestion + vbYesNo + vbDefaultButton2, "Cancellazione di una estrazione") = vbYes Then
-                    Partita = ComboBox1.Text
-                    SqlDat = "CONVERT(DATETIME, '" + Mid(Partita, 7, 4) + "-" + Mid(Partita, 4, 2) + "-" + Mid(Partita, 1, 2) + " " + Mid(Partita, 12, 8) + "', 102)"
+                    Estrazione = ComboBox1.Text
+                    SqlDat = "CONVERT(DATETIME, '" + Mid(Estrazione, 7, 4) + "-" + Mid(Estrazione, 4, 2) + "-" + Mid(Estrazione, 1, 2) + " " + Mid(Estrazione, 12, 8) + "', 102)"
 
                     Try
                         Db.BeginTrans()
