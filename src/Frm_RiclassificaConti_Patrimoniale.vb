@@ -8,7 +8,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     ''' <summary>
     ''' Shows the form before loading so the wait cursor and progress stay visible.
     ''' </summary>
-    Private Sub Frm_RiclassificaConti_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_RiclassificaConti_Patrimoniale_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Show()
 
         Cursor.Current = Cursors.WaitCursor
@@ -37,7 +37,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         ' Throws if AA_Aziende has no rows. The index is 0 already, so SelectedIndexChanged may not
         ' fire: it is called here to set NDataBase before RiempiLista joins on it.
         ComboBox1.SelectedIndex = 0
-        ComboBox1_SelectedIndexChanged_1(ComboBox1, EventArgs.Empty)
+        ComboBox1_SelectedIndexChanged(ComboBox1, EventArgs.Empty)
 
         '*******************
         Application.DoEvents()
@@ -141,7 +141,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         Me.Close()
     End Sub
 
-    Private Sub Grd2_Click_1(sender As Object, e As EventArgs) Handles Grd2.Click
+    Private Sub Grd2_Click(sender As Object, e As EventArgs) Handles Grd2.Click
 
     End Sub
 
@@ -166,7 +166,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     ''' <summary>
     ''' RiempiLista reads NDataBase to choose the company database for the account join.
     ''' </summary>
-    Private Sub ComboBox1_SelectedIndexChanged_1(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         Dim rsTemp As New ADODB.Recordset
 
         '**** valorizza la variabile esterna ndatabase con quello del database della società corrispondente
