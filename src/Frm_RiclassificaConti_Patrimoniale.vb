@@ -71,29 +71,29 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     ''' </summary>
     Private Sub RiempiLista()
         Dim rsTemp As New ADODB.Recordset
-        Dim Stringa5 As String
+        Dim Sql As String
         Dim K As Long
 
         ' Takes the first two characters of the code, so a shorter code throws.
-        Stringa5 = "Select A.Id_Az as Azienda, A.Conto as PdC, B.Description as Descri, A.RigaDare, A.RigaAvere " & vbCrLf &
+        Sql = "Select A.Id_Az as Azienda, A.Conto as PdC, B.Description as Descri, A.RigaDare, A.RigaAvere " & vbCrLf &
                     "from BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale as A " & vbCrLf &
                     "Left Join " & NDataBase & ".dbo.MA_ChartOfAccounts as B on A.Conto = B.Account " & vbCrLf &
                     "Where A.Id_Az = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "' "
 
         If TextBoxConto.Text <> "" Then
             ' Quotes are doubled, but a typed % or _ still acts as a LIKE wildcard.
-            Stringa5 = Stringa5 & "and Conto like '" & TextBoxConto.Text.Replace("'", "''") & "%' "
+            Sql = Sql & "and Conto like '" & TextBoxConto.Text.Replace("'", "''") & "%' "
         End If
 
         If TextBoxDescri.Text <> "" Then
-            Stringa5 = Stringa5 & "and B.Description Like '%" & TextBoxDescri.Text.Replace("'", "''") & "%' "
+            Sql = Sql & "and B.Description Like '%" & TextBoxDescri.Text.Replace("'", "''") & "%' "
         End If
 
-        Stringa5 = Stringa5 & "Order By A.Id_Az, Conto"
+        Sql = Sql & "Order By A.Id_Az, Conto"
 
         '******* toglie i caratteri non necessari dallo string
-        Stringa5 = Stringa5.Replace(vbCrLf, " ")
-        Stringa5 = Stringa5.Replace(vbTab, " ")
+        Sql = Sql.Replace(vbCrLf, " ")
+        Sql = Sql.Replace(vbTab, " ")
 
         With Grd2
 
@@ -101,9 +101,9 @@ Public Class Frm_RiclassificaConti_Patrimoniale
             .RowCount = 1
 
             '*** toglie i ritorni a menu dalla Query per salvarla in variabile esterna 
-            QryElenco = Replace(Stringa5, vbCrLf, " ")
+            QryElenco = Replace(Sql, vbCrLf, " ")
 
-            rsTemp.Open(Stringa5, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+            rsTemp.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
 
             '***** Legge i dati dalla variabili esterna e li 
             '***** passa alla griglia
