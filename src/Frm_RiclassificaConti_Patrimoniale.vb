@@ -180,23 +180,23 @@ Public Class Frm_RiclassificaConti_Patrimoniale
 
         Dim row As DataRowView = CType(ComboBox1.Items(e.Index), DataRowView)
         Dim textCodice As String = row("Codice").ToString()
-        Dim text2 As String = row("Nome").ToString()
+        Dim textNome As String = row("Nome").ToString()
 
-        Dim rectf As Rectangle = e.Bounds
+        Dim rectCodice As Rectangle = e.Bounds
         ' With a 220-pixel width, the code fills 0 to 55 and the name starts at 55 with width 165.
-        rectf.Width = CInt(rectf.Width / 2 / 2)
-        Dim rectf2 As Rectangle
+        rectCodice.Width = CInt(rectCodice.Width / 2 / 2)
+        Dim rectNome As Rectangle
 
         Using sb = New SolidBrush(e.ForeColor)
-            e.Graphics.DrawString(textCodice, e.Font, sb, rectf)
+            e.Graphics.DrawString(textCodice, e.Font, sb, rectCodice)
         End Using
 
-        rectf2 = e.Bounds
-        rectf2.X = CInt(e.Bounds.Width / 2 / 2)
-        rectf2.Width = CInt(rectf2.Width / 2 + rectf.Width)
+        rectNome = e.Bounds
+        rectNome.X = CInt(e.Bounds.Width / 2 / 2)
+        rectNome.Width = CInt(rectNome.Width / 2 + rectCodice.Width)
 
         Using sb = New SolidBrush(e.ForeColor)
-            e.Graphics.DrawString(text2, e.Font, sb, rectf2)
+            e.Graphics.DrawString(textNome, e.Font, sb, rectNome)
         End Using
 
     End Sub
