@@ -281,9 +281,9 @@ Public Class FrmUtenti
         Riempi_Record = Record_update(Rs)
     End Function
     Private Sub ReimpostaColoreCampiObbligatori()
-        TextBox2.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-        TextBox3.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-        TextBox4.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        TextBox2.BackColor = System.Drawing.Color.FromArgb(255, 255, 255)
+        TextBox3.BackColor = System.Drawing.Color.FromArgb(255, 255, 255)
+        TextBox4.BackColor = System.Drawing.Color.FromArgb(255, 255, 255)
     End Sub
     Private Sub Vuoto_Campi()
         Vuoto_Campo(TextBox1)
