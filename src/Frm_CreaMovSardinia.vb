@@ -31,11 +31,11 @@ Public Class Frm_CreaMovSardinia
 
             .ShowDialog()
         End With
-        Dim MiaStringa As String
+        Dim Percorso As String
 
-        MiaStringa = OpenFileDialog1.FileName
+        Percorso = OpenFileDialog1.FileName
         ' FileName was cleared before the dialog, so it stays empty when the user cancels.
-        If MiaStringa = "" Then
+        If Percorso = "" Then
             MsgBox("Importazione annullata.....", MsgBoxStyle.Information, "Importazione delivery Samsung")
             Exit Sub
         End If
@@ -49,7 +49,7 @@ Public Class Frm_CreaMovSardinia
         objExcel = CreateObject("Excel.Application")
 
         Try
-            objExcel.Workbooks.Open(MiaStringa)
+            objExcel.Workbooks.Open(Percorso)
         Catch ex As Exception
             objExcel.Quit()
             MsgBox(ErrorToString())
@@ -60,7 +60,7 @@ Public Class Frm_CreaMovSardinia
         Dim Cella As Object
 
         Cella = xlsRange.Cells(140, 64).Value
-        Select Case MsgBox("Procedo con l'elaborazione del file " & MiaStringa & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Importazione delivery Samsung")
+        Select Case MsgBox("Procedo con l'elaborazione del file " & Percorso & "?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Importazione delivery Samsung")
             Case MsgBoxResult.Yes
                 LoadingThread = New Threading.Thread(AddressOf ShowLoading)
                 LoadingThread.Start()
