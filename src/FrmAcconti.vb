@@ -3,17 +3,16 @@ Public Class FrmAcconti
     Dim RS As New ADODB.Recordset
     Dim FixData As Date
 
-    Private Sub FrmCheckScritture_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmAcconti_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         frm_Acconti_attivo = False
     End Sub
 
-    Private Sub FrmCheckScritture_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmAcconti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sql As String
 
         sql = "SELECT Codice from AA_Aziende Order By Codice "
-        ' Opened with 3, 1 (static, read-only). RSElenco is shared and must be closed before it is
-        ' opened again.
-        RSElenco.Open(sql, Db, 3, 1)
+        ' RSElenco is shared and must be closed before it is opened again.
+        RSElenco.Open(sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 
@@ -38,12 +37,12 @@ Public Class FrmAcconti
         ' Column types not listed here keep the previous sorter, but the header icons still
         ' change.
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 16, 17, 131
-                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adStrValue, ListView2.Sorting)
-            Case 11, 200, 202, 203
-                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adNumValue, ListView2.Sorting)
-            Case 7, 133, 135
-                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adCurValue, ListView2.Sorting)
+            Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adTinyInt, ADODB.DataTypeEnum.adUnsignedTinyInt, ADODB.DataTypeEnum.adNumeric
+                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView2.Sorting)
+            Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar
+                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView2.Sorting)
+            Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp
+                ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView2.Sorting)
 
         End Select
         If ListView2.Sorting = SortOrder.Descending Then
@@ -81,11 +80,11 @@ Public Class FrmAcconti
         If ListView1.SelectedItems.Count = 0 Then Exit Sub
 
         ' Legge l'azienda  
-        I = Val(ListView1.SelectedItems(0).Index)
+        I = ListView1.SelectedItems(0).Index
         azienda = ListView1.Items.Item(I).SubItems(1).Text
 
         QryElenco = "Select * from AA_Acconti where Azienda = " & "'" & Replace(azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 
@@ -113,14 +112,14 @@ Public Class FrmAcconti
     End Sub
 
     Private Sub CmdCancella_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancella.Click
-        Dim Risposta As VariantType
+        Dim Risposta As MsgBoxResult
         Dim I As Integer
         Dim azienda As String
 
         ' A company must also be selected, because the list is reloaded for it after the delete.
         If ListView2.SelectedItems.Count = 0 Or ListView1.SelectedItems.Count = 0 Then Exit Sub
 
-        I = Val(ListView2.SelectedItems(0).Index)
+        I = ListView2.SelectedItems(0).Index
         Risposta = MsgBox("Si è sicuri di voler cancellare la riga selezionata?", vbQuestion + vbYesNo + vbDefaultButton2, "A T T E N Z I O N E !!!")
 
         If Risposta = vbYes Then
@@ -131,11 +130,11 @@ Public Class FrmAcconti
         End If
 
         ' Legge l'azienda
-        I = Val(ListView1.SelectedItems(0).Index)
+        I = ListView1.SelectedItems(0).Index
         azienda = ListView1.Items.Item(I).SubItems(1).Text
 
         QryElenco = "Select * from AA_Acconti where Azienda = " & "'" & Replace(azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 

@@ -2,14 +2,14 @@ Public Class FrmRegFineMese
     Private Sql As String
     Private RS As New ADODB.Recordset
 
-    Private Sub FrmCheckScritture_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmRegFineMese_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         frm_RegFineMese_attivo = False
     End Sub
 
-    Private Sub FrmCheckScritture_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmRegFineMese_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim Sql As String
         Sql = "SELECT Codice from AA_Aziende Order By Codice "
-        RSElenco.Open(Sql, Db, 3, 1)
+        RSElenco.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Call riempio_elenco(Me, "", ListView1, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
     End Sub
@@ -28,11 +28,11 @@ Public Class FrmRegFineMese
         ' Column types not listed keep the previous sorter.
         Select Case tipoColonnaListView(e.Column)
             Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adTinyInt, ADODB.DataTypeEnum.adUnsignedTinyInt, ADODB.DataTypeEnum.adNumeric
-                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adNumeric, ListView2.Sorting)
+                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView2.Sorting)
             Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar
-                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adChar, ListView2.Sorting)
+                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView2.Sorting)
             Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp
-                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.adDate, ListView2.Sorting)
+                Me.ListView2.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView2.Sorting)
         End Select
         If ListView2.Sorting = Windows.Forms.SortOrder.Descending Then
             ListView2.Columns.Item(e.Column).ImageIndex = 14
@@ -64,11 +64,11 @@ Public Class FrmRegFineMese
         Dim Azienda As String
         ' With no company selected, ListView2 keeps its current contents.
         If ListView1.SelectedItems.Count = 0 Then Exit Sub
-        Riga = Val(ListView1.SelectedItems(0).Index)
+        Riga = ListView1.SelectedItems(0).Index
         ' The company code is read from the second column.
         Azienda = ListView1.Items(Riga).SubItems(1).Text
         QryElenco = "Select * from AA_RegFineMese where Azienda = '" & Replace(Azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Call riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
     End Sub
@@ -97,7 +97,7 @@ Public Class FrmRegFineMese
 
         ' A company must also be selected, because the list is reloaded for it after the delete.
         If ListView2.SelectedItems.Count = 0 Or ListView1.SelectedItems.Count = 0 Then Exit Sub
-        Riga = Val(ListView2.SelectedItems(0).Index)
+        Riga = ListView2.SelectedItems(0).Index
 
         If MsgBox("Si è sicuri di voler cancellare la riga selezionata?", MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Question + MsgBoxStyle.YesNo, "A T T E N Z I O N E !!!") = MsgBoxResult.Yes Then
             ' The row is matched on five displayed columns. Id and PrevistoSaldo are put in
@@ -106,10 +106,10 @@ Public Class FrmRegFineMese
             Db.Execute("Delete from AA_RegFineMese where Azienda = '" & Replace(ListView2.Items(Riga).SubItems(1).Text, "'", "''") & "' and Gruppo = '" & Replace(ListView2.Items(Riga).SubItems(2).Text, "'", "''") & "' and Commessa = '" & Replace(ListView2.Items(Riga).SubItems(3).Text, "'", "''") & "' and Id = " & ListView2.Items(Riga).SubItems(11).Text & " and PrevistoSaldo = " & ListView2.Items(Riga).SubItems(5).Text)
         End If
         ' The list is reloaded whether or not the deletion was confirmed.
-        Riga = Val(ListView1.SelectedItems(0).Index)
+        Riga = ListView1.SelectedItems(0).Index
         Azienda = ListView1.Items(Riga).SubItems(1).Text
         QryElenco = "Select * from AA_RegFineMese where Azienda = '" & Replace(Azienda, "'", "''") & "'"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         Call riempio_elenco(Me, "", ListView2, "", 0, 0, False, Nothing, 0, False)
         RSElenco.Close()
 
@@ -126,22 +126,22 @@ Public Class FrmRegFineMese
     Private Sub FrmRegFineMese_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             Db.BeginTrans()
-            RS.Open("Select Top 1 FixDate From XX_Actual", Db, 3, 1)
-            Dim Now_ As String
+            RS.Open("Select Top 1 FixDate From XX_Actual", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
+            Dim SqlDat As String
             ' With no row in XX_Actual, the stamp is the current time; otherwise it is the first
             ' FixDate returned.
             If RS.EOF Then
                 ' Minutes are the finest unit kept; seconds are dropped by the format.
-                Now_ = "CONVERT(DATETIME, '" & Format(Now, "yyyy-MM-dd HH:mm") & "', 102)"
+                SqlDat = "CONVERT(DATETIME, '" & Format(Now, "yyyy-MM-dd HH:mm") & "', 102)"
             Else
-                Now_ = "CONVERT(DATETIME, '" & Format(RS.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
+                SqlDat = "CONVERT(DATETIME, '" & Format(RS.Fields("FixDate").Value, "yyyy-MM-dd HH:mm") & "', 102)"
             End If
             RS.Close()
             Db.Execute("Truncate Table XX_RegFineMese")
 
             ' This relies on XX_RegFineMese having AA_RegFineMese's columns in the same order,
             ' plus one trailing date column.
-            Db.Execute("INSERT INTO XX_RegFineMese Select AA_RegFineMese.*, " & Now_ & " from AA_RegFineMese")
+            Db.Execute("INSERT INTO XX_RegFineMese Select AA_RegFineMese.*, " & SqlDat & " from AA_RegFineMese")
             Db.CommitTrans()
         Catch ex As Exception
             Cursor.Current = System.Windows.Forms.Cursors.Default

@@ -27,12 +27,12 @@ Public Class FrmUtenti
     Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) _
     Handles ListView1.ColumnClick
         Select Case tipoColonnaListView(e.Column)
-            Case 2, 3, 4, 5, 6, 17 ' -- numeri --
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_number, Me.ListView1.Sorting)
-            Case 11, 200, 202, 203 ' -- date --
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_date, Me.ListView1.Sorting)
-            Case 7, 133, 135 ' -- prezzi --
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.sorttype_price, Me.ListView1.Sorting)
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt ' -- numeri --
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, Me.ListView1.Sorting)
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar ' -- testi --
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, Me.ListView1.Sorting)
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp ' -- date --
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, Me.ListView1.Sorting)
         End Select
         Colora_ListView(ListView1)
     End Sub
@@ -42,7 +42,7 @@ Public Class FrmUtenti
     End Sub
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) _
     Handles ListView1.KeyPress
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             ListViewDblClick()
         End If
     End Sub
@@ -66,12 +66,12 @@ Public Class FrmUtenti
     End Sub
     Private Sub TxtCerca_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) _
     Handles TxtCerca.KeyPress
-        If Asc(e.KeyChar) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             e.Handled = True
             CercaRecord()
         End If
     End Sub
-    Private Sub FrmTest2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
+    Private Sub FrmUtenti_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
         Handles Me.KeyDown
         If CmdFine.Visible = True And e.KeyCode = Keys.F10 Then
             Me.Close()
@@ -93,11 +93,11 @@ Public Class FrmUtenti
             Registra()
         End If
     End Sub
-    Private Sub FrmTest2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub FrmUtenti_Closed(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles Me.Closed
         frm_Users_attivo = False
     End Sub
-    Private Sub FrmTest2_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub FrmUtenti_Load(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles MyBase.Load
         ' Mono widens the controls to its wider default font (AutoScaleBaseSize): the width
         ' follows the group box as scaled.
@@ -166,7 +166,7 @@ Public Class FrmUtenti
     End Sub
     Private Sub CercaRecord()
         Dim Stringa As String = "Select * from AA_Utenti where Codice = '" & Replace(TxtCerca.Text, "'", "''") & "'"
-        Rs.Open(Stringa, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, 1)
+        Rs.Open(Stringa, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdText)
         If Rs.EOF Then
             Rs.Close()
             MsgBox("Record non trovato!", MsgBoxStyle.Critical, " A T T E N Z I O N E !!!")
@@ -281,9 +281,9 @@ Public Class FrmUtenti
         Riempi_Record = Record_update(Rs)
     End Function
     Private Sub ReimpostaColoreCampiObbligatori()
-        TextBox2.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-        TextBox3.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
-        TextBox4.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
+        TextBox2.BackColor = System.Drawing.Color.FromArgb(255, 255, 255)
+        TextBox3.BackColor = System.Drawing.Color.FromArgb(255, 255, 255)
+        TextBox4.BackColor = System.Drawing.Color.FromArgb(255, 255, 255)
     End Sub
     Private Sub Vuoto_Campi()
         Vuoto_Campo(TextBox1)
@@ -327,7 +327,7 @@ Public Class FrmUtenti
         End If
     End Sub
     Private Sub CheckBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = 13 Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             SendTab()
         End If
     End Sub
@@ -337,8 +337,6 @@ Public Class FrmUtenti
     End Sub
     Private Sub GroupBox2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
     Handles GroupBox2.Paint
-        Dim MyBorderColor As New Pen(Drawing.Color.Gray, 1.0F)
-        Dim MyBackGroundColor As New Pen(Drawing.Color.White, 1.0F)
     End Sub
 #End Region
 #Region " Allineamento fra il menu strumenti e le routine"
@@ -488,7 +486,7 @@ Public Class FrmUtenti
             If MsgBox("Si é sicuri di voler cancellare il record corrente?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton2, " A T T E N Z I O N E !!!") = MsgBoxResult.Yes Then
                 Dim Stringa As String = "Codice = '" & Replace(TextBox1.Text, "'", "''") & "'"
                 Dim RicercaDato As String = "Select * from " & Tabella & " where " & Stringa
-                Rs.Open(RicercaDato, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, -1)
+                Rs.Open(RicercaDato, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
                 If Not Rs.EOF Then
                     Db.Execute("Delete from " & Tabella & " where " & Stringa)
                 End If

@@ -10,7 +10,7 @@ Public Class Frm_Fidi
 
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Fidi_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ComboBox2.Items.Clear()
         For i As Integer = 2018 To 2030
@@ -24,7 +24,7 @@ Public Class Frm_Fidi
         AllineaCampi(TextBox1)
 
         ComboBox1.Items.Clear()
-        RS.Open("Select Codice, Descrizione from AA_Aziende Order by Codice", Db, 3, 1)
+        RS.Open("Select Codice, Descrizione from AA_Aziende Order by Codice", Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         Do While RS.EOF = False
             ComboBox1.Items.Add(RS.Fields("Codice").Value & " - " & RS.Fields("Descrizione").Value)
             RS.MoveNext()
@@ -113,7 +113,7 @@ Public Class Frm_Fidi
             Cursor.Current = Cursors.Default
             ' Exit Sub skips the list refresh and leaves the group enabled, so the entry can be
             ' corrected and saved again (RS, left open by a failure after its Open, is closed).
-            If RS.State <> 0 Then RS.Close()
+            If RS.State <> ObjectStateEnum.adStateClosed Then RS.Close()
             Db.RollbackTrans()
             MsgBox(ErrorToString())
             Exit Sub
@@ -123,7 +123,7 @@ Public Class Frm_Fidi
         GroupBox1.Enabled = False
 
         QryElenco = "SELECT * from AA_Fidi WHERE Anno = " & Val(ComboBox2.Text) & " ORDER BY Anno, Azienda, PdC"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 1000, 1000, False, , 10)
         RSElenco.Close()
 
@@ -137,15 +137,15 @@ Public Class Frm_Fidi
 
     Private Sub ListView1_DoubleClick(sender As Object, e As EventArgs) Handles ListView1.DoubleClick
 
-        grigliadclick()
+        ListViewDblClick()
 
     End Sub
 
-    Public Function grigliadclick() As Int32
+    Public Sub ListViewDblClick()
 
         Dim i As Int32, v As Int32
 
-        If ListView1.SelectedItems.Count = 0 Then Exit Function
+        If ListView1.SelectedItems.Count = 0 Then Exit Sub
         If ListView1.Items.Count <> 0 Then
 
             If ListView1.Columns.Count > 1 Then
@@ -197,12 +197,11 @@ Public Class Frm_Fidi
 
         GroupBox1.Enabled = True
 
-    End Function
+    End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        Dim KeyAscii As Integer = Asc(e.KeyChar)
         ' Enter opens the selected entry, the same as a double-click.
-        If KeyAscii = 13 Then grigliadclick()
+        If Asc(e.KeyChar) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub CmdNuovo_Click(sender As Object, e As EventArgs) Handles CmdNuovo.Click
@@ -216,10 +215,10 @@ Public Class Frm_Fidi
 
     End Sub
 
-    Private Sub ComboBox2_TextChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
+    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
 
         QryElenco = "SELECT * from AA_Fidi WHERE Anno = " & Val(ComboBox2.Text) & " ORDER BY Anno, Azienda, PdC"
-        RSElenco.Open(QryElenco, Db, 3, 1)
+        RSElenco.Open(QryElenco, Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly)
         riempio_elenco(Me, "", ListView1, "", 1000, 1000, False, , 10)
         RSElenco.Close()
 

@@ -8,7 +8,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     ''' <summary>
     ''' Shows the form before loading so the wait cursor and progress stay visible.
     ''' </summary>
-    Private Sub Frm_RiclassificaConti_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_RiclassificaConti_Patrimoniale_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Show()
 
         Cursor.Current = Cursors.WaitCursor
@@ -21,8 +21,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         dt.Columns.Add("Codice", GetType(String))
         dt.Columns.Add("Nome", GetType(String))
 
-        ' Cursor type 3 and lock type 1 open a static, read-only recordset.
-        rsTemp.Open("Select Codice, Descrizione from AA_Aziende", Db, 3, 1)
+        rsTemp.Open("Select Codice, Descrizione from AA_Aziende", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         While Not rsTemp.EOF
             dt.Rows.Add(rsTemp.Fields("Codice").Value, rsTemp.Fields("Descrizione").Value)
             rsTemp.MoveNext()
@@ -38,7 +37,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         ' Throws if AA_Aziende has no rows. The index is 0 already, so SelectedIndexChanged may not
         ' fire: it is called here to set NDataBase before RiempiLista joins on it.
         ComboBox1.SelectedIndex = 0
-        ComboBox1_SelectedIndexChanged_1(ComboBox1, EventArgs.Empty)
+        ComboBox1_SelectedIndexChanged(ComboBox1, EventArgs.Empty)
 
         '*******************
         Application.DoEvents()
@@ -72,29 +71,29 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     ''' </summary>
     Private Sub RiempiLista()
         Dim rsTemp As New ADODB.Recordset
-        Dim Stringa5 As String
+        Dim Sql As String
         Dim K As Long
 
         ' Takes the first two characters of the code, so a shorter code throws.
-        Stringa5 = "Select A.Id_Az as Azienda, A.Conto as PdC, B.Description as Descri, A.RigaDare, A.RigaAvere " & vbCrLf &
+        Sql = "Select A.Id_Az as Azienda, A.Conto as PdC, B.Description as Descri, A.RigaDare, A.RigaAvere " & vbCrLf &
                     "from BCO_ZRiclassifica_PDC_DB_StatoPatrimoniale as A " & vbCrLf &
                     "Left Join " & NDataBase & ".dbo.MA_ChartOfAccounts as B on A.Conto = B.Account " & vbCrLf &
                     "Where A.Id_Az = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "' "
 
         If TextBoxConto.Text <> "" Then
             ' Quotes are doubled, but a typed % or _ still acts as a LIKE wildcard.
-            Stringa5 = Stringa5 & "and Conto like '" & TextBoxConto.Text.Replace("'", "''") & "%' "
+            Sql = Sql & "and Conto like '" & TextBoxConto.Text.Replace("'", "''") & "%' "
         End If
 
         If TextBoxDescri.Text <> "" Then
-            Stringa5 = Stringa5 & "and B.Description Like '%" & TextBoxDescri.Text.Replace("'", "''") & "%' "
+            Sql = Sql & "and B.Description Like '%" & TextBoxDescri.Text.Replace("'", "''") & "%' "
         End If
 
-        Stringa5 = Stringa5 & "Order By A.Id_Az, Conto"
+        Sql = Sql & "Order By A.Id_Az, Conto"
 
         '******* toglie i caratteri non necessari dallo string
-        Stringa5 = Stringa5.Replace(vbCrLf, " ")
-        Stringa5 = Stringa5.Replace(vbTab, " ")
+        Sql = Sql.Replace(vbCrLf, " ")
+        Sql = Sql.Replace(vbTab, " ")
 
         With Grd2
 
@@ -102,9 +101,9 @@ Public Class Frm_RiclassificaConti_Patrimoniale
             .RowCount = 1
 
             '*** toglie i ritorni a menu dalla Query per salvarla in variabile esterna 
-            QryElenco = Replace(Stringa5, vbCrLf, " ")
+            QryElenco = Replace(Sql, vbCrLf, " ")
 
-            rsTemp.Open(Stringa5, Db, 3, 1)
+            rsTemp.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
 
             '***** Legge i dati dalla variabili esterna e li 
             '***** passa alla griglia
@@ -142,7 +141,7 @@ Public Class Frm_RiclassificaConti_Patrimoniale
         Me.Close()
     End Sub
 
-    Private Sub Grd2_Click_1(sender As Object, e As EventArgs) Handles Grd2.Click
+    Private Sub Grd2_Click(sender As Object, e As EventArgs) Handles Grd2.Click
 
     End Sub
 
@@ -167,11 +166,11 @@ Public Class Frm_RiclassificaConti_Patrimoniale
     ''' <summary>
     ''' RiempiLista reads NDataBase to choose the company database for the account join.
     ''' </summary>
-    Private Sub ComboBox1_SelectedIndexChanged_1(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         Dim rsTemp As New ADODB.Recordset
 
         '**** valorizza la variabile esterna ndatabase con quello del database della società corrispondente
-        rsTemp.Open("Select * from AA_Aziende where Codice = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "'", Db, 3, 1)
+        rsTemp.Open("Select * from AA_Aziende where Codice = '" & ComboBox1.Text.Substring(0, 2).Replace("'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
         If Not rsTemp.EOF Then NDataBase = CStr(rsTemp.Fields("DatabaseName").Value)
         rsTemp.Close()
     End Sub
@@ -181,23 +180,23 @@ Public Class Frm_RiclassificaConti_Patrimoniale
 
         Dim row As DataRowView = CType(ComboBox1.Items(e.Index), DataRowView)
         Dim textCodice As String = row("Codice").ToString()
-        Dim text2 As String = row("Nome").ToString()
+        Dim textNome As String = row("Nome").ToString()
 
-        Dim rectf As Rectangle = e.Bounds
+        Dim rectCodice As Rectangle = e.Bounds
         ' With a 220-pixel width, the code fills 0 to 55 and the name starts at 55 with width 165.
-        rectf.Width = CInt(rectf.Width / 2 / 2)
-        Dim rectf2 As Rectangle
+        rectCodice.Width = CInt(rectCodice.Width / 2 / 2)
+        Dim rectNome As Rectangle
 
         Using sb = New SolidBrush(e.ForeColor)
-            e.Graphics.DrawString(textCodice, e.Font, sb, rectf)
+            e.Graphics.DrawString(textCodice, e.Font, sb, rectCodice)
         End Using
 
-        rectf2 = e.Bounds
-        rectf2.X = CInt(e.Bounds.Width / 2 / 2)
-        rectf2.Width = CInt(rectf2.Width / 2 + rectf.Width)
+        rectNome = e.Bounds
+        rectNome.X = CInt(e.Bounds.Width / 2 / 2)
+        rectNome.Width = CInt(rectNome.Width / 2 + rectCodice.Width)
 
         Using sb = New SolidBrush(e.ForeColor)
-            e.Graphics.DrawString(text2, e.Font, sb, rectf2)
+            e.Graphics.DrawString(textNome, e.Font, sb, rectNome)
         End Using
 
     End Sub
