@@ -11,36 +11,13 @@ Public Class CLvwSorter
     Implements IComparer
 
     ''' <summary>
-    ''' Tre modi di confronto: numero, testo, data. Le maschere usano nomi diversi per gli stessi
-    ''' gruppi di colonne (numeri: tipi ADO 2-6, 16, 17, 131; testi: 11, 200-203; date: 7, 133, 135),
-    ''' e ogni nome vale il modo del gruppo per cui è usato.
+    ''' Tre modi di confronto: numero, testo, data (le maschere li scelgono per gruppo di tipi ADO:
+    ''' numeri 2-6, 16, 17, 131; testi 11, 200-203; date 7, 133, 135).
     ''' </summary>
     Public Enum colType
         Number = 0
         Text = 1
         Data = 2
-
-        cNumber = Number            ' FrmCashFlow
-        cString = Text
-        [cDate] = Data
-        adNumeric = Number          ' FrmRegFineMese
-        adChar = Text
-        adDate = Data
-        sorttype_number = Number    ' FrmUtenti
-        sorttype_date = Text
-        sorttype_price = Data
-        adStrValue = Number         ' FrmAcconti
-        adNumValue = Text
-        adCurValue = Data
-        lvwAlphaNumeric = Number    ' FrmUffici
-        lvwReal = Text
-        lvwDate = Data
-        colType0toXnoDot = Number   ' Frm_Scadenze
-        colTypeStrnoSpace = Text
-        colTypeDate = Data
-        cvString = Number           ' Frm_TipoContratto
-        cvDate = Text
-        cvNum = Data
     End Enum
 
     Private ReadOnly Colonna As Integer

@@ -25,12 +25,12 @@ Partial Public Class FrmCashFlow
         ListView1.Visible = False
 
         Select Case tipoColonnaListView(e.Column)
-            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt, DataTypeEnum.adNumeric 'CLvwSorter.colType.cNumber
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cNumber, ListView1.Sorting)
-            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar 'CLvwSorter.colType.cString
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cString, ListView1.Sorting)
-            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp 'CLvwSorter.colType.cDate
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cDate, ListView1.Sorting)
+            Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt, DataTypeEnum.adNumeric 'CLvwSorter.colType.Number
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView1.Sorting)
+            Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar 'CLvwSorter.colType.Text
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView1.Sorting)
+            Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp 'CLvwSorter.colType.Data
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView1.Sorting)
         End Select
 
         If ListView1.Sorting = SortOrder.Descending Then

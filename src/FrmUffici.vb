@@ -31,11 +31,11 @@ Public Class FrmUffici
         ' recoloured.
         Select Case tipoColonnaListView(e.Column)
             Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwAlphaNumeric, ListView1.Sorting)
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView1.Sorting)
             Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwReal, ListView1.Sorting)
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView1.Sorting)
             Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
-                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.lvwDate, ListView1.Sorting)
+                Me.ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView1.Sorting)
         End Select
         Colora_ListView(Me.ListView1)
     End Sub

@@ -25,11 +25,11 @@ Partial Public Class Frm_Scadenze
         ' sort with custom comparer.
         Select Case tipoColonnaListView(e.Column)
             Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adUnsignedTinyInt
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colType0toXnoDot, ListView1.Sorting)
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView1.Sorting)
             Case DataTypeEnum.adBoolean, DataTypeEnum.adVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colTypeStrnoSpace, ListView1.Sorting)
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView1.Sorting)
             Case DataTypeEnum.adDate, DataTypeEnum.adDBDate, DataTypeEnum.adDBTimeStamp
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.colTypeDate, ListView1.Sorting)
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView1.Sorting)
         End Select
 
         Colora_ListView(ListView1)

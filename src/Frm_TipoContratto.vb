@@ -27,12 +27,12 @@ Public Class Frm_TipoContratto
 
         Select Case tipoColonnaListView(e.Column)
 
-            Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adUnsignedTinyInt ' campo stringa
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvString, ListView1.Sorting)
-            Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar ' campo data
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvDate, ListView1.Sorting)
-            Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp ' campo numerico
-                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.cvNum, ListView1.Sorting)
+            Case ADODB.DataTypeEnum.adSmallInt, ADODB.DataTypeEnum.adInteger, ADODB.DataTypeEnum.adSingle, ADODB.DataTypeEnum.adDouble, ADODB.DataTypeEnum.adCurrency, ADODB.DataTypeEnum.adUnsignedTinyInt ' campo numerico
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Number, ListView1.Sorting)
+            Case ADODB.DataTypeEnum.adBoolean, ADODB.DataTypeEnum.adVarChar, ADODB.DataTypeEnum.adVarWChar, ADODB.DataTypeEnum.adLongVarWChar ' campo stringa
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Text, ListView1.Sorting)
+            Case ADODB.DataTypeEnum.adDate, ADODB.DataTypeEnum.adDBDate, ADODB.DataTypeEnum.adDBTimeStamp ' campo data
+                ListView1.ListViewItemSorter = New CLvwSorter(e.Column, CLvwSorter.colType.Data, ListView1.Sorting)
         End Select
         Colora_ListView(ListView1)
 
