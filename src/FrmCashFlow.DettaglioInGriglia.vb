@@ -110,7 +110,7 @@ Partial Public Class FrmCashFlow
         SqlStr = Replace(SqlStr, "CONVERT ( DATETIME, '2023-03-29 11:04:00', 102 )", DataDB)
 
         ' Every "XX_" in the stored query becomes the PFile table prefix. This runs after the
-        ' filter removals at 86-87, which still look for the XX_ spelling.
+        ' filter removals above, which still look for the XX_ spelling.
         SqlStr = Replace(SqlStr, "XX_", PFile)
         SqlStr = Replace(SqlStr, "AXXO", AnnoC)
         SqlStr = Replace(SqlStr, "1023", AnnoCorrente)
@@ -467,7 +467,7 @@ Partial Public Class FrmCashFlow
         End If
 
         ' The outer SELECT has no GROUP BY, so it always yields exactly one row. ISNULL gives 0
-        ' for months with no bank balance, and the loop at 474 runs once.
+        ' for months with no bank balance, and the loop below runs once.
         SqlStr = "SELECT "
         SqlStr = SqlStr & "ISNULL(SUM(CASE Mese WHEN 1 THEN Saldo ELSE 0 END),0) AS GEN, "
         SqlStr = SqlStr & "ISNULL(SUM(CASE Mese WHEN 2 THEN Saldo ELSE 0 END),0) AS FEB, "
@@ -580,7 +580,7 @@ Partial Public Class FrmCashFlow
         Dim Differenza As Double = 0
 
         ' An aggregate with no GROUP BY always returns exactly one row, with IsNull turning an
-        ' empty set into zeros. So the EOF test at 542 always passes, and Fields(11) at 549 is
+        ' empty set into zeros. So the EOF test below always passes, and Fields(11) is
         ' always readable.
         SqlStr = "Select IsNull(Sum(Gennaio),0) as Gennaio, IsNull(Sum(Febbraio),0) as Febbraio, IsNull(Sum(Marzo),0) as Marzo, IsNull(Sum(Aprile),0) as Aprile, IsNull(Sum(Maggio),0) as Maggio, IsNull(Sum(Giugno),0) as Giugno, IsNull(Sum(Luglio),0) as Luglio, IsNull(Sum(Agosto),0) as Agosto, IsNull(Sum(Settembre),0) as Settembre, IsNull(Sum(Ottobre),0) as Ottobre, IsNull(Sum(Novembre),0) as Novembre, IsNull(Sum(Dicembre),0) as Dicembre  from dbo." & PFile & "Fidi"
         If Azienda <> "" Then
@@ -609,7 +609,7 @@ Partial Public Class FrmCashFlow
         Next Colonna
 
         RecS.Close()
-        ' Blank row 34 cells are set to 0 so the CDbl calls at 569/573 cannot fail on an empty
+        ' Blank row 34 cells are set to 0 so the CDbl calls below cannot fail on an empty
         ' string. Column 1 is left unformatted.
         For Colonna = 1 To ColTot
             If Grd1.Cell(34 + RigheGrd1, Colonna).Text = "" Then
@@ -654,7 +654,7 @@ Partial Public Class FrmCashFlow
             End If
             ' The forecast bank balance chains from the previous column: previous row 32 plus this
             ' month's row 26. For example, 100 + (-30) = 70. The start column must already hold a
-            ' number, which the loop at 474 supplies. With no actuals, column 1 is the seed and
+            ' number, which the bank-balance loop above supplies. With no actuals, column 1 is the seed and
             ' the chain starts at column 2.
             For Colonna = ColoTemp + 1 To ColTot
                 Differenza = 0

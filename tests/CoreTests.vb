@@ -38,15 +38,15 @@ Public Class CoreTests
     ' Given SQL with T-SQL forms MariaDB rejects, run as the program runs it.
     <Fact>
     Sub Given_TSQL_runs_on_MariaDB()
-        ' TOP (FrmRegFineMese.vb:127)
+        ' TOP (FrmRegFineMese)
         Assert.NotNull(Valore("Select Top 1 FixDate From XX_Actual"))
-        ' ISNULL (FrmMDI.Elenchi.vb:66)
+        ' ISNULL (FrmMDI, ListaRigheIncompleteBCORicalcolato)
         Dim n = Valore("SELECT count(*) from XX_BCORettificato_New where Commessa = '' or ISNULL(Gruppo,'') = '' or ISNULL(Riga,0) = 0")
         Assert.NotNull(n)
-        ' CONVERT style 102 (FrmMDI.Elenchi.vb:22)
+        ' CONVERT style 102 (FrmMDI, ElencoPartiteAperteDal)
         Assert.Equal(CLng(Valore("Select count(*) from XX_Partite where Bloccata = 0")),
                      CLng(Valore("Select count(*) from XX_Partite where TbModified >= CONVERT(DATETIME, '1900-01-01 00:00', 102) and Bloccata = 0")))
-        ' db.dbo.table and Len (FrmMDI.Elenchi.vb:37)
+        ' db.dbo.table and Len (FrmMDI, ElencoPartiteSenzaPrimanota)
         NDataBase = "Briririo_Net"
         Valore("Select A.PymtSchedId, A.CustSupp, B.LogNo, A.* from " & NDataBase & ".dbo.MA_PyblsRcvblsDetails as A Left Join " & NDataBase & ".dbo.MA_PyblsRcvbls as B on A.PymtSchedId = B.PymtSchedId where A.JournalEntryId = 0 and A.InstallmentType = 5505024 and Year(A.OpeningDate)*100 + Month(A.OpeningDate) > 201908 and Len(A.CustSupp) = 5 and CRRefType <> 27066425")
     End Sub
