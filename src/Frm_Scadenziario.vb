@@ -112,7 +112,7 @@ Public Class Frm_Scadenziario
         Dim i As Integer
         Try
             ' This throws when no row is selected, and the double-click is ignored.
-            i = Val(ListView1.SelectedItems(0).Index)
+            i = ListView1.SelectedItems(0).Index
         Catch ex As Exception
             Exit Sub
         End Try
