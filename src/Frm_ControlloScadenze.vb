@@ -159,7 +159,7 @@ Public Class Frm_ControlloScadenze
             Rs.Close()
 
 
-            Dim GuestaPass As Boolean = True
+            Dim Primo_Giro As Boolean = True
             Dim StrUtf As String = ""
             Dim Mail_TO As String = ""
 
@@ -172,8 +172,8 @@ Public Class Frm_ControlloScadenze
             Rs.Open(Sql, Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
             Do While Not Rs.EOF
                 ' Mail_TO still holds the previous row's office and StrUtf that office's text.
-                ' GuestaPass stops a send before the first row has been added.
-                If Rs.Fields("MailTo").Value <> Mail_TO And Not GuestaPass Then
+                ' Primo_Giro stops a send before the first row has been added.
+                If Rs.Fields("MailTo").Value <> Mail_TO And Not Primo_Giro Then
                     Rs1.Open("Select * FROM SC_Uffici WHERE Ufficio = '" & Replace(Mail_TO, "'", "''") & "'", Db, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly)
                     ' An office with no SC_Uffici row has no one to mail: it is skipped, and the
                     ' other offices are still mailed.
@@ -215,7 +215,7 @@ Public Class Frm_ControlloScadenze
                     StrUtf = ""
                 End If
 
-                GuestaPass = False
+                Primo_Giro = False
 
                 Select Case Rs.Fields("Avviso").Value
                     Case 1
@@ -228,8 +228,8 @@ Public Class Frm_ControlloScadenze
                         StrUtf = StrUtf & "CONTRATTO SCADUTO PER:" & vbNewLine
                 End Select
 
-                Dim ContrattoAtTi As String = "ATTIVO"
-                If Rs.Fields("TipoCliFor").Value = "F" Then ContrattoAtTi = "PASSIVO"
+                Dim Tipologia As String = "ATTIVO"
+                If Rs.Fields("TipoCliFor").Value = "F" Then Tipologia = "PASSIVO"
                 Dim AggNoScad As String = ""
                 ' The NoScadenza field is compared as the text "1".
                 If Rs.Fields("NoScadenza").Value = "1" Then AggNoScad = " (con tacito rinnovo) "
@@ -237,7 +237,7 @@ Public Class Frm_ControlloScadenze
                 StrUtf = StrUtf + "Azienda: " & Rs.Fields("Azienda").Value & "  -  Data scadenza: " & Rs.Fields("Scadenza").Value & AggNoScad & "  - Preavviso " & Rs.Fields("GG_Preavviso").Value & "  -  Oggetto: " & Rs.Fields("Oggetto").Value & vbNewLine
                 StrUtf = StrUtf + "Soggetto: " & Rs.Fields("RagSocSoggetto").Value & vbNewLine
                 StrUtf = StrUtf + "Ufficio: " & Rs.Fields("MailTo").Value & vbNewLine
-                StrUtf = StrUtf & "Tipologia: " & ContrattoAtTi & vbNewLine
+                StrUtf = StrUtf & "Tipologia: " & Tipologia & vbNewLine
 
                 StrUtf = StrUtf + vbNewLine & vbNewLine
 

@@ -417,13 +417,13 @@ Partial Public Class Frm_Scadenze
             Stream1.Type = ADODB.StreamTypeEnum.adTypeBinary
             Stream1.Open()
             Stream1.LoadFromFile(file)
-            Dim Contratore As Integer = 0
+            Dim Contatore As Integer = 0
 
             Rxx.Open("Select Max(NFile) as N from SC_ScadenzePDF where CodiceScadenze = " & CInt(TxtCerca.Text), Db, CursorTypeEnum.adOpenStatic, LockTypeEnum.adLockReadOnly, CommandTypeEnum.adCmdUnspecified)
             If Not IsDBNull(Rxx.Fields(0).Value) Then
-                Contratore = Rxx.Fields(0).Value + 1
+                Contatore = Rxx.Fields(0).Value + 1
             Else
-                Contratore = 1
+                Contatore = 1
             End If
             Rxx.Close()
 
@@ -431,7 +431,7 @@ Partial Public Class Frm_Scadenze
 
             Rxx.AddNew()
             Rxx.Fields("CodiceScadenze").Value = TxtCerca.Text
-            Rxx.Fields("NFile").Value = Contratore
+            Rxx.Fields("NFile").Value = Contatore
             Rxx.Fields("PDF").Value = Stream1.Read()
             Rxx.Fields("Descrizione").Value = title
 
