@@ -46,7 +46,7 @@ Public Class FrmUffici
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
         ' Enter opens the selected office like a double click.
-        If Asc(e.KeyChar.ToString) = Keys.Enter Then ListViewDblClick()
+        If Asc(e.KeyChar) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub ListViewDblClick()
@@ -226,7 +226,7 @@ Public Class FrmUffici
     End Sub
 
     Private Sub CheckBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = Keys.Enter Then WindowsApplication1.Text.SendTab()
+        If Asc(e.KeyChar) = Keys.Enter Then WindowsApplication1.Text.SendTab()
     End Sub
 
     Private Sub MixedControls_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.GotFocus, TextBox1.GotFocus

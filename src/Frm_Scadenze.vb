@@ -39,7 +39,7 @@ Partial Public Class Frm_Scadenze
     End Sub
 
     Private Sub ListView1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
-        If Asc(e.KeyChar.ToString) = Keys.Enter Then ListViewDblClick()
+        If Asc(e.KeyChar) = Keys.Enter Then ListViewDblClick()
     End Sub
 
     Private Sub ListViewDblClick()

@@ -44,7 +44,7 @@ Public Class Frm_TipoContratto
 
     Private Sub ListView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ListView1.KeyPress
         ' Enter opens the selected type like a double click.
-        If Asc(e.KeyChar.ToString) = Keys.Enter Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             ListViewDblClick()
         End If
     End Sub
@@ -270,7 +270,7 @@ Public Class Frm_TipoContratto
         End If
     End Sub
     Private Sub CheckBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If Asc(e.KeyChar.ToString) = Keys.Enter Then
+        If Asc(e.KeyChar) = Keys.Enter Then
             SendTab()
         End If
     End Sub
